@@ -37,7 +37,7 @@ Public Class Form2
         ' Splits the title into two lines at the first space after the midpoint. For "aaa bb cc
         ' dd" (length 12) the search starts at 6, finds the space at 7, and gives "aaa bb" and "
         ' cc dd".
-        II = InStr(Len(TraitementEnCours) / 2, TraitementEnCours, " ") - 1
+        II = InStr(CInt(Len(TraitementEnCours) / 2), TraitementEnCours, " ") - 1
         LibraryName = Mid(TraitementEnCours, 1, II) & vbNewLine & Mid(TraitementEnCours, II + 1)
         Label9.Text = LibraryName
         ' Label9 is AutoSize, so its width follows the new text; this keeps its right edge on the
@@ -123,7 +123,6 @@ Public Class Form2
             .ShowNewFolderButton = False
             .RootFolder = System.Environment.SpecialFolder.Desktop
             .Description = RechercheResource("T0236")
-            .UseDescriptionForTitle = True
         End With
         If Folder.ShowDialog() = Windows.Forms.DialogResult.OK Then
             LibraryName = Folder.SelectedPath
@@ -246,7 +245,6 @@ Public Class Form2
             .ShowNewFolderButton = False
             .RootFolder = System.Environment.SpecialFolder.Desktop
             .Description = RechercheResource("T0278")
-            .UseDescriptionForTitle = True
         End With
         If Folder0.ShowDialog() = Windows.Forms.DialogResult.OK Then
             LibraryName = Folder0.SelectedPath

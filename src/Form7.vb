@@ -218,7 +218,7 @@ Public Class Form7
             Panel4.Hide() : Panel5.Hide()
             ' Rebuilding the list resets its scroll, so the view is brought back to the last
             ' focused row.
-            If LastFocusedItem > 16 Then : ListView1.TopItem = ListView1.Items(LastFocusedItem) : End If
+            If LastFocusedItem > 16 Then : ListView1.TopItem = ListView1.Items(CInt(LastFocusedItem)) : End If
             Application.DoEvents()
         End If
 

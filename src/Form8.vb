@@ -141,7 +141,7 @@ Public Class Form8
         For i = 1 To lena
             ContenuTexte = Mid(car, i, 1)
             Select Case ContenuTexte
-                Case "<", ">", ":", Chr$(34), "|", "?", "*", ".", "/", "\", "[", "]", "(", ")", "@"
+                Case "<", ">", ":", Chr(34), "|", "?", "*", ".", "/", "\", "[", "]", "(", ")", "@"
                     Beep()
                     TextBox2.BackColor = Color.Red
                     TextBox2.Text = RechercheResource("T0195") & " " & ContenuTexte
@@ -172,7 +172,7 @@ Public Class Form8
         For i = 1 To lena
             ContenuTexte = Mid(car, i, 1)
             Select Case ContenuTexte
-                Case "<", ">", ":", Chr$(34), "|", "?", "*", ".", "/", "\", "(", ")", "@"
+                Case "<", ">", ":", Chr(34), "|", "?", "*", ".", "/", "\", "(", ")", "@"
                     Beep()
                     TextBox3.BackColor = Color.Red
                     TextBox3.Text = RechercheResource("T0195") & " " & ContenuTexte

@@ -146,7 +146,6 @@ Public Class Form9
             .ShowNewFolderButton = False
             .RootFolder = System.Environment.SpecialFolder.Desktop
             .Description = RechercheResource("T0295")
-            .UseDescriptionForTitle = True
             ' Cancelling the folder choice returns to Form0 without converting anything.
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 Repertoire = .SelectedPath

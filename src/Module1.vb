@@ -7,7 +7,7 @@ Module Module1
 
     Public ControleBoutonQuitter As Long = 0
     Public CheminMesDocuments As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments 'Le chemin vers documents sera utilisé plusieurs fois
-    Public CheminMesDocumentsPhilcarto As String = CheminMesDocuments & "\Eclats alias\"
+    Public CheminMesDocumentsRennodex As String = CheminMesDocuments & "\Eclats alias\"
 
     Public TraitementEnCours As String 'Nom du traitement en cours
 

@@ -274,7 +274,6 @@ Partial Module Module2
         fbd.ShowNewFolderButton = False
         fbd.RootFolder = Environment.SpecialFolder.Desktop
         fbd.Description = RechercheResource("T0141")
-        fbd.UseDescriptionForTitle = True
         If fbd.ShowDialog = DialogResult.OK Then
             SelectionBaseCarto = fbd.SelectedPath
         Else

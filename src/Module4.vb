@@ -28,8 +28,7 @@ Module Module4
         Dim FolderBrowserDialogCarto As New FolderBrowserDialog With {
             .ShowNewFolderButton = True,
             .RootFolder = Environment.SpecialFolder.Desktop,
-            .Description = ShapeSelection.RechercheResource("T0185"),
-            .UseDescriptionForTitle = True
+            .Description = ShapeSelection.RechercheResource("T0185")
         }
         If FolderBrowserDialogCarto.ShowDialog() = DialogResult.OK Then
             ' The trailing backslash lets file names be appended directly and matches the
@@ -958,8 +957,7 @@ Module Module4
         Dim FolderBrowserDialogCarto As New FolderBrowserDialog With {
             .ShowNewFolderButton = True,
             .RootFolder = Environment.SpecialFolder.Desktop,
-            .Description = ShapeSelection.RechercheResource("T0185"),
-            .UseDescriptionForTitle = True
+            .Description = ShapeSelection.RechercheResource("T0185")
         }
         If FolderBrowserDialogCarto.ShowDialog() = DialogResult.OK Then
             RepertoireSelection = FolderBrowserDialogCarto.SelectedPath

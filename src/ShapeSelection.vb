@@ -223,7 +223,7 @@ VariableDejaPresente:
         ReDim Preserve Modalites(nModalites)
 
         '   Tri par ordre alphabétique
-        Array.Sort(Modalites, 1, nModalites)
+        Array.Sort(Modalites, 1, CInt(nModalites))
 
         '   Affichage de la liste des modalités
         '   Affichage de la barre de progression
@@ -830,9 +830,9 @@ VariableDejaPresente:
     Public Sub LireTraduction()
 
         ' Sprache.spr is read from the folder of the running assembly, whose path must contain
-        ' Eclats.dll for this to work.
+        ' Eclats.exe for this to work.
         Dim CheminTraduction As String = System.Reflection.Assembly.GetExecutingAssembly().Location
-        Dim LongChemin = InStr(1, CheminTraduction, "Eclats.dll")
+        Dim LongChemin = InStr(1, CheminTraduction, "Eclats.exe")
         CheminTraduction = Mid(CheminTraduction, 1, LongChemin - 1) & "Sprache.spr"
 
         '   SpracheREAD

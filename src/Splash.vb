@@ -98,7 +98,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 FR.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True  '20240416
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_FR.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_FR.jpg")
 
             ' This writes the choice on every check, including the one made from Splash_Load.
             Call ShapeSelection.EcrireLangue("Français")
@@ -120,7 +120,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 EN.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_EN.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_EN.jpg")
 
             Call ShapeSelection.EcrireLangue("Anglais")
         End If
@@ -141,7 +141,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 SP.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_SP.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_SP.jpg")
 
             Call ShapeSelection.EcrireLangue("Espagnol")
         End If
@@ -162,7 +162,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 PT.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_PT.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_PT.jpg")
 
             Call ShapeSelection.EcrireLangue("Portugais")
         End If
@@ -183,7 +183,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 DE.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_DE.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_DE.jpg")
 
             Call ShapeSelection.EcrireLangue("Allemand")
         End If
@@ -204,7 +204,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 IT.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_IT.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_IT.jpg")
 
             Call ShapeSelection.EcrireLangue("Italien")
         End If
@@ -225,7 +225,7 @@ Public Class Splash
             RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 RO.rtf", RichTextBoxStreamType.RichText)
             RichTextBox1.ReadOnly = True  '20240416
 
-            PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_RO.jpg")
+            PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_RO.jpg")
 
             Call ShapeSelection.EcrireLangue("Roumain")
         End If
@@ -256,7 +256,7 @@ Public Class Splash
         RichTextBox1.LoadFile(Application.StartupPath & "\Licences\Licence Eclats V2 FR.rtf", RichTextBoxStreamType.RichText)
         RichTextBox1.ReadOnly = True  '20240416
 
-        PictureBox11.Image = Image.FromFile(Application.StartupPath & "\Licences\Eclats2026_FR.jpg")
+        PictureBox11.Image = Image.FromFile(Application.StartupPath & "/Licences/Eclats2026_FR.jpg")
 
         RichTextBox1.ReadOnly = True  '20240416
 
