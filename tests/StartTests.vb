@@ -18,17 +18,25 @@ Public Class StartTests
     End Function
 
     <Fact>
-    Public Sub LireTraductionTrouveChaqueCleEnFrancais()
+    Public Sub LireTraductionTrouveChaqueCleDansChaqueLangue()
         ShapeSelection.LireTraduction()
         Assert.Equal("_A", LangueShort)
         Dim Cles = ClesUtilisees()
         Assert.True(Cles.Count > 200)
-        For Each Cle In Cles
-            ' Checked first, since a missing key would open a prompt and wait.
-            Assert.Contains(ResourceTraduction, Function(l) l IsNot Nothing AndAlso l.StartsWith(Cle & LangueShort & vbTab))
-            Dim Texte = ShapeSelection.RechercheResource(Cle)
-            Assert.False(String.IsNullOrEmpty(Texte), Cle)
-        Next
+        ' The seven codes Splash's radio buttons set, French first.
+        Try
+            For Each Code In {"_A", "_B", "_C", "_D", "_E", "_G", "_J"}
+                LangueShort = Code
+                For Each Cle In Cles
+                    ' Checked first, since a missing key would open a prompt and wait.
+                    Assert.Contains(ResourceTraduction, Function(l) l IsNot Nothing AndAlso l.StartsWith(Cle & LangueShort & vbTab))
+                    Dim Texte = ShapeSelection.RechercheResource(Cle)
+                    Assert.False(String.IsNullOrEmpty(Texte), Cle & Code)
+                Next
+            Next
+        Finally
+            LangueShort = "_A"
+        End Try
     End Sub
 
 End Class
