@@ -404,7 +404,7 @@ Public Class Form8
             CodeSurListBox = Mid(CodeSurListBox, 1, CrAupArobase - 1)
             CodeSurListBoxEnInteger = Val(CodeSurListBox)
 
-            Dim EncodageCsv As Encoding = Encoding.GetEncoding(CodeSurListBoxEnInteger)
+            Dim EncodageCsv As Encoding = If(CodeSurListBoxEnInteger = 0, Encoding.Default, Encoding.GetEncoding(CodeSurListBoxEnInteger))
             If CodeSurListBoxEnInteger = 0 Then
                 EncodageCsv = Encoding.Default
             End If

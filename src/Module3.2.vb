@@ -172,7 +172,7 @@ Partial Module Module3
         ' Western" gives 1252.
         i = InStr(1, PageDeCodes, " ")
         PageDeCodes = Mid(PageDeCodes, 1, i - 1)
-        encodage = Encoding.GetEncoding(CInt(Val(PageDeCodes)))
+        encodage = If(Val(PageDeCodes) = 0, Encoding.Default, Encoding.GetEncoding(CInt(Val(PageDeCodes))))
         SeparateurDecimal = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
         Separateur = ""
@@ -303,10 +303,6 @@ Partial Module Module3
                         ' for a one-character separator.
                         SW.WriteLine(Mid(LigneFichierTexteTemporaire, 1, Len(LigneFichierTexteTemporaire) - 1))
                     Loop
-                    Try
-                        If File.Exists(FichierTexteTemporaireEntree) Then File.Delete(FichierTexteTemporaireEntree)
-                    Catch
-                    End Try
                     SW.Close() : SW.Dispose()
                 End Using
 

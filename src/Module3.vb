@@ -146,12 +146,13 @@ Partial Module Module3
 
         ' Each encoding list item must start with its code page number followed by a space.
         ' Without a space, InStr returns 0 and Mid gets a length of -1. For example, "1252
-        ' Western" gives Choix = 1252.
+        ' Western" gives Choix = 1252. Code 0 never reaches GetEncoding, whose code-pages provider
+        ' asks Windows for its ANSI code page.
         entry = Form8.ListBox1.Items(Form8.ListBox1.SelectedIndex)
         object1 = InStr(1, entry, " ", CompareMethod.Binary)
         entry = Mid(entry, 1, object1 - 1)
         Choix = CInt(Val(entry))
-        EncodageTexte = Encoding.GetEncoding(Choix)
+        If Choix <> 0 Then EncodageTexte = Encoding.GetEncoding(Choix)
         If Choix = 0 Then EncodageTexte = Encoding.Default
 
         Sel1 = Sel1 + 1
@@ -390,7 +391,7 @@ Partial Module Module3
         entry1 = Mid(entry1, 1, object1 - 1)
         Dim Choix As Integer
         Choix = CInt(Val(entry1))
-        EncodageTexte = Encoding.GetEncoding(Choix)
+        If Choix <> 0 Then EncodageTexte = Encoding.GetEncoding(Choix)
         If Choix = 0 Then EncodageTexte = Encoding.Default
 
         Dim TextWriterDbf As Object
