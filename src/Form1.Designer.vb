@@ -444,8 +444,7 @@ Partial Class Form1
         ' 
         ' Form1
         ' 
-        AutoScaleDimensions = New SizeF(8F, 20F)
-        AutoScaleMode = AutoScaleMode.Font
+        AutoScaleMode = AutoScaleMode.Inherit
         BackColor = Color.Teal
         ClientSize = New Size(900, 650)
         Controls.Add(Label20)
@@ -477,8 +476,8 @@ Partial Class Form1
         Controls.Add(TextBox1)
         Controls.Add(Label13)
         Controls.Add(TextBox2)
-        Controls.Add(Label16)
         Controls.Add(Label28)
+        Controls.Add(Label16)
         Controls.Add(Panel7)
         Controls.Add(Panel5)
         Controls.Add(Label11)

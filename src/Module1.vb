@@ -635,11 +635,12 @@ SkipThisLine:
             Next
         Next
 
-        ' In this mode the procedure ends after reloading the sheet; no per-category files are
-        ' written here.
+        ' In this mode the sheet is reloaded, then AgregationParModalite writes one workbook with
+        ' a row per ticked category; no per-category files are written here.
         If Form1.RadioButton2.Checked Then
             FichierStats.SaveAs(RepertoireStatistiques & "\Temp.csv")    'supprimer FichierStats  chargé précédemment
             FichierStats = New SpreadsheetLight.SLDocument(RepertoireStatistiques & "\Temp.csv")
+            AgregationParModalite()
         Else
             '
             ' Créer une liste des modalités dans un tableau
@@ -1028,8 +1029,207 @@ Skip1:
     End Sub
 
     ''' <summary>
+    ''' Aggregation (task 01), run once FusionCodes has tagged the headers, filled TabMerge and
+    ''' reloaded FichierStats from Temp.csv. Writes one workbook with a row per ticked category of
+    ''' CheckedListBox6 that has rows: column 1 the category, _Q_ columns summed, _R_ columns
+    ''' averaged (weighted by the ListBox4 value kept in Codes(,3) when a ListBox4 item is chosen),
+    ''' other columns the value all the category's rows share, else empty. Empty cells are left
+    ''' out. Columns ticked in CheckedListBox3 are left out; Temp.csv is removed.
+    ''' </summary>
+    Public Sub AgregationParModalite()
+        ' Agrégation : Somme = _Q_, Moyenne (pondérée par le champ de ListBox4 s'il est choisi) = _R_
+        Dim stat As String
+        Dim Pondere As Boolean = Form1.ListBox4.SelectedItems.Count > 0
+
+        ' Colonnes jusqu'à la première entête vide, colonne de jointure et colonnes gardées
+        Dim kj As Integer = 0
+        Dim Colonnes As New List(Of Integer)
+        Dim Retirees As New List(Of Integer)
+        For Each Col In Form1.CheckedListBox3.CheckedIndices
+            Retirees.Add(Col + 2)
+        Next
+        For j = 1 To FichierStats.GetWorksheetStatistics.EndColumnIndex
+            stat = FichierStats.GetCellValueAsString(1, j)
+            If stat = "" Then Exit For
+            If stat = Form1.ListBox5.SelectedItem.ToString And kj = 0 Then kj = j
+            If Not Retirees.Contains(j) Then Colonnes.Add(j)
+        Next
+
+        ' Poids de chaque ligne du fichier stat : valeur de ListBox4 (Codes colonne 3) de son code
+        Dim Poids(UBound(TabMerge)) As Double
+        If Pondere Then
+            For l = LigneDebutStats + 1 To UBound(TabMerge)
+                Dim CodeL As String = FichierStats.GetCellValueAsString(l, kj)
+                For b = 1 To nLignesCodes
+                    If Codes(b, 1) = CodeL Then
+                        Poids(l) = Val(Codes(b, 3))
+                        Exit For
+                    End If
+                Next
+            Next
+        End If
+
+        ' Entête : type Q R N de chaque colonne, couleurs et largeurs comme pour l'éclatement
+        FichierSortie = New SpreadsheetLight.SLDocument
+        Dim TabQRN(Colonnes.Count) As String
+        Dim StyleTab(Colonnes.Count) As SpreadsheetLight.SLStyle
+        For c = 1 To Colonnes.Count
+            stat = FichierStats.GetCellValueAsString(1, Colonnes(c - 1))
+            If InStr(1, stat, "_Q_") > 0 Then
+                TabQRN(c) = "Q"
+            ElseIf InStr(1, stat, "_R_") > 0 Then
+                TabQRN(c) = "R"
+            ElseIf InStr(1, stat, "_N_") > 0 Then
+                TabQRN(c) = "N"
+            Else ' cas des variables non numériques comme le libellé
+                TabQRN(c) = ""
+            End If
+            Dim taille As Double = 15
+            If c = 1 Then
+                ' La première colonne porte la modalité
+                stat = Form1.ListBox2.SelectedItem.ToString
+                taille = 20
+            ElseIf c = 2 AndAlso (stat = "NOM" OrElse stat = "NAME" OrElse stat = "NOMBRE" OrElse stat = "NOME" OrElse stat = "NUME") Then
+                taille = 40
+            End If
+            FichierSortie.SetCellValue(1, c, stat)
+            FichierSortie.SetCellStyle(1, c, StyleSelonType(FichierStats.GetCellStyle(1, Colonnes(c - 1)), TabQRN(c)))
+            FichierSortie.SetColumnWidth(c, taille)
+            StyleTab(c) = StyleSelonType(FichierStats.GetCellStyle(2, Colonnes(c - 1)), TabQRN(c))
+        Next
+        Dim rowHauteur As Double = FichierStats.GetHeight(3, 2) - 0.25
+
+        ' Une ligne par modalité cochée ayant des lignes dans le fichier stat
+        Dim iLigne As Integer = 1
+        For Each item In Form1.CheckedListBox6.CheckedItems
+            If Stopper Then
+                Try
+                    File.Delete(RepertoireStatistiques & "\Temp.csv")
+                Catch
+                End Try
+                Exit Sub
+            End If
+            Dim Modal00 As String = item.ToString
+            Dim Lignes As New List(Of Integer)
+            For l = LigneDebutStats + 1 To UBound(TabMerge)
+                If TabMerge(l) = Modal00 Then Lignes.Add(l)
+            Next
+            If Lignes.Count = 0 Then Continue For
+            iLigne += 1
+            FichierSortie.SetCellValue(iLigne, 1, Modal00)
+            Try
+                FichierSortie.SetCellStyle(iLigne, 1, StyleTab(1))
+            Catch
+            End Try
+
+            For c = 2 To Colonnes.Count
+                Dim Somme As Double = 0
+                Dim SommePoids As Double = 0
+                Dim nValeurs As Integer = 0
+                Dim Commune As String = ""
+                For Each l In Lignes
+                    stat = FichierStats.GetCellValueAsString(l, Colonnes(c - 1))
+                    If stat = "" Then Continue For
+                    nValeurs += 1
+                    If TabQRN(c) = "R" And Pondere Then
+                        Somme += Val(stat) * Poids(l)
+                        SommePoids += Poids(l)
+                    Else
+                        Somme += Val(stat)
+                        SommePoids += 1
+                    End If
+                    ' Valeur commune à toutes les lignes, sinon vide
+                    If nValeurs = 1 Then
+                        Commune = stat
+                    ElseIf stat <> Commune Then
+                        Commune = ""
+                    End If
+                Next
+                If nValeurs = 0 Then Continue For
+                Select Case TabQRN(c)
+                    Case "Q"
+                        FichierSortie.SetCellValue(iLigne, c, Somme)
+                    Case "R"
+                        If SommePoids = 0 Then Continue For
+                        FichierSortie.SetCellValue(iLigne, c, Somme / SommePoids)
+                    Case Else
+                        FichierSortie.SetCellValue(iLigne, c, Commune)
+                End Select
+                Try
+                    FichierSortie.SetCellStyle(iLigne, c, StyleTab(c))
+                Catch
+                End Try
+            Next
+            Try
+                FichierSortie.SetRowHeight(iLigne, rowHauteur)   'Hauteur de ligne
+            Catch
+            End Try
+        Next
+
+        FichierSortie.SetActiveCell("A1")
+        ' Redéfinir le nom de la feuille
+        Dim NomFeuille As String = Form1.ListBox3.SelectedItem.ToString
+        CorrigerNomFichier(NomFeuille)
+        FichierSortie.RenameWorksheet("Sheet1", NomFeuille)
+
+        'Sauvegarde si une ligne au moins a été écrite, nommée comme les fichiers éclatés sans la modalité
+        If iLigne > 1 Then
+            Dim nom_fichier As String = Form1.TextBox1.Text.ToString & Form1.ListBox2.SelectedItem.ToString & "_" & Form1.TextBox2.Text.ToString
+            CorrigerNomFichier(nom_fichier)
+            nom_fichier = Replace(nom_fichier, "_N_", "")
+            Dim SaveFichier As String
+            If Form1.CheckBox3.Checked Then
+                'Associer dans le nom une sauvegarde de l'original 
+                SaveFichier = RepertoireStatistiques & "\" & nom_fichier & "_" & System.IO.Path.GetFileNameWithoutExtension(FichierStatistiques) & ".xlsx"
+            Else
+                SaveFichier = RepertoireStatistiques & "\" & nom_fichier & ".xlsx"
+            End If
+            FichierSortie.SaveAs(SaveFichier)
+            Form1.Label11.Text = ShapeSelection.RechercheResource("T0041") & " [1]  " & nom_fichier & ".xlsx"
+            Application.DoEvents()
+        End If
+
+        Try
+            File.Delete(RepertoireStatistiques & "\Temp.csv")
+        Catch
+        End Try
+
+        Application.DoEvents()
+        MsgBox(ShapeSelection.RechercheResource("T0034") & TimeString, vbInformation, "Eclats")
+    End Sub
+
+    ''' <summary>
+    ''' Gives a header or cell style the fill, alignment and format of its column tag, as the split
+    ''' outputs do.
+    ''' </summary>
+    Private Function StyleSelonType(ByVal Style As SpreadsheetLight.SLStyle, ByVal TypeQRN As String) As SpreadsheetLight.SLStyle
+        Select Case TypeQRN
+            Case "Q"
+                'vert clair
+                Style.Fill.SetPattern(DocumentFormat.OpenXml.Spreadsheet.PatternValues.Solid, Color.PaleGreen, Color.Black)
+                Style.SetHorizontalAlignment(DocumentFormat.OpenXml.Spreadsheet.HorizontalAlignmentValues.Right)
+                Style.FormatCode = "### ### ### ### ##0"
+            Case "R"
+                'Bleu clair    
+                Style.Fill.SetPattern(DocumentFormat.OpenXml.Spreadsheet.PatternValues.Solid, Color.LightCyan, Color.Black)
+                Style.SetHorizontalAlignment(DocumentFormat.OpenXml.Spreadsheet.HorizontalAlignmentValues.Right)
+                Style.FormatCode = "### ##0.00"
+            Case "N"
+                'Jaune clair 
+                Style.Fill.SetPattern(DocumentFormat.OpenXml.Spreadsheet.PatternValues.Solid, Color.MistyRose, Color.Black)
+                Style.FormatCode = "@"
+                Style.SetHorizontalAlignment(DocumentFormat.OpenXml.Spreadsheet.HorizontalAlignmentValues.Left)
+            Case Else
+                'Beige
+                Style.Fill.SetPattern(DocumentFormat.OpenXml.Spreadsheet.PatternValues.Solid, Color.Ivory, Color.Black)
+        End Select
+        Return Style
+    End Function
+
+    ''' <summary>
     ''' Collects the distinct values of Codes column 2 into ListeModal, in first-seen order, and
-    ''' counts them in kModal. It scans rows LigneDebutCodes + 1 to nLignesCodes.
+    ''' counts them in kModal. It scans rows LigneDebutCodes to nLignesCodes, as Codes is filled
+    ''' from row 1.
     ''' </summary>
     Private Sub ListerModalites(ByVal Codes As String(,), ByVal LigneDebutCodes As Integer, ByVal nLignesCodes As Integer)
         'Lister les modalités contenues dans le tableau des codes
@@ -1038,7 +1238,8 @@ Skip1:
 
         'Créer une liste de modalités
         kModal = 0
-        For ligne = LigneDebutCodes + 1 To nLignesCodes
+        ListeModal.Clear()
+        For ligne = LigneDebutCodes To nLignesCodes
             'Lecture de la 2e colonne du tableau des codes
             CodeII = Codes(ligne, 2)
 
@@ -1378,6 +1579,7 @@ Skip1:
         kModal = Form1.CheckedListBox6.Items.Count
         'Remplir le tableau kListeModal (liste de toutes les modalités de la listbox
         'indépendamment de la sélection éventuelle
+        ListeModal.Clear()
         For i As Integer = 0 To kModal - 1
             ListeModal.Add(Form1.CheckedListBox6.Items(i).ToString)
         Next
