@@ -88,7 +88,7 @@ Partial Class Form3
         Label2.Font = New Font("Microsoft Sans Serif", 8.25F)
         Label2.Location = New Point(10, 5)
         Label2.Name = "Label2"
-        Label2.Size = New Size(190, 20)
+        Label2.Size = New Size(190, 32)
         Label2.TabIndex = 3
         Label2.Text = "Champ"
         ' 
@@ -96,9 +96,9 @@ Partial Class Form3
         ' 
         ListBox1.Font = New Font("Microsoft Sans Serif", 8.25F)
         ListBox1.FormattingEnabled = True
-        ListBox1.Location = New Point(10, 28)
+        ListBox1.Location = New Point(10, 40)
         ListBox1.Name = "ListBox1"
-        ListBox1.Size = New Size(190, 400)
+        ListBox1.Size = New Size(190, 390)
         ListBox1.TabIndex = 4
         ' 
         ' Label3
@@ -106,7 +106,7 @@ Partial Class Form3
         Label3.Font = New Font("Microsoft Sans Serif", 8.25F)
         Label3.Location = New Point(210, 5)
         Label3.Name = "Label3"
-        Label3.Size = New Size(195, 20)
+        Label3.Size = New Size(195, 32)
         Label3.TabIndex = 5
         Label3.Text = "Valeurs à sélectionner"
         ' 
@@ -115,9 +115,9 @@ Partial Class Form3
         Panel3.Controls.Add(CheckedListBox1)
         Panel3.Controls.Add(Button11)
         Panel3.Controls.Add(CheckBox1)
-        Panel3.Location = New Point(210, 28)
+        Panel3.Location = New Point(210, 40)
         Panel3.Name = "Panel3"
-        Panel3.Size = New Size(200, 410)
+        Panel3.Size = New Size(200, 398)
         Panel3.TabIndex = 6
         ' 
         ' CheckedListBox1
@@ -135,7 +135,7 @@ Partial Class Form3
         Button11.Font = New Font("Microsoft Sans Serif", 8.25F)
         Button11.Location = New Point(0, 315)
         Button11.Name = "Button11"
-        Button11.Size = New Size(195, 30)
+        Button11.Size = New Size(195, 40)
         Button11.TabIndex = 8
         Button11.Text = "Liste de codes"
         Button11.UseVisualStyleBackColor = False
@@ -143,18 +143,18 @@ Partial Class Form3
         ' CheckBox1
         ' 
         CheckBox1.Font = New Font("Microsoft Sans Serif", 8.25F)
-        CheckBox1.Location = New Point(0, 350)
+        CheckBox1.Location = New Point(0, 360)
         CheckBox1.Name = "CheckBox1"
-        CheckBox1.Size = New Size(195, 40)
+        CheckBox1.Size = New Size(195, 36)
         CheckBox1.TabIndex = 9
         CheckBox1.Text = "Vider le dossier de la couche"
         ' 
         ' Panel4
         ' 
         Panel4.Controls.Add(ListBox2)
-        Panel4.Location = New Point(210, 28)
+        Panel4.Location = New Point(210, 40)
         Panel4.Name = "Panel4"
-        Panel4.Size = New Size(200, 410)
+        Panel4.Size = New Size(200, 398)
         Panel4.TabIndex = 10
         ' 
         ' ListBox2
@@ -163,7 +163,7 @@ Partial Class Form3
         ListBox2.FormattingEnabled = True
         ListBox2.Location = New Point(0, 0)
         ListBox2.Name = "ListBox2"
-        ListBox2.Size = New Size(195, 400)
+        ListBox2.Size = New Size(195, 390)
         ListBox2.TabIndex = 11
         ' 
         ' GroupBox2
@@ -266,8 +266,7 @@ Partial Class Form3
         ' 
         ' Form3
         ' 
-        AutoScaleDimensions = New SizeF(8F, 20F)
-        AutoScaleMode = AutoScaleMode.Font
+        AutoScaleMode = AutoScaleMode.Inherit
         BackColor = Color.Teal
         ClientSize = New Size(413, 610)
         Controls.Add(Label20)
@@ -279,6 +278,7 @@ Partial Class Form3
         Controls.Add(Button1)
         Controls.Add(Button2)
         FormBorderStyle = FormBorderStyle.FixedSingle
+        ControlBox = False
         MaximizeBox = False
         Name = "Form3"
         StartPosition = FormStartPosition.CenterScreen

@@ -112,6 +112,8 @@ Module ShapeSelection
                 Do While ControleBoutonQuitter = 0
                     Application.DoEvents()
                 Loop
+                ' 2 : Form3's Button2 goes back to the menu without extraction.
+                If ControleBoutonQuitter = 2 Then Exit Sub
                 ControleBoutonQuitter = 0
                 Form3.Label2.Enabled = False
                 Form3.Label3.Enabled = False
@@ -1317,6 +1319,8 @@ VariableDejaPresente:
                 Do While ControleBoutonQuitter = 0
                     Application.DoEvents()
                 Loop
+                ' 2 : Form3's Button2 goes back to the menu; Form0 closes Form3.
+                If ControleBoutonQuitter = 2 Then Exit Sub
 
                 RecoderDBF(NomFichierDbf, RepertoireDestination, RepertoireFichier)
                 ControleBoutonQuitter = 0
