@@ -43,7 +43,7 @@ Partial Class Form4
         Label20.Font = New Font("Arial", 11.25F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
         Label20.Location = New Point(10, 5)
         Label20.Name = "Label20"
-        Label20.Size = New Size(180, 28)
+        Label20.Size = New Size(400, 28)
         Label20.TabIndex = 0
         Label20.Text = "Eclats"
         ' 
@@ -68,7 +68,7 @@ Partial Class Form4
         Button1.Font = New Font("Microsoft Sans Serif", 8.25F)
         Button1.Location = New Point(10, 10)
         Button1.Name = "Button1"
-        Button1.Size = New Size(400, 30)
+        Button1.Size = New Size(400, 33)
         Button1.TabIndex = 2
         Button1.Text = "Choisir le shapefile"
         Button1.UseVisualStyleBackColor = False

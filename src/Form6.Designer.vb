@@ -82,9 +82,9 @@ Partial Class Form6
         GroupBox2.Controls.Add(Button3)
         GroupBox2.Visible = False
         GroupBox2.Font = New Font("Microsoft Sans Serif", 8.25F)
-        GroupBox2.Location = New Point(60, 75)
+        GroupBox2.Location = New Point(30, 75)
         GroupBox2.Name = "GroupBox2"
-        GroupBox2.Size = New Size(300, 140)
+        GroupBox2.Size = New Size(360, 140)
         GroupBox2.TabIndex = 2
         GroupBox2.Text = "Séparateur"
         ' 
@@ -93,7 +93,7 @@ Partial Class Form6
         RadioButton1.Font = New Font("Microsoft Sans Serif", 8.25F)
         RadioButton1.Location = New Point(10, 20)
         RadioButton1.Name = "RadioButton1"
-        RadioButton1.Size = New Size(130, 22)
+        RadioButton1.Size = New Size(170, 22)
         RadioButton1.TabIndex = 3
         RadioButton1.Text = "Virgule"
         ' 
@@ -103,7 +103,7 @@ Partial Class Form6
         RadioButton2.Font = New Font("Microsoft Sans Serif", 8.25F)
         RadioButton2.Location = New Point(10, 45)
         RadioButton2.Name = "RadioButton2"
-        RadioButton2.Size = New Size(130, 22)
+        RadioButton2.Size = New Size(170, 22)
         RadioButton2.TabIndex = 4
         RadioButton2.Text = "Point-virgule"
         ' 
@@ -112,32 +112,32 @@ Partial Class Form6
         RadioButton3.Font = New Font("Microsoft Sans Serif", 8.25F)
         RadioButton3.Location = New Point(10, 70)
         RadioButton3.Name = "RadioButton3"
-        RadioButton3.Size = New Size(130, 22)
+        RadioButton3.Size = New Size(170, 22)
         RadioButton3.TabIndex = 5
         RadioButton3.Text = "Tabulation"
         ' 
         ' RadioButton4
         ' 
         RadioButton4.Font = New Font("Microsoft Sans Serif", 8.25F)
-        RadioButton4.Location = New Point(150, 20)
+        RadioButton4.Location = New Point(185, 20)
         RadioButton4.Name = "RadioButton4"
-        RadioButton4.Size = New Size(130, 22)
+        RadioButton4.Size = New Size(170, 22)
         RadioButton4.TabIndex = 6
         RadioButton4.Text = "Espace"
         ' 
         ' RadioButton5
         ' 
         RadioButton5.Font = New Font("Microsoft Sans Serif", 8.25F)
-        RadioButton5.Location = New Point(150, 45)
+        RadioButton5.Location = New Point(185, 45)
         RadioButton5.Name = "RadioButton5"
-        RadioButton5.Size = New Size(70, 22)
+        RadioButton5.Size = New Size(170, 22)
         RadioButton5.TabIndex = 7
         RadioButton5.Text = "Autre"
         ' 
         ' TextBox1
         ' 
         TextBox1.Font = New Font("Microsoft Sans Serif", 8.25F)
-        TextBox1.Location = New Point(225, 45)
+        TextBox1.Location = New Point(205, 70)
         TextBox1.Name = "TextBox1"
         TextBox1.Size = New Size(40, 22)
         TextBox1.TabIndex = 8
@@ -146,9 +146,9 @@ Partial Class Form6
         ' 
         Button3.BackColor = Color.FromArgb(CByte(128), CByte(255), CByte(128))
         Button3.Font = New Font("Microsoft Sans Serif", 8.25F)
-        Button3.Location = New Point(90, 100)
+        Button3.Location = New Point(120, 100)
         Button3.Name = "Button3"
-        Button3.Size = New Size(120, 30)
+        Button3.Size = New Size(120, 33)
         Button3.TabIndex = 9
         Button3.Text = "Lire"
         Button3.UseVisualStyleBackColor = False
@@ -171,7 +171,7 @@ Partial Class Form6
         GroupBox3.Name = "GroupBox3"
         GroupBox3.Size = New Size(420, 290)
         GroupBox3.TabIndex = 10
-        GroupBox3.Text = "Colonnes"
+        GroupBox3.Text = ""
         ' 
         ' Label2
         ' 
@@ -260,7 +260,7 @@ Partial Class Form6
         Button1.Font = New Font("Microsoft Sans Serif", 8.25F)
         Button1.Location = New Point(140, 255)
         Button1.Name = "Button1"
-        Button1.Size = New Size(140, 30)
+        Button1.Size = New Size(140, 33)
         Button1.TabIndex = 20
         Button1.Text = "Créer le shapefile"
         Button1.UseVisualStyleBackColor = False

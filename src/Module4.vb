@@ -84,7 +84,7 @@ Module Module4
 
         ' Lecture des fichiers .cpg et .dbf
 
-        ShapeLecture.LireCPG(DossierBaseCarto & "\" & IO.Path.GetFileNameWithoutExtension(ShapeLecture.FichierDBF) & ".cpg", ShapeLecture.EncodageDBF)
+        ShapeLecture.LireCPG(RepertoireOrigine & "\" & IO.Path.GetFileNameWithoutExtension(ShapeLecture.FichierDBF) & ".cpg", ShapeLecture.EncodageDBF)
         ShapeLecture.LireDBF(ShapeLecture.FichierDBF, ShapeLecture.EncodageDBF)
 
         VersShapefileFichierDBFLire(ShapeLecture.FichierDBF)
@@ -717,7 +717,7 @@ Module Module4
 
                     If TypeVarDbf(PositionVarCode) = "N" Then
 
-                        LongueurVarEnByte = LongueurVarDbf(PositionVarCode) - LongueurVar
+                        LongueurVarEnByte = Longueur - LongueurVar
 
                         For j = 0 To LongueurVarEnByte - 1
                             BufferByte(j) = Asc(" ")
@@ -1069,7 +1069,7 @@ Module Module4
             Separateur = " "
         End If
         If Form6.RadioButton5.Checked = True Then
-            Separateur = Form8.TextBox1.Text
+            Separateur = Form6.TextBox1.Text
         End If
 
         ' Première lecture pour connaitre le nombre de lignes et le nombre de variables
