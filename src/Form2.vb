@@ -12,7 +12,7 @@ Public Class Form2
             Dim Cvex As New Process
             LibraryName = ""
 
-            Cvex.StartInfo.FileName = Application.StartupPath & "GDAL\bin\ogr2ogr.exe"
+            Cvex.StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
             Cvex.StartInfo.UseShellExecute = False
             Cvex.StartInfo.CreateNoWindow = True
             Cvex.StartInfo.Arguments = Arg
@@ -191,7 +191,7 @@ Public Class Form2
             Cvex = New Process
             Try
                 With Cvex
-                    .StartInfo.FileName = Application.StartupPath & "GDAL\bin\ogr2ogr.exe"
+                    .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
                     .StartInfo.UseShellExecute = False
                     .StartInfo.CreateNoWindow = True
                     .StartInfo.Arguments = ChainePourArgs
@@ -276,7 +276,7 @@ Public Class Form2
                 ' into a single Export_GPKG.gpkg inside that same folder.
                 CheminNomNouveauFichierGpkg = LibraryName & "\" & "Export_GPKG" & ".gpkg"
                 ChPourArgs = " -f " & Chr(34) & "GPKG" & Chr(34) & " " & Chr(34) & CheminNomNouveauFichierGpkg & Chr(34) & " " & Chr(34) & LibraryName & Chr(34)
-                .StartInfo.FileName = Application.StartupPath & "GDAL\bin\ogr2ogr.exe"
+                .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
                 .StartInfo.UseShellExecute = False
                 .StartInfo.CreateNoWindow = True
                 .StartInfo.Arguments = ChPourArgs
@@ -330,7 +330,7 @@ Public Class Form2
                     AppliAEcrire = ""
                     ChainePourArgs = ""
                     ChainePourArgs = " -f " & Chr(34) & "GEOJSON" & Chr(34) & " " & Chr(34) & CheminNomNouveauFichierGeoJson & Chr(34) & " " & Chr(34) & NomTotalFileIn & Chr(34)
-                    .StartInfo.FileName = Application.StartupPath & "GDAL\bin\ogr2ogr.exe"
+                    .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
                     .StartInfo.UseShellExecute = False
                     .StartInfo.CreateNoWindow = True
                     .StartInfo.Arguments = ChainePourArgs
