@@ -13,12 +13,8 @@ Public Class Form1Tests
 
     Public Sub New()
         Directory.CreateDirectory(Dossier)
-        ' Module1 looks texts up (T0054 names the columns to drop): load them once, as Splash does,
-        ' and give the table back its declared size so that a later LireTraduction still fits.
-        If nRessource = 0 Then
-            ShapeSelection.LireTraduction()
-            ReDim Preserve ResourceTraduction(10000)
-        End If
+        ' Module1 looks texts up (T0054 names the columns to drop).
+        ChargerTraductions()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -92,20 +88,6 @@ Public Class Form1Tests
                         "13055;13;93;800", "13001;13;93;200")
     End Function
 
-    ''' <summary>The run button: closes the run's closing message boxes as a user would.</summary>
-    Private Sub Lancer()
-        Dim Minuterie As New System.Windows.Forms.Timer With {.Interval = 300}
-        AddHandler Minuterie.Tick, Sub()
-                                       For Each Fenetre In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
-                                           If Fenetre.Modal Then Fenetre.Close()
-                                       Next
-                                   End Sub
-        Minuterie.Start()
-        FusionCodes_puis_Eclatement_ou_Agregation()
-        Minuterie.Stop()
-        Minuterie.Dispose()
-    End Sub
-
     ''' <summary>Column 1 of rows 2.. of the workbook's first sheet.</summary>
     Private Function CodesLus(Nom As String) As List(Of String)
         Dim Doc As New SLDocument(Path.Combine(Dossier, Nom))
@@ -124,7 +106,7 @@ Public Class Form1Tests
         PreparerAvecCodes(False, CodesCommunes(), "11", "84")
         Assert.Equal({"11", "84", "93"}, F.CheckedListBox6.Items.Cast(Of Object).Select(Function(o) o.ToString))
         Assert.Equal("CODGEO", F.ListBox5.SelectedItem)
-        Lancer()
+        FermerMessages(AddressOf FusionCodes_puis_Eclatement_ou_Agregation)
 
         Assert.Equal({"75056"}, CodesLus("REG_11_.xlsx"))
         Assert.Equal({"01001", "01002", "01003"}, CodesLus("REG_84_.xlsx"))
@@ -140,7 +122,7 @@ Public Class Form1Tests
     Public Sub UnSecondLancementDansLaMemeSessionEcritLesMemesFichiers()
         For Passage = 1 To 2
             PreparerAvecCodes(False, CodesCommunes(), "11", "84", "93")
-            Lancer()
+            FermerMessages(AddressOf FusionCodes_puis_Eclatement_ou_Agregation)
             For Each Modalite In {"11", "84", "93"}
                 Dim Nom = Path.Combine(Dossier, "REG_" & Modalite & "_.xlsx")
                 Assert.True(File.Exists(Nom), "passage " & Passage & " : " & Nom)
@@ -166,7 +148,7 @@ Public Class Form1Tests
         F.CheckedListBox6.SetItemChecked(0, True)
         F.CheckedListBox6.SetItemChecked(1, True)
         F.CheckBox2.Checked = True
-        Lancer()
+        FermerMessages(AddressOf FusionCodes_puis_Eclatement_ou_Agregation)
 
         Assert.Equal({"75056"}, CodesLus("REG_11_.xlsx"))
         Assert.Equal({"01001", "01002"}, CodesLus("REG_84_.xlsx"))
@@ -177,7 +159,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub Tache01EcritUneLigneParRegionCocheeAvecLaPopulationSommee()
         PreparerAvecCodes(True, CodesCommunes(), "11", "84")
-        Lancer()
+        FermerMessages(AddressOf FusionCodes_puis_Eclatement_ou_Agregation)
 
         Assert.False(File.Exists(Path.Combine(Dossier, "Temp.csv")))
         Dim Doc As New SLDocument(Path.Combine(Dossier, "REG_.xlsx"))
@@ -194,7 +176,7 @@ Public Class Form1Tests
         PreparerAvecCodes(True, CodesCommunes(), "84", "93")
         F.ListBox4.SelectedItem = "PMUN"
         F.CheckedListBox3.SetItemChecked(F.CheckedListBox3.Items.IndexOf("NOM"), True)
-        Lancer()
+        FermerMessages(AddressOf FusionCodes_puis_Eclatement_ou_Agregation)
 
         Dim Doc As New SLDocument(Path.Combine(Dossier, "REG_.xlsx"))
         Assert.Equal({"REG", "POPULATION_Q_", "TAUXCHOM_R_", ""}, Enumerable.Range(1, 4).Select(Function(c) Doc.GetCellValueAsString(1, c)))

@@ -85,7 +85,7 @@ Public Class Form3Tests
         Assert.Equal(1L, ControleBoutonQuitter)
         ' Le fichier suivant du dossier verra ses champs relus
         Assert.False(DejaLuDBF)
-        FermerLeMessage(Sub() Appeler("RecoderDBF", Dossier & "\communes.dbf", RepertoireDestination, Dossier))
+        FermerMessages(Sub() Appeler("RecoderDBF", Dossier & "\communes.dbf", RepertoireDestination, Dossier))
 
         Dim Sortie = Path.Combine(Dossier, "Recodage", "communes" & RechercheResource("T0105"))
         Dim Lignes = RelireDbf(Sortie & ".dbf")
@@ -97,7 +97,7 @@ Public Class Form3Tests
     End Sub
 
     <Fact>
-    Public Sub Form3_LoadGardeLesTextesDeLaTache13EtTrouveSesClesDansLesSeptLangues()
+    Public Sub Form3_LoadGardeLesTextesDeLaTache13()
         Dim F3 = PreparerForm3(True)
         ' Form0 écrit ces textes avant Show pour la tâche 13
         F3.Label2.Text = RechercheResource("T0107")
@@ -111,21 +111,12 @@ Public Class Form3Tests
         Assert.Equal(RechercheResource("T0084"), F3.Label2.Text)
         F3.Dispose()
 
-        ' Les nouveaux textes de Form3 : une ligne par langue, sans quoi Load ouvre une invite.
-        For Each Cle In {"T0083", "T0084", "T0085", "T0087", "T0089"}
-            For Each Langue In {"_A", "_B", "_C", "_D", "_E", "_G", "_J"}
-                Assert.True(ResourceTraduction.Any(Function(l) l IsNot Nothing AndAlso l.StartsWith(Cle & Langue & vbTab)), Cle & Langue)
-            Next
-        Next
     End Sub
 
     ' ---- Outils du test ----
 
     Private Shared Function PreparerForm3(Recoder As Boolean) As Form3
-        ' LireTraduction réduit le tableau à ce qu'il a lu : il lui faut sa taille de départ pour relire
-        ReDim Preserve ResourceTraduction(10000)
-        ShapeSelection.LireTraduction()
-        ReDim Preserve ResourceTraduction(10000)
+        ChargerTraductions()
         Eclats.My.MyProject.Forms.Form3.Dispose()
         RecoderSHP = Recoder
         DejaLuDBF = False
@@ -136,19 +127,6 @@ Public Class Form3Tests
 
     Private Shared Sub Appeler(Nom As String, ParamArray Args As Object())
         GetType(ShapeSelection).GetMethod(Nom, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Args)
-    End Sub
-
-    ''' <summary>Ferme la boîte de message que la procédure affiche en fin de travail.</summary>
-    Private Shared Sub FermerLeMessage(Procedure As Action)
-        Dim Minuteur As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler Minuteur.Tick, Sub()
-                                      For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToList()
-                                          If f.Modal Then f.Close()
-                                      Next
-                                  End Sub
-        Minuteur.Start()
-        Procedure()
-        Minuteur.Stop()
     End Sub
 
     Private Shared Function NouveauDossier() As String

@@ -11,8 +11,7 @@ Public Class Form4Form6Tests
     Private Shared ReadOnly Points As Double() = {652000.5, 6862000.25, 653000, 6863000.125, 654000, 6864000, 656000.75, 6866000}
 
     Shared Sub New()
-        ' LireTraduction trims its table to the lines read: the room is given back for a later call.
-        If nRessource = 0 Then ShapeSelection.LireTraduction() : ReDim Preserve ResourceTraduction(10000)
+        ChargerTraductions()
     End Sub
 
     Private Shared Function F6() As Form6
@@ -38,19 +37,8 @@ Public Class Form4Form6Tests
         F6.ListBox3.SelectedItem = "X"
         F6.ListBox1.SelectedItem = "Y"
         F6.CheckBox1.Checked = Un
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
-                                   If f.Modal Then f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            DBF2SHP(EncodageDBF)
-        Finally
-            t.Dispose()
-            Eclats.My.MyProject.Forms.Form0.Hide()
-        End Try
+        FermerMessages(Sub() DBF2SHP(EncodageDBF))
+        Eclats.My.MyProject.Forms.Form0.Hide()
     End Sub
 
     Private Shared Function LirePoints(Shp As String) As Double()

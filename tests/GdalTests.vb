@@ -24,7 +24,7 @@ Public Class GdalTests
         Directory.CreateDirectory(Dossier)
         File.WriteAllText(Path.Combine(Dossier, "villes.geojson"), "{""type"":""FeatureCollection"",""crs"":{""type"":""name"",""properties"":{""name"":""urn:ogc:def:crs:EPSG::2154""}}," &
             """features"":[{""type"":""Feature"",""properties"":{""nom"":""Paris""},""geometry"":{""type"":""Point"",""coordinates"":[652000,6862000]}}]}")
-        If nRessource = 0 Then ShapeSelection.LireTraduction() : ReDim Preserve ResourceTraduction(10000)
+        ChargerTraductions()
         mono_runtime_set_main_args(1, {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Eclats.exe")})
     End Sub
 

@@ -19,7 +19,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub LireTraductionTrouveChaqueCleDansChaqueLangue()
-        ShapeSelection.LireTraduction()
+        ChargerTraductions()
         Assert.Equal("_A", LangueShort)
         Dim Cles = ClesUtilisees()
         Assert.True(Cles.Count > 200)

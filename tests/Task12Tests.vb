@@ -30,25 +30,9 @@ Public Class Task12Tests
         Return D
     End Function
 
-    ''' <summary>Presses OK on the program's message boxes, as the user does at the end of a run.</summary>
-    Private Shared Function FermerMessages() As Windows.Forms.Timer
-        Dim Minuteur As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler Minuteur.Tick, Sub()
-                                      For Each Fenetre In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToList()
-                                          If Fenetre.Modal Then Fenetre.Close()
-                                      Next
-                                  End Sub
-        Minuteur.Start()
-        Return Minuteur
-    End Function
-
     <Fact>
     Public Sub FormerRegionSelectionExtraitLesPointsDeAEtLaZoneA()
-        ' Splash loads the texts once per process; the array gets back its declared size around the
-        ' call so that another test can load them again.
-        ReDim Preserve ResourceTraduction(10000)
-        ShapeSelection.LireTraduction()
-        ReDim Preserve ResourceTraduction(10000)
+        ChargerTraductions()
         Dim D = CreerCouches()
         Dim F5 = Eclats.My.MyProject.Forms.Form5
         ' Form0.Button8 sets the folder from SelectionBaseCarto's dialog, then lists the layers.
@@ -59,9 +43,7 @@ Public Class Task12Tests
         F5.CheckedListBox1.SetItemChecked(F5.CheckedListBox1.Items.IndexOf("A"), True)
         F5.ListBox3.SelectedItem = "points"
         F5.ListBox4.SelectedItem = "ID"
-        Using Minuteur = FermerMessages()
-            FormerRegionSelection()
-        End Using
+        FermerMessages(AddressOf FormerRegionSelection)
 
         Assert.EndsWith(" 2", F5.Label13.Text)
         Dim Sortie = Path.Combine(D, "Selection")
