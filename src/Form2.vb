@@ -173,9 +173,9 @@ Public Class Form2
                             ' so outputs written earlier in the same run are kept.
                             If TestExistDirectory = False Then
                                 Directory.Delete(Path.GetDirectoryName(NomFullFileOut), True)
-                                TestExistDirectory = True
                             End If
                         End If
+                        TestExistDirectory = True
                         Thread.Sleep(1000)
                         If Not Directory.Exists(CheminSHP) Then
                             Directory.CreateDirectory(Path.GetDirectoryName(NomFullFileOut))

@@ -43,10 +43,11 @@ Partial Module Module2
 
     ''' <summary>
     ''' Places every vertex of the record read by LireElementSHPATester against the outlines
-    ''' TabPathRegionSelect: inside one of them, on one of them (within half a pixel), or outside
-    ''' all of them. One vertex outside rejects the record. A record whose vertices all lie on the
-    ''' outlines (a point on an edge, a shape superposed on an area) is kept only when Form5.CheckBox1
-    ''' is ticked. A kept record adds 1 to Nlist1 and its code to ListIdentifiantsSelect.
+    ''' TabPathRegionSelect: inside an area (an odd number of its rings, so not in a hole), on one
+    ''' of them (within half a pixel), or outside all of them. One vertex outside rejects the
+    ''' record. A record whose vertices all lie on the outlines (a point on an edge, a shape
+    ''' superposed on an area) is kept only when Form5.CheckBox1 is ticked. A kept record adds 1
+    ''' to Nlist1 and its code to ListIdentifiantsSelect.
     ''' </summary>
     Public Sub TestInclusionShapes(ByRef Nlist1 As Long)
         Dim PlumeContour As New Pen(Color.Black, 1)
@@ -57,10 +58,14 @@ Partial Module Module2
             For j As Long = 1 To PolygonesRegionATester(k).NumCoord
                 Dim Sommet As PointF = PolygonesRegionATester(k).Coord(j)
                 NombreSommets += 1
-                Dim Dedans As Boolean = False
+                ' Dans une zone : dans un nombre impair de ses anneaux (ceux de même identifiant),
+                ' si bien qu'un sommet dans un trou n'est pas dedans.
+                Dim ZonesImpaires As New HashSet(Of String)
                 For i As Long = 1 To UBound(TabPathRegionSelect)
-                    If TabPathRegionSelect(i).IsVisible(Sommet) Then Dedans = True : Exit For
+                    Dim Iden As String = PolygonesRegionSelect(i).Iden
+                    If TabPathRegionSelect(i).IsVisible(Sommet) AndAlso Not ZonesImpaires.Remove(Iden) Then ZonesImpaires.Add(Iden)
                 Next
+                Dim Dedans As Boolean = ZonesImpaires.Count > 0
                 ' Le contour, plus lent à tester, n'est cherché que pour un sommet hors des zones
                 ' et tant qu'aucun sommet franchement intérieur n'a été trouvé.
                 If Not Dedans Or Not Interieur Then

@@ -1245,12 +1245,12 @@ Partial Module Module2
     End Sub
 
     ''' <summary>
-    ''' Returns the time elapsed since EndDate, omitting zero parts: 1 h 0 min 5 s gives "1H 5''".
-    ''' Whole days are not shown, and under one second gives "".
+    ''' Returns the time elapsed since StartDate, set when the run starts, omitting zero parts:
+    ''' 1 h 0 min 5 s gives "1H 5''". Whole days are not shown, and under one second gives "".
     ''' </summary>
     Private Function TempsEcouler() As String
-        StartDate = System.DateTime.UtcNow
-        TimeDifference = StartDate - EndDate
+        EndDate = Date.Now
+        TimeDifference = EndDate - StartDate
         Dim Temps As String = ""
         If TimeDifference.Hours <> 0 Then
             Temps = Temps & Temps & TimeDifference.Hours.ToString & "H "

@@ -663,6 +663,8 @@ Module Module4
                 Y = Val(TabDbf(PositionVarY, i))
                 Writer.Write(X)
                 Writer.Write(Y)
+                XminGlobal = Math.Min(XminGlobal, X) : XmaxGlobal = Math.Max(XmaxGlobal, X)
+                YminGlobal = Math.Min(YminGlobal, Y) : YmaxGlobal = Math.Max(YmaxGlobal, Y)
 
                 ' Ecriture du fichier shx correspondant
                 TempBytes4shx = New Byte(3) {}
@@ -875,6 +877,14 @@ Module Module4
             WriterShx.Write(TempBytes4)
 
         End If
+
+        ' Emprise générale des points écrits, à l'octet 36 des deux en-têtes
+        Writer.Seek(36, SeekOrigin.Begin)
+        WriterShx.Seek(36, SeekOrigin.Begin)
+        For Each Borne As Double In {XminGlobal, YminGlobal, XmaxGlobal, YmaxGlobal}
+            Writer.Write(Borne)
+            WriterShx.Write(Borne)
+        Next
 
         Writer.Close()
         WriterShx.Close()

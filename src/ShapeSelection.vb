@@ -1104,7 +1104,7 @@ VariableDejaPresente:
                     NumFinMulti = 0
                     For NumFin = NumDebutMulti To nLignesCodes
                         If ListeMulti(NumFin) <> NomCouv Then NumFinMulti = NumFin - 1
-                        If NumFin = nLignesCodes Then NumFinMulti = NumFin
+                        If NumFin = nLignesCodes And NumFinMulti = 0 Then NumFinMulti = NumFin
                         NumDebutSuivant = NumFin
                         If NumFinMulti > 0 Then Exit For
                     Next NumFin

@@ -49,6 +49,18 @@ Public Class Form3Tests
         Assert.Equal(Shp.Length \ 2, EntierBE(Shp, 24))
         Assert.Equal(3.0, BitConverter.ToDouble(Shp, 100 + 28 + 12))
         Assert.True(File.Exists(Sortie & ".cpg"))
+
+        ' Un fichier MULTI (bouton Button11) : une couche par nom de sa première colonne, dont la
+        ' dernière ligne du fichier trié (Centre) est une à elle seule.
+        Dim Multi = Path.Combine(Dossier, "MULTI_zones.txt")
+        File.WriteAllLines(Multi, {"Ouest" & vbTab & "Nord", "Ouest" & vbTab & "Sud", "Centre" & vbTab & "Est"})
+        F3.CheckedListBox1.SetItemChecked(0, False)
+        F3.CheckedListBox1.SetItemChecked(1, False)
+        FermerMessages(AddressOf F3.Button11.PerformClick, Multi)
+        Assert.Equal(2L, ControleBoutonQuitter)
+        For Each Couche In {("Ouest", {"1|Nord", "2|Sud", "4|Nord", "5|Sud"}), ("Centre", {"3|Est", "6|Est"})}
+            Assert.Equal(Couche.Item2, RelireDbf(Path.Combine(Dossier, Couche.Item1, Couche.Item1 & "_communes.dbf")))
+        Next
         F3.Dispose()
         Directory.Delete(Dossier, True)
     End Sub

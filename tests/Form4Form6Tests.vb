@@ -144,6 +144,11 @@ Public Class Form4Form6Tests
         Assert.Equal({"A1", "B2", "A1", "D4"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "_CODE"))
         Assert.Equal({"ALPHA", "BETA", "ALPHA BIS", "DELTA"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "NOM"))
         Assert.Equal("PROJCS[""RGF93""]", File.ReadAllText(Path.Combine(d, "sortie", "CODE.prj")))
+        ' Both headers give the extent of the points written: Xmin, Ymin, Xmax, Ymax from byte 36.
+        For Each f In {"CODE.shp", "CODE.shx"}
+            Dim b = File.ReadAllBytes(Path.Combine(d, "sortie", f))
+            Assert.Equal({652000.5, 6862000.25, 656000.75, 6866000}, Enumerable.Range(0, 4).Select(Function(i) BitConverter.ToDouble(b, 36 + 8 * i)))
+        Next
     End Sub
 
     <Fact>

@@ -79,12 +79,16 @@ Public Class GdalTests
     <Fact>
     Public Sub Tache21_GpkgEtGeoJsonDonnentLeursShapefiles()
         Ogr2ogr("routes.gpkg", "villes.geojson")
+        File.Copy(Path.Combine(Dossier, "villes.geojson"), Path.Combine(Dossier, "lacs.geojson"))
         Dim Version = Lancer(Function(F0) F0.Button4, Function() Eclats.My.MyProject.Forms.Form2, Dossier)
         Assert.StartsWith("Version : GDAL", Version)
         ' The GeoPackage's folder holds its layer, named after the GeoJSON it was made from.
         Assert.True(File.Exists(Path.Combine(Dossier, "routesExport_Shapefiles", "villes.shp")))
+        ' Both GeoJSON files of the run keep their output in the shared folder, made by the first.
         Assert.True(File.Exists(Path.Combine(Dossier, "Export_Shapefiles", "villes.shp")))
-        Assert.Contains(RechercheResource("T0238") & "2", Messages.Single())
+        Assert.True(File.Exists(Path.Combine(Dossier, "Export_Shapefiles", "lacs.shp")))
+        ' The count follows the text of the last file's kind.
+        Assert.Contains("3" & vbNewLine, Messages.Single())
         Directory.Delete(Dossier, True)
     End Sub
 

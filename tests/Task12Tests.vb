@@ -6,19 +6,21 @@ Imports System.Drawing
 Public Class Task12Tests
 
     ''' <summary>
-    ''' Folder with zones.* (CODE: A = square (0,0)-(10,10), B = square (20,0)-(30,10)) and
-    ''' points.* (ID: P1 (2,3) and P2 (7,8) in A, P3 (25,5) in B), written by ogr2ogr.
+    ''' Folder with zones.* (CODE: A = square (0,0)-(10,10) with the hole (4,4)-(6,6), B = square
+    ''' (20,0)-(30,10)) and points.* (ID: P1 (2,3) and P2 (7,8) in A, P3 (25,5) in B, P4 (5,5) in
+    ''' A's hole), written by ogr2ogr.
     ''' </summary>
     Private Shared Function CreerCouches() As String
         Dim D = Path.Combine(Path.GetTempPath(), "eclats_t12_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(D)
         Dim Zones = "{""type"":""FeatureCollection"",""features"":[" &
-            "{""type"":""Feature"",""properties"":{""CODE"":""A""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[0,0],[10,0],[10,10],[0,10],[0,0]]]}}," &
+            "{""type"":""Feature"",""properties"":{""CODE"":""A""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[0,0],[10,0],[10,10],[0,10],[0,0]],[[4,4],[4,6],[6,6],[6,4],[4,4]]]}}," &
             "{""type"":""Feature"",""properties"":{""CODE"":""B""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[20,0],[30,0],[30,10],[20,10],[20,0]]]}}]}"
         Dim Points = "{""type"":""FeatureCollection"",""features"":[" &
             "{""type"":""Feature"",""properties"":{""ID"":""P1""},""geometry"":{""type"":""Point"",""coordinates"":[2,3]}}," &
             "{""type"":""Feature"",""properties"":{""ID"":""P2""},""geometry"":{""type"":""Point"",""coordinates"":[7,8]}}," &
-            "{""type"":""Feature"",""properties"":{""ID"":""P3""},""geometry"":{""type"":""Point"",""coordinates"":[25,5]}}]}"
+            "{""type"":""Feature"",""properties"":{""ID"":""P3""},""geometry"":{""type"":""Point"",""coordinates"":[25,5]}}," &
+            "{""type"":""Feature"",""properties"":{""ID"":""P4""},""geometry"":{""type"":""Point"",""coordinates"":[5,5]}}]}"
         For Each Couche In {("zones", Zones), ("points", Points)}
             Dim Source = Path.Combine(D, Couche.Item1 & ".geojson")
             File.WriteAllText(Source, Couche.Item2)
@@ -69,6 +71,7 @@ Public Class Task12Tests
         Dim Zone As New Drawing2D.GraphicsPath
         Zone.AddPolygon({New PointF(100, 100), New PointF(200, 100), New PointF(200, 200), New PointF(100, 200), New PointF(100, 100)})
         TabPathRegionSelect = {Nothing, Zone}
+        ReDim PolygonesRegionSelect(1)
         Dim F5 = Eclats.My.MyProject.Forms.Form5
         ReDim ListIdentifiantsSelect(0)
         NumIdentifiantsSelect = 0
