@@ -1037,7 +1037,7 @@ VariableDejaPresente:
 
             Dim ChaineApres As String = ""
             Dim Pos2Tab As Long = PosTab + 1
-            If Pos2Tab < Len(LigneDOS) Then
+            If Pos2Tab <= Len(LigneDOS) Then
                 ChaineApres = Mid(LigneDOS, Pos2Tab)
                 ChaineApres = Trim(ChaineApres)
             End If

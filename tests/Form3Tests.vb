@@ -50,12 +50,11 @@ Public Class Form3Tests
         Assert.Equal(3.0, BitConverter.ToDouble(Shp, 100 + 28 + 12))
         Assert.True(File.Exists(Sortie & ".cpg"))
 
-        ' Un fichier MULTI (bouton Button11) : une couche par nom de sa première colonne, dont la
-        ' dernière ligne du fichier trié (Centre) est une à elle seule.
+        ' Un fichier MULTI (bouton Button11) sur le champ ID, aux codes d'un caractère : une couche
+        ' par nom de sa première colonne, dont la dernière du fichier trié (Centre) a deux lignes.
         Dim Multi = Path.Combine(Dossier, "MULTI_zones.txt")
-        File.WriteAllLines(Multi, {"Ouest" & vbTab & "Nord", "Ouest" & vbTab & "Sud", "Centre" & vbTab & "Est"})
-        F3.CheckedListBox1.SetItemChecked(0, False)
-        F3.CheckedListBox1.SetItemChecked(1, False)
+        File.WriteAllLines(Multi, {"Ouest" & vbTab & "1", "Ouest" & vbTab & "2", "Ouest" & vbTab & "4", "Ouest" & vbTab & "5", "Centre" & vbTab & "3", "Centre" & vbTab & "6"})
+        F3.ListBox1.SelectedIndex = 1
         FermerMessages(AddressOf F3.Button11.PerformClick, Multi)
         Assert.Equal(2L, ControleBoutonQuitter)
         For Each Couche In {("Ouest", {"1|Nord", "2|Sud", "4|Nord", "5|Sud"}), ("Centre", {"3|Est", "6|Est"})}
