@@ -404,7 +404,8 @@ Public Class Form8
             CodeSurListBox = Mid(CodeSurListBox, 1, CrAupArobase - 1)
             CodeSurListBoxEnInteger = Val(CodeSurListBox)
 
-            Dim EncodageCsv As Encoding = If(CodeSurListBoxEnInteger = 0, Encoding.Default, Encoding.GetEncoding(CodeSurListBoxEnInteger))
+            Dim EncodageCsv As Encoding = Nothing
+            If CodeSurListBoxEnInteger <> 0 Then EncodageCsv = Encoding.GetEncoding(CodeSurListBoxEnInteger)
             If CodeSurListBoxEnInteger = 0 Then
                 EncodageCsv = Encoding.Default
             End If
