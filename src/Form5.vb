@@ -280,7 +280,8 @@ EnregPasSuivant:
 
             Application.DoEvents()
 
-            'relire le fichier DBF initial du shapefile à découper
+            'relire le fichier DBF initial du shapefile à découper, avec l'encodage de son .cpg
+            LireCPG(DossierBaseCarto + "\" + ListBox1.SelectedItem + ".cpg", EncodageDBF)
             FichierDBF = DossierBaseCarto + "\" + ListBox1.SelectedItem + ".dbf"
             LireDBF(FichierDBF, EncodageDBF)
 

@@ -67,10 +67,10 @@ Partial Module Module2
         NomFichierShx = DossierBaseCarto + "\" + Form5.ListBox1.SelectedItem + ".shx"          'fichier *.shx
 
         InitialiserSHX_SHP(NomFichierShp, bw1, NomFichierShx, bw3, bw2, bw4, NumberShapeType, m_FileLength)
-        ' Header shape types 1 (point), 3 (polyline), 5 (polygon), 13 (polyline Z) and 25 (polygon
-        ' M) pass. The listed others stop the run with a message.
+        ' Header shape types 1 (point), 3 (polyline), 5 (polygon), 13 (polyline Z), 15 (polygon Z)
+        ' and 25 (polygon M) pass. The listed others stop the run with a message.
         Select Case NumberShapeType
-            Case 1, 3, 5, 13, 25
+            Case 1, 3, 5, 13, 15, 25
                 ShapeType = 0
             Case 8
                 FauxType = "8 MultiPoint"
@@ -89,6 +89,8 @@ Partial Module Module2
         End Select
         If FauxType <> "" Then
             MsgBox(RechercheResource("T0182") & FauxType & vbCrLf & vbCrLf & RechercheResource("T0226"), vbCritical, "Eclats")
+            FermerStreamsSHX(bw3, bw2)
+            FermerStreamsSHP(bw1, bw4)
             InitCroisementShapefiles()
             Exit Sub
         End If
@@ -101,9 +103,9 @@ Partial Module Module2
         ' DBF.
         For i As Long = 1 To NombreEnregistrementsDBF
             IdenPoly = TabDbf(NumChamp, i)
+            Keep = False
             For r As Long = 1 To kItems
-                ' The comparison is exact and case-sensitive. Keep goes back to False only when
-                ' LireElementSHPselect finishes a record.
+                ' The comparison is exact and case-sensitive. Keep starts False for every record.
                 If TabDbf(NumChamp, i) = SelectedItems(r) Then
                     Keep = True
                     Exit For
@@ -156,6 +158,8 @@ Partial Module Module2
         Next
 
         LireSHPselect(ListElementsCoches, Epaisseur)
+        ' A rejected shape type has already been reported and the state reset.
+        If FauxType <> "" Then Exit Sub
         ' LireSHPselect stores outlines in file units, and they go through
         ' RecalculerCoordonneesPolygonesRegionSelect before paths are built. Tested shapes are
         ' converted while they are read.
@@ -190,12 +194,12 @@ Partial Module Module2
             Dim JSelect As Long = 0
             IdenSelect = ""
             ' Codes found in the tested layer can repeat, and each is kept once in first-seen
-            ' order. A code is stored with a "**" prefix, searched for in the accumulated string,
-            ' and stripped again below by Mid(..., 3). Example: A, B, A gives JSelect = 2 with A
-            ' and B.
+            ' order. A code is stored with a "**" prefix, searched for in the accumulated string
+            ' with "**" after it too, so that A is not taken for a part of AB, and stripped again
+            ' below by Mid(..., 3). Example: A, B, A gives JSelect = 2 with A and B.
             For i As Long = 1 To NumIdentifiantsSelect
                 IdenPolyTemp = "**" & ListIdentifiantsSelect(i)
-                If InStr(1, IdenSelect, IdenPolyTemp) = 0 Then
+                If InStr(1, IdenSelect & "**", IdenPolyTemp & "**") = 0 Then
                     JSelect += 1
                     ListNewIdentifiantsSelect(JSelect) = IdenPolyTemp
                     IdenSelect = IdenSelect & "**" & IdenPolyTemp
@@ -222,7 +226,8 @@ Partial Module Module2
 
             ' The area layer's DBF must be loaded before the second extraction, because
             ' ExtraireSHP_DBF_GEO and RetenirEnregistrementGEO read the global TabDbf by row
-            ' number.
+            ' number. Its own .cpg gives its encoding.
+            LireCPG(DossierBaseCarto & "\" & NomCouverture & ".cpg", EncodageDBF)
             LireDBF(DossierBaseCarto & "\" & NomCouverture & ".dbf", EncodageDBF)
             NumIdentifiantsSelect = 0
             ReDim ListIdentifiantsSelect(0)
@@ -401,7 +406,7 @@ Partial Module Module2
         Dim NumParts As Long, Parts() As Long, NumCoord As Long
         FauxType = ""
         Select Case ShapeTypeNew
-            Case 3, 5, 13, 25
+            Case 3, 5, 13, 15, 25
                 ' These 32 bytes are the record's bounding box, four doubles.
                 BinaryReaderSHP.ReadBytes(32)                  'les coordonnées mini et maxi rectangulaire et le nombre de points ne sont pas utiles dans notre travail
 
@@ -502,11 +507,10 @@ Partial Module Module2
         Select Case ShapeTypeNew
             Case 1
                 IpolygCoord = PolygonesRegionATester(0).NumCoord + 1
+                If IpolygCoord > UBound(PolygonesRegionATester) Then                        'on dimensionne à de nouvelles valeurs
+                    ReDim Preserve PolygonesRegionATester(UBound(PolygonesRegionATester) + 10000)
+                End If
                 With PolygonesRegionATester(IpolygCoord)
-                    If IpolygCoord > UBound(PolygonesRegionATester) Then                        'on dimensionne à de nouvelles valeurs
-                        ReDim Preserve PolygonesRegionATester(UBound(PolygonesRegionATester) + 10000)
-                    End If
-
                     PointLngX = BinaryReaderSHP.ReadDouble()           'extrait les coordonnées x
                     PointLatY = BinaryReaderSHP.ReadDouble()           'extrait les coordonnées y
 
@@ -532,7 +536,7 @@ Partial Module Module2
                     PolygonesRegionATester(0).NumCoord += 1
                 End With
 
-            Case 3, 5, 13, 25
+            Case 3, 5, 13, 15, 25
                 BinaryReaderSHP.ReadBytes(32)                  'les coordonnées mini et maxi rectangulaire et le nombre de points ne sont pas utiles dans notre travail
 
                 NumParts = BinaryReaderSHP.ReadInt32()        'Numbre de polygones
@@ -640,8 +644,9 @@ Partial Module Module2
         Dim IdenSelect As String = Form5.ListBox3.SelectedItem
         Dim Nlist1 As Long = 0
 
-        ' This layer's DBF replaces TabDbf, and FormerRegionSelection relies on it still being
-        ' loaded for the first extraction.
+        ' This layer's DBF replaces TabDbf, read with the encoding of its own .cpg, and
+        ' FormerRegionSelection relies on it still being loaded for the first extraction.
+        LireCPG(DossierBaseCarto & "\" & IdenSelect & ".cpg", EncodageDBF)
         LireDBF(DossierBaseCarto & "\" & IdenSelect & ".dbf", EncodageDBF)
 
         NomFichierShp = DossierBaseCarto & "\" & IdenSelect & ".shp"            'fichier *.shp
@@ -676,6 +681,8 @@ Partial Module Module2
 
         If FauxType <> "" Then
             MsgBox(RechercheResource("T0182") & FauxType & vbCrLf & vbCrLf & RechercheResource("T0226"), vbCritical, "Eclats")
+            FermerStreamsSHX(bw3, bw2)
+            FermerStreamsSHP(bw1, bw4)
             InitCroisementShapefiles()
             Exit Sub
         End If
@@ -716,6 +723,8 @@ Partial Module Module2
                 Meansum += LongueurEnregistrement2
                 LireElementSHPATester(bw4, NumberShapeType, IdenPoly) 'le résultat de la lecture est contenu dans l'objet PolygonesRegionATester
                 If FauxType <> "" Then
+                    FermerStreamsSHX(bw3, bw2)
+                    FermerStreamsSHP(bw1, bw4)
                     Exit Sub
                 End If
 
@@ -1038,9 +1047,9 @@ Partial Module Module2
         brShxOut.Close()            'Ferme l'écrivain SHX de sortie
         bwShxOut.Close()            'Ferme le flux de sortie SHX
 
-        Form3.ProgressBar1.Value = Form3.ProgressBar1.Maximum
+        Form5.ProgressBar1.Value = Form5.ProgressBar1.Maximum
         Application.DoEvents()
-        Form3.ProgressBar1.Hide()
+        Form5.ProgressBar1.Hide()
 
         Dim ValTailleFichierShpFinal As Long
 
@@ -1182,6 +1191,7 @@ Partial Module Module2
             ReDim Preserve ligneCodesTempsDeLectureListeCodes(nLignesCodes)
             ligneCodesTempsDeLectureListeCodes(nLignesCodes) = lecteurTempsListeCodes.ReadLine()    'lecture des lignes de codes
         Loop Until (lecteurTempsListeCodes.EndOfStream)
+        lecteurTempsListeCodes.Close()
 
         '25/08/21 ajouté : réordonnance par ordre aphabético-numérique
         Array.Sort(ligneCodesTempsDeLectureListeCodes, 1, nLignesCodes)

@@ -30,89 +30,95 @@ Module ShapeLecture
         Dim BinaryReaderDbf As System.IO.BinaryReader
         ' 1 charge les tables attributaires
         Dim OpenFileDbf As System.IO.FileStream = New System.IO.FileStream(FichierDbf, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        BinaryReaderDbf = New System.IO.BinaryReader(OpenFileDbf, Encoding.GetEncoding(EncodageDBF))
+        ' The header is read one byte per character, so that its fixed offsets hold whatever the
+        ' encoding; field names and values are decoded with EncodageDBF.
+        BinaryReaderDbf = New System.IO.BinaryReader(OpenFileDbf, Encoding.GetEncoding(28591))
+        Try
 
-        ' Offset 4 of the dBase header holds the record count as a little-endian Int32, and offset
-        ' 8 holds the header length as an Int16.
-        BinaryReaderDbf.BaseStream.Seek(4, System.IO.SeekOrigin.Begin)
-        NombreEnregistrementsDBF = BinaryReaderDbf.ReadInt32()
+            ' Offset 4 of the dBase header holds the record count as a little-endian Int32, and offset
+            ' 8 holds the header length as an Int16.
+            BinaryReaderDbf.BaseStream.Seek(4, System.IO.SeekOrigin.Begin)
+            NombreEnregistrementsDBF = BinaryReaderDbf.ReadInt32()
 
-        BinaryReaderDbf.BaseStream.Seek(8, System.IO.SeekOrigin.Begin)
-        Dim LongueurHeader As Long = BinaryReaderDbf.ReadInt16()
+            BinaryReaderDbf.BaseStream.Seek(8, System.IO.SeekOrigin.Begin)
+            Dim LongueurHeader As Long = BinaryReaderDbf.ReadInt16()
 
-        BinaryReaderDbf.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
-        ReDim HeaderDBF(LongueurHeader)
-        HeaderDBF = BinaryReaderDbf.ReadBytes(LongueurHeader)
+            BinaryReaderDbf.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+            ReDim HeaderDBF(LongueurHeader)
+            HeaderDBF = BinaryReaderDbf.ReadBytes(LongueurHeader)
 
-        ' Field descriptors start at byte 32. Each one is read as 16 chars, 1 length byte and 15
-        ' chars, which makes 32 bytes.
-        BinaryReaderDbf.BaseStream.Seek(32, System.IO.SeekOrigin.Begin)
+            ' Field descriptors start at byte 32. Each one is read as 16 chars, 1 length byte and 15
+            ' chars, which makes 32 bytes.
+            BinaryReaderDbf.BaseStream.Seek(32, System.IO.SeekOrigin.Begin)
 
-        Dim ChaineVars As String
-        Dim NomVarsDBF As String
-        Dim ChaineVarsTester As String
+            Dim ChaineVars As String
+            Dim NomVarsDBF As String
+            Dim ChaineVarsTester As String
 
-        NombreDeVariablesDbf = 0
+            NombreDeVariablesDbf = 0
 
-        Do
-            ChaineVars = New String(BinaryReaderDbf.ReadChars(16))
-            NombreDeVariablesDbf = NombreDeVariablesDbf + 1
+            Do
+                ChaineVars = New String(BinaryReaderDbf.ReadChars(16))
+                NombreDeVariablesDbf = NombreDeVariablesDbf + 1
 
-            ReDim Preserve NomVarDbf(NombreDeVariablesDbf), TypeVarDbf(NombreDeVariablesDbf), LongueurVarDbf(NombreDeVariablesDbf)
-            NomVarsDBF = Mid(ChaineVars, 1, 11)
-            NomVarsDBF=NettoyerNomVarDBF(NomVarsDBF)
-            NomVarDbf(NombreDeVariablesDbf) = NomVarsDBF
-            TypeVarDbf(NombreDeVariablesDbf) = Mid(ChaineVars, 12, 1)
-            Dim txtbyte() As Byte = BinaryReaderDbf.ReadBytes(1)
-            LongueurVarDbf(NombreDeVariablesDbf) = txtbyte(0)
-            ChaineVars = New String(BinaryReaderDbf.ReadChars(15))
-            ' PeekChar returns an Integer, so the string becomes "13" when the next char is the
-            ' 0x0D byte that ends the header. The loop always reads at least one descriptor.
-            ChaineVarsTester = BinaryReaderDbf.PeekChar
-        Loop Until ChaineVarsTester = "13"
-        ' This consumes the 0x0D terminator and the first record's deletion flag. The data is not
-        ' re-seeked to LongueurHeader, so it relies on the descriptor loop ending exactly at the
-        ' terminator.
-        Dim t As Char() = BinaryReaderDbf.ReadChars(2)
+                ReDim Preserve NomVarDbf(NombreDeVariablesDbf), TypeVarDbf(NombreDeVariablesDbf), LongueurVarDbf(NombreDeVariablesDbf)
+                NomVarsDBF = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(ChaineVars, 1, 11)))
+                NomVarsDBF=NettoyerNomVarDBF(NomVarsDBF)
+                NomVarDbf(NombreDeVariablesDbf) = NomVarsDBF
+                TypeVarDbf(NombreDeVariablesDbf) = Mid(ChaineVars, 12, 1)
+                Dim txtbyte() As Byte = BinaryReaderDbf.ReadBytes(1)
+                LongueurVarDbf(NombreDeVariablesDbf) = txtbyte(0)
+                ChaineVars = New String(BinaryReaderDbf.ReadChars(15))
+                ' PeekChar returns an Integer, so the string becomes "13" when the next char is the
+                ' 0x0D byte that ends the header. The loop always reads at least one descriptor.
+                ChaineVarsTester = BinaryReaderDbf.PeekChar
+            Loop Until ChaineVarsTester = "13"
+            ' This consumes the 0x0D terminator and the first record's deletion flag. The data is not
+            ' re-seeked to LongueurHeader, so it relies on the descriptor loop ending exactly at the
+            ' terminator.
+            Dim t As Char() = BinaryReaderDbf.ReadChars(2)
 
-        ' Le nombre d'enregistrements ne peut dépasser ce que contient le fichier
-        Dim LongueurEnregistrement As Long = 1
-        For j As Long = 1 To NombreDeVariablesDbf
-            LongueurEnregistrement = LongueurEnregistrement + CLng(LongueurVarDbf(j))
-        Next
-        Dim OctetsDonnees As Long = BinaryReaderDbf.BaseStream.Length - LongueurHeader
-        If OctetsDonnees < 0 Then OctetsDonnees = 0
-        Dim MaxEnregistrements As Long = OctetsDonnees \ LongueurEnregistrement
-        If NombreEnregistrementsDBF < 0 Then NombreEnregistrementsDBF = 0
-        If NombreEnregistrementsDBF > MaxEnregistrements Then NombreEnregistrementsDBF = MaxEnregistrements
+            ' Le nombre d'enregistrements ne peut dépasser ce que contient le fichier
+            Dim LongueurEnregistrement As Long = 1
+            For j As Long = 1 To NombreDeVariablesDbf
+                LongueurEnregistrement = LongueurEnregistrement + CLng(LongueurVarDbf(j))
+            Next
+            Dim OctetsDonnees As Long = BinaryReaderDbf.BaseStream.Length - LongueurHeader
+            If OctetsDonnees < 0 Then OctetsDonnees = 0
+            Dim MaxEnregistrements As Long = OctetsDonnees \ LongueurEnregistrement
+            If NombreEnregistrementsDBF < 0 Then NombreEnregistrementsDBF = 0
+            If NombreEnregistrementsDBF > MaxEnregistrements Then NombreEnregistrementsDBF = MaxEnregistrements
 
-        ' Row 0 holds the field names and rows 1 to N hold the records. Index 0 of the field
-        ' arrays is unused.
-        ReDim TabDbf(NombreDeVariablesDbf, NombreEnregistrementsDBF)
-        For j As Long = 1 To NombreDeVariablesDbf
-            TabDbf(j, 0) = NomVarDbf(j)
-        Next
+            ' Row 0 holds the field names and rows 1 to N hold the records. Index 0 of the field
+            ' arrays is unused.
+            ReDim TabDbf(NombreDeVariablesDbf, NombreEnregistrementsDBF)
+            For j As Long = 1 To NombreDeVariablesDbf
+                TabDbf(j, 0) = NomVarDbf(j)
+            Next
 
 
-        For i As Long = 1 To NombreEnregistrementsDBF
+            For i As Long = 1 To NombreEnregistrementsDBF
 
-            For k As Long = 1 To NombreDeVariablesDbf
+                For k As Long = 1 To NombreDeVariablesDbf
 
-                Dim ValeurAsByte() As Byte = BinaryReaderDbf.ReadBytes((LongueurVarDbf(k)))
-                Dim ValeurAsString As String = ""
-                EncodageDBF=UCase(EncodageDBF)
-                ValeurAsString = EncoderDBF(EncodageDBF, ValeurAsByte)
-                ValeurAsString = LTrim(ValeurAsString)
-                ValeurAsString = RTrim(ValeurAsString)
-                ValeurAsString=Replace(ValeurAsString,Chr(0),"")
-                TabDbf(k, i) = ValeurAsString
+                    Dim ValeurAsByte() As Byte = BinaryReaderDbf.ReadBytes((LongueurVarDbf(k)))
+                    Dim ValeurAsString As String = ""
+                    EncodageDBF=UCase(EncodageDBF)
+                    ValeurAsString = EncoderDBF(EncodageDBF, ValeurAsByte)
+                    ValeurAsString = LTrim(ValeurAsString)
+                    ValeurAsString = RTrim(ValeurAsString)
+                    ValeurAsString=Replace(ValeurAsString,Chr(0),"")
+                    TabDbf(k, i) = ValeurAsString
+
+                Next
+                ' This consumes the next record's deletion flag, or the end-of-file marker after the
+                ' last record.
+                Dim vval() As Char = BinaryReaderDbf.ReadChars(1)
 
             Next
-            ' This consumes the next record's deletion flag, or the end-of-file marker after the
-            ' last record.
-            Dim vval() As Char = BinaryReaderDbf.ReadChars(1)
-
-        Next
+        Finally
+            BinaryReaderDbf.Close()
+        End Try
 
         ' The list is filled only on the first read. DejaLuDBF must be reset before it can be
         ' refreshed. Empty names are stored back as "X".

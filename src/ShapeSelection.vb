@@ -729,8 +729,11 @@ VariableDejaPresente:
 
         RetenirEnregistrement = False
         Dim kVariable As Long = Form3.ListBox1.SelectedIndex
+        ' An empty value is listed, and so ticked, as X.
+        Dim Valeur As String = UCase(Trim(TabDbf(kVariable, kEnregistrement)))
+        If Valeur = "" Then Valeur = "X"
         For kModal = 1 To kList
-            If UCase(Trim(TabDbf(kVariable, kEnregistrement))) = UCase(Trim(TabModal(kModal))) Then
+            If Valeur = UCase(Trim(TabModal(kModal))) Then
                 RetenirEnregistrement = True
                 Exit For
             End If
@@ -778,7 +781,7 @@ VariableDejaPresente:
                     LettreCourante = "_"
                 Case """", "/", "\", "*", "?", "<", ">", "|", ":"
                     LettreCourante = ""
-                Case "À", "Á", "Â", "Ã", "Ä", "ÅÆ"
+                Case "À", "Á", "Â", "Ã", "Ä", "Å", "Æ"
                     LettreCourante = "A"
                 Case "Ç"
                     LettreCourante = "C"
@@ -1568,10 +1571,14 @@ VariableDejaPresente:
             Else
                 NombreEnregistrementsRecodes = NombreEnregistrementsRecodes + 1
             End If
-            ' The recoded value is padded to 254 characters and appended after the existing
-            ' fields, to match the descriptor added to the header. Records with no match get 254
-            ' spaces.
-            For IcarComplet As Long = 1 To 254 - Len(CodeRecodage)
+            ' The recoded value is cut or padded to 254 bytes in the writer's encoding and appended
+            ' after the existing fields, to match the descriptor added to the header. Records with
+            ' no match, or that match the blank last line of the codes, get 254 spaces.
+            CodeRecodage = If(CodeRecodage, "")
+            Do While csvSortieDBF.Encoding.GetByteCount(CodeRecodage) > 254
+                CodeRecodage = Left(CodeRecodage, Len(CodeRecodage) - 1)
+            Loop
+            For IcarComplet As Long = 1 To 254 - csvSortieDBF.Encoding.GetByteCount(CodeRecodage)
                 CodeRecodage = CodeRecodage & " "
             Next IcarComplet
             LigneEnregDBF = LigneEnregDBF & CodeRecodage

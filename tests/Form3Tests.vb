@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class Form3Tests
 
-    Private Shared ReadOnly Zones As String() = {"Nord", "Sud", "Est", "Nord", "Sud", "Est"}
+    Private Shared ReadOnly Zones As String() = {"Nord", "Sud", "Est", "Nord", "Sud", "Est", ""}
 
     <Fact>
     Public Sub Tache11_ExtraitLesEnregistrementsDesValeursCochees()
@@ -26,24 +26,28 @@ Public Class Form3Tests
         Directory.CreateDirectory(RepertoireDestination)
         LireCPG(Dossier & "\communes.cpg", EncodageDBF)
         LireDBF(NomFichierDbf, EncodageDBF)
+        ' LireDBF laisse le fichier libre
+        File.Open(NomFichierDbf, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
         F3.Button1.Show()
 
         ' Un premier champ, puis ZONE : la liste ne garde que les valeurs du dernier champ choisi.
         F3.ListBox1.SelectedIndex = 1
         F3.ListBox1.SelectedIndex = 2
-        Assert.Equal({"Est", "Nord", "Sud"}, F3.CheckedListBox1.Items.Cast(Of String)())
+        ' Une valeur vide est listée, et cochée, comme X.
+        Assert.Equal({"X", "Est", "Nord", "Sud"}, F3.CheckedListBox1.Items.Cast(Of String)())
         Assert.True(F3.CheckedListBox1.Visible)
         F3.CheckedListBox1.SetItemChecked(0, True)
         F3.CheckedListBox1.SetItemChecked(1, True)
+        F3.CheckedListBox1.SetItemChecked(2, True)
         F3.Button1.PerformClick()
         Assert.Equal(1L, ControleBoutonQuitter)
         Appeler("ExtraireSHP_DBF", NomFichierDbf, NomFichierShp, NomFichierShx, RepertoireDestination, "")
 
         Dim Sortie = Path.Combine(Dossier, "Selection", "communes" & RechercheResource("T0066"))
         Dim Lignes = RelireDbf(Sortie & ".dbf")
-        Assert.Equal({"1|Nord", "3|Est", "4|Nord", "6|Est"}, Lignes)
-        ' Index : 4 points de 20 octets, à la suite les uns des autres après l'en-tête de 100 octets
-        Assert.Equal({50, 64, 78, 92}, RelireShx(Sortie & ".shx").Select(Function(e) e(0)))
+        Assert.Equal({"1|Nord", "3|Est", "4|Nord", "6|Est", "7|"}, Lignes)
+        ' Index : 5 points de 20 octets, à la suite les uns des autres après l'en-tête de 100 octets
+        Assert.Equal({50, 64, 78, 92, 106}, RelireShx(Sortie & ".shx").Select(Function(e) e(0)))
         Assert.All(RelireShx(Sortie & ".shx"), Sub(e) Assert.Equal(10, e(1)))
         Dim Shp = File.ReadAllBytes(Sortie & ".shp")
         Assert.Equal(Shp.Length \ 2, EntierBE(Shp, 24))
@@ -78,11 +82,11 @@ Public Class Form3Tests
         NomFichierPrj = Dossier & "\communes.prj"
         RepertoireDestination = RepertoireOrigine & RechercheResource("T0104")
         Directory.CreateDirectory(RepertoireDestination)
-        ' Ce que LireRECODE lit de « ZONE<tab>REGION / Nord<tab>R-N / Sud<tab>R-S » : les titres
-        ' dans ListBox2, les codes avec une ligne vide de plus en fin de tableau.
+        ' Ce que LireRECODE lit de « ZONE<tab>REGION / Nord<tab>Région Nord / Sud<tab>R-S » : les
+        ' titres dans ListBox2, les codes avec une ligne vide de plus en fin de tableau.
         F3.ListBox2.Items.AddRange({"ZONE", "REGION"})
         ReDim CodesRecodage(2, 3)
-        CodesRecodage(1, 1) = "Nord" : CodesRecodage(2, 1) = "R-N"
+        CodesRecodage(1, 1) = "Nord" : CodesRecodage(2, 1) = "Région Nord"
         CodesRecodage(1, 2) = "Sud" : CodesRecodage(2, 2) = "R-S"
         nLignesRecode = 3
         LireCPG(Dossier & "\communes.cpg", EncodageDBF)
@@ -100,7 +104,8 @@ Public Class Form3Tests
 
         Dim Sortie = Path.Combine(Dossier, "Recodage", "communes" & RechercheResource("T0105"))
         Dim Lignes = RelireDbf(Sortie & ".dbf")
-        Assert.Equal({"1|Nord|R-N", "2|Sud|R-S", "3|Est|", "4|Nord|R-N", "5|Sud|R-S", "6|Est|"}, Lignes)
+        ' Le code recodé remplit 254 octets, un accent compris.
+        Assert.Equal({"1|Nord|Région Nord", "2|Sud|R-S", "3|Est|", "4|Nord|Région Nord", "5|Sud|R-S", "6|Est|", "7||"}, Lignes)
         Assert.Equal(File.ReadAllBytes(Dossier & "/communes.shp"), File.ReadAllBytes(Sortie & ".shp"))
         Assert.Equal(File.ReadAllBytes(Dossier & "/communes.shx"), File.ReadAllBytes(Sortie & ".shx"))
         F3.Dispose()

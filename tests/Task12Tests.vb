@@ -6,25 +6,30 @@ Imports System.Drawing
 Public Class Task12Tests
 
     ''' <summary>
-    ''' Folder with zones.* (CODE: A = square (0,0)-(10,10) with the hole (4,4)-(6,6), B = square
-    ''' (20,0)-(30,10)) and points.* (ID: P1 (2,3) and P2 (7,8) in A, P3 (25,5) in B, P4 (5,5) in
-    ''' A's hole), written by ogr2ogr.
+    ''' Folder with zones.* (polygons Z in ISO-8859-1, CODE: À = square (0,0)-(10,10) with the hole
+    ''' (4,4)-(6,6), C without a shape, B = square (20,0)-(30,10)), points.* (in UTF-8, IDÉ: P1
+    ''' (2,3), Pé (7,8) and P (3,3) in À, P3 (25,5) in B, P4 (5,5) in À's hole) and multi.* (a
+    ''' multipoint), written by ogr2ogr.
     ''' </summary>
     Private Shared Function CreerCouches() As String
         Dim D = Path.Combine(Path.GetTempPath(), "eclats_t12_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(D)
         Dim Zones = "{""type"":""FeatureCollection"",""features"":[" &
-            "{""type"":""Feature"",""properties"":{""CODE"":""A""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[0,0],[10,0],[10,10],[0,10],[0,0]],[[4,4],[4,6],[6,6],[6,4],[4,4]]]}}," &
-            "{""type"":""Feature"",""properties"":{""CODE"":""B""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[20,0],[30,0],[30,10],[20,10],[20,0]]]}}]}"
+            "{""type"":""Feature"",""properties"":{""CODE"":""À""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[0,0,1],[10,0,1],[10,10,1],[0,10,1],[0,0,1]],[[4,4,1],[4,6,1],[6,6,1],[6,4,1],[4,4,1]]]}}," &
+            "{""type"":""Feature"",""properties"":{""CODE"":""C""},""geometry"":null}," &
+            "{""type"":""Feature"",""properties"":{""CODE"":""B""},""geometry"":{""type"":""Polygon"",""coordinates"":[[[20,0,1],[30,0,1],[30,10,1],[20,10,1],[20,0,1]]]}}]}"
         Dim Points = "{""type"":""FeatureCollection"",""features"":[" &
-            "{""type"":""Feature"",""properties"":{""ID"":""P1""},""geometry"":{""type"":""Point"",""coordinates"":[2,3]}}," &
-            "{""type"":""Feature"",""properties"":{""ID"":""P2""},""geometry"":{""type"":""Point"",""coordinates"":[7,8]}}," &
-            "{""type"":""Feature"",""properties"":{""ID"":""P3""},""geometry"":{""type"":""Point"",""coordinates"":[25,5]}}," &
-            "{""type"":""Feature"",""properties"":{""ID"":""P4""},""geometry"":{""type"":""Point"",""coordinates"":[5,5]}}]}"
-        For Each Couche In {("zones", Zones), ("points", Points)}
+            "{""type"":""Feature"",""properties"":{""IDÉ"":""P1""},""geometry"":{""type"":""Point"",""coordinates"":[2,3]}}," &
+            "{""type"":""Feature"",""properties"":{""IDÉ"":""Pé""},""geometry"":{""type"":""Point"",""coordinates"":[7,8]}}," &
+            "{""type"":""Feature"",""properties"":{""IDÉ"":""P3""},""geometry"":{""type"":""Point"",""coordinates"":[25,5]}}," &
+            "{""type"":""Feature"",""properties"":{""IDÉ"":""P4""},""geometry"":{""type"":""Point"",""coordinates"":[5,5]}}," &
+            "{""type"":""Feature"",""properties"":{""IDÉ"":""P""},""geometry"":{""type"":""Point"",""coordinates"":[3,3]}}]}"
+        Dim Multi = "{""type"":""FeatureCollection"",""features"":[" &
+            "{""type"":""Feature"",""properties"":{""CODE"":""M""},""geometry"":{""type"":""MultiPoint"",""coordinates"":[[2,3],[7,8]]}}]}"
+        For Each Couche In {("zones", Zones, "ISO-8859-1"), ("points", Points, "UTF-8"), ("multi", Multi, "UTF-8")}
             Dim Source = Path.Combine(D, Couche.Item1 & ".geojson")
             File.WriteAllText(Source, Couche.Item2)
-            Using P = Process.Start(New ProcessStartInfo("ogr2ogr", "-f ""ESRI Shapefile"" """ & Path.Combine(D, Couche.Item1 & ".shp") & """ """ & Source & """") With {.UseShellExecute = False})
+            Using P = Process.Start(New ProcessStartInfo("ogr2ogr", "-f ""ESRI Shapefile"" -lco ENCODING=" & Couche.Item3 & " """ & Path.Combine(D, Couche.Item1 & ".shp") & """ """ & Source & """") With {.UseShellExecute = False})
                 P.WaitForExit()
             End Using
             File.Delete(Source)
@@ -32,6 +37,10 @@ Public Class Task12Tests
         Return D
     End Function
 
+    ''' <summary>
+    ''' Each layer is read with the encoding of its own .cpg; C, ticked but without a shape, adds
+    ''' no area; P is kept beside P1. A multipoint area layer is refused with a message.
+    ''' </summary>
     <Fact>
     Public Sub FormerRegionSelectionExtraitLesPointsDeAEtLaZoneA()
         ChargerTraductions()
@@ -42,21 +51,33 @@ Public Class Task12Tests
         ListerFichiersBaseCarto()
         F5.ListBox1.SelectedItem = "zones"
         F5.ListBox2.SelectedItem = "CODE"
-        F5.CheckedListBox1.SetItemChecked(F5.CheckedListBox1.Items.IndexOf("A"), True)
+        For Each Code In {"À", "C"}
+            F5.CheckedListBox1.SetItemChecked(F5.CheckedListBox1.Items.IndexOf(Code), True)
+        Next
         F5.ListBox3.SelectedItem = "points"
-        F5.ListBox4.SelectedItem = "ID"
+        F5.ListBox4.SelectedItem = "IDÉ"
         FermerMessages(AddressOf FormerRegionSelection)
 
-        Assert.EndsWith(" 2", F5.Label13.Text)
+        Assert.EndsWith(" 3", F5.Label13.Text)
         Dim Sortie = Path.Combine(D, "Selection")
         ShapeLecture.LireDBF(Path.Combine(Sortie, "points.dbf"), "UTF-8")
+        Assert.Equal(3L, NombreEnregistrementsDBF)
+        Assert.Equal({"P1", "Pé", "P"}, {TabDbf(1, 1), TabDbf(1, 2), TabDbf(1, 3)})
+        Assert.Equal(100 + 3 * 8, New FileInfo(Path.Combine(Sortie, "points.shx")).Length)
+        ShapeLecture.LireDBF(Path.Combine(Sortie, "zones.dbf"), "ISO-8859-1")
         Assert.Equal(2L, NombreEnregistrementsDBF)
-        Assert.Equal({"P1", "P2"}, {TabDbf(1, 1), TabDbf(1, 2)})
-        Assert.Equal(100 + 2 * 8, New FileInfo(Path.Combine(Sortie, "points.shx")).Length)
-        ShapeLecture.LireDBF(Path.Combine(Sortie, "zones.dbf"), "UTF-8")
-        Assert.Equal(1L, NombreEnregistrementsDBF)
-        Assert.Equal("A", TabDbf(1, 1))
-        Assert.Equal(100 + 8, New FileInfo(Path.Combine(Sortie, "zones.shx")).Length)
+        Assert.Equal({"À", "C"}, {TabDbf(1, 1), TabDbf(1, 2)})
+        Assert.Equal(100 + 2 * 8, New FileInfo(Path.Combine(Sortie, "zones.shx")).Length)
+
+        DossierBaseCarto = D
+        ListerFichiersBaseCarto()
+        F5.ListBox1.SelectedItem = "multi"
+        F5.ListBox2.SelectedItem = "CODE"
+        F5.CheckedListBox1.SetItemChecked(0, True)
+        F5.ListBox3.SelectedItem = "points"
+        F5.ListBox4.SelectedItem = "IDÉ"
+        FermerMessages(AddressOf FormerRegionSelection)
+        Assert.Equal("", DossierBaseCarto)
 
         Eclats.My.MyProject.Forms.Form5 = Nothing
         Directory.Delete(D, True)
