@@ -410,9 +410,10 @@ Public Class Form8
                 EncodageCsv = Encoding.Default
             End If
 
-            ' Only the first line is read. Its fields become the list of columns.
+            ' Only the first line is read. Its fields become the list of columns; an empty file
+            ' gives one empty column.
             Using objreader = New StreamReader(FichierAOuvrir, EncodageCsv)
-                VariableTemporaire = objreader.ReadLine()
+                VariableTemporaire = If(objreader.ReadLine(), "")
                 Dim VarEntier1Txt As String() = VariableTemporaire.Split(CChar(Delimiteur))
 
                 Dim limite As Long
@@ -679,96 +680,100 @@ Public Class Form8
         myFileStream.Dispose()
 
         myFileStream = New FileStream(FichierAOuvrir, FileMode.Open, FileAccess.Read)
-        myBinaryReader = New BinaryReader(myFileStream)
+        ' One byte per character, so that the fixed offsets of the header hold whatever the
+        ' encoding; field names and values are decoded with EncodageDBF.
+        myBinaryReader = New BinaryReader(myFileStream, Encoding.GetEncoding(28591))
+        Try
+            ' Skips the 32-byte file header. Field descriptors follow it, 32 bytes each: 16 chars read
+            ' here, 1 length byte, then 15 chars (16 + 1 + 15 = 32).
+            Chaine1 = New String(myBinaryReader.ReadChars(32))
+            NombreDeVariablesDbf = 0
+            Dim [Decimal] As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            Chaine8 = ""
+            Do
+                Chaine1 = New String(myBinaryReader.ReadChars(16))
+                NombreDeVariablesDbf = NombreDeVariablesDbf + 1
+                ReDim Preserve NomVarDbf(0 To NombreDeVariablesDbf)
+                ReDim Preserve TypeVarDbf(0 To NombreDeVariablesDbf)
+                ReDim Preserve LongueurVarDbf(0 To NombreDeVariablesDbf)
+                ' The name is the first 11 bytes of the descriptor and the type letter is the 12th.
+                Chaine2 = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(Chaine1, 1, 11)))
+                Chaine2 = NettoyerNomVarDBF(Chaine2)
+                NomVarDbf(NombreDeVariablesDbf) = Chaine2
+                TypeVarDbf(NombreDeVariablesDbf) = Mid(Chaine1, 12, 1)
 
-        ' Skips the 32-byte file header. Field descriptors follow it, 32 bytes each: 16 chars read
-        ' here, 1 length byte, then 15 chars (16 + 1 + 15 = 32).
-        Chaine1 = New String(myBinaryReader.ReadChars(32))
-        NombreDeVariablesDbf = 0
-        Dim [Decimal] As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
-        Chaine8 = ""
-        Do
-            Chaine1 = New String(myBinaryReader.ReadChars(16))
-            NombreDeVariablesDbf = NombreDeVariablesDbf + 1
-            ReDim Preserve NomVarDbf(0 To NombreDeVariablesDbf)
-            ReDim Preserve TypeVarDbf(0 To NombreDeVariablesDbf)
-            ReDim Preserve LongueurVarDbf(0 To NombreDeVariablesDbf)
-            ' The name is the first 11 bytes of the descriptor and the type letter is the 12th.
-            Chaine2 = Mid(Chaine1, 1, 11)
-            Chaine2 = NettoyerNomVarDBF(Chaine2)
-            NomVarDbf(NombreDeVariablesDbf) = Chaine2
-            TypeVarDbf(NombreDeVariablesDbf) = Mid(Chaine1, 12, 1)
-
-            If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
-                Select Case UCase(Chaine2)
-                    Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
-                        Chaine8 = Chaine8 & Chaine2 & Chr(9)
-                    Case Else
-                        Chaine8 = Chaine8 & Chaine2 & "_N_" & Chr(9)
-                End Select
-            Else
-                Chaine8 = Chaine8 & Chaine2 & Chr(9)
-            End If
-
-            Bytes = myBinaryReader.ReadBytes(1)
-            LongueurVarDbf(NombreDeVariablesDbf) = Bytes(0)
-            Chaine1 = New String(myBinaryReader.ReadChars(15))
-            ' PeekChar returns an Integer, compared here as text. A next byte of 13 (0x0D) ends
-            ' the descriptor list. The loop body always runs once, so at least one field is read.
-            Chaine10 = myBinaryReader.PeekChar()
-        Loop Until Chaine10 = "13"
-
-        myBinaryReader.ReadChars(2)
-
-        CheckedListBox1.Items.Clear()
-
-        Chaine10 = RechercheResource("T0261")
-
-        For i As Long = 1 To ValeurEnChiffres
-
-            Chaine1 = Chaine10 & i.ToString & " ----------------------------------------------------"
-
-            CheckedListBox1.Items.Add(Chaine1)
-
-            ' The header line is added before the test, so for 100 records the list shows headers
-            ' 1 to 6 but values only for records 1 to 5.
-            If i > 5 Then
-                Exit For
-            End If
-
-            For j As Long = 1 To NombreDeVariablesDbf
-
-                ' A field length comes from a single byte, so it is between 0 and 255.
-                Bytes = myBinaryReader.ReadBytes(LongueurVarDbf(j))
-                ContenuDeLaChaine = ""
-
-                EncodageDBF = UCase(EncodageDBF)
-                ContenuDeLaChaine = EncoderDBF(EncodageDBF, Bytes)
-                ContenuDeLaChaine = LTrim(ContenuDeLaChaine)
-                ContenuDeLaChaine = RTrim(ContenuDeLaChaine)
-                ContenuDeLaChaine = Replace(ContenuDeLaChaine, Chr(0), "")
-
-                Chaine1 = ""
-                If TypeVarDbf(j) = "N" Then
-                    ' Numeric fields are stored with "." as the decimal point. Under a culture
-                    ' using "," the value "12.5" is shown as "12,5".
-                    Chaine1 = Replace(ContenuDeLaChaine, ".", [Decimal])
+                If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
+                    Select Case UCase(Chaine2)
+                        Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
+                            Chaine8 = Chaine8 & Chaine2 & Chr(9)
+                        Case Else
+                            Chaine8 = Chaine8 & Chaine2 & "_N_" & Chr(9)
+                    End Select
                 Else
-                    Chaine1 = ContenuDeLaChaine
+                    Chaine8 = Chaine8 & Chaine2 & Chr(9)
                 End If
 
-                If Chaine1 = "" Then
-                    Chaine1 = "X"
-                End If
+                Bytes = myBinaryReader.ReadBytes(1)
+                LongueurVarDbf(NombreDeVariablesDbf) = Bytes(0)
+                Chaine1 = New String(myBinaryReader.ReadChars(15))
+                ' PeekChar returns an Integer, compared here as text. A next byte of 13 (0x0D) ends
+                ' the descriptor list. The loop body always runs once, so at least one field is read.
+                Chaine10 = myBinaryReader.PeekChar()
+            Loop Until Chaine10 = "13"
+
+            myBinaryReader.ReadChars(2)
+
+            CheckedListBox1.Items.Clear()
+
+            Chaine10 = RechercheResource("T0261")
+
+            For i As Long = 1 To ValeurEnChiffres
+
+                Chaine1 = Chaine10 & i.ToString & " ----------------------------------------------------"
 
                 CheckedListBox1.Items.Add(Chaine1)
 
-            Next j
-            myBinaryReader.ReadChars(1)
-        Next i
+                ' The header line is added before the test, so for 100 records the list shows headers
+                ' 1 to 6 but values only for records 1 to 5.
+                If i > 5 Then
+                    Exit For
+                End If
 
-        myBinaryReader.Close()
-        myBinaryReader.Dispose()
+                For j As Long = 1 To NombreDeVariablesDbf
+
+                    ' A field length comes from a single byte, so it is between 0 and 255.
+                    Bytes = myBinaryReader.ReadBytes(LongueurVarDbf(j))
+                    ContenuDeLaChaine = ""
+
+                    EncodageDBF = UCase(EncodageDBF)
+                    ContenuDeLaChaine = EncoderDBF(EncodageDBF, Bytes)
+                    ContenuDeLaChaine = LTrim(ContenuDeLaChaine)
+                    ContenuDeLaChaine = RTrim(ContenuDeLaChaine)
+                    ContenuDeLaChaine = Replace(ContenuDeLaChaine, Chr(0), "")
+
+                    Chaine1 = ""
+                    If TypeVarDbf(j) = "N" Then
+                        ' Numeric fields are stored with "." as the decimal point. Under a culture
+                        ' using "," the value "12.5" is shown as "12,5".
+                        Chaine1 = Replace(ContenuDeLaChaine, ".", [Decimal])
+                    Else
+                        Chaine1 = ContenuDeLaChaine
+                    End If
+
+                    If Chaine1 = "" Then
+                        Chaine1 = "X"
+                    End If
+
+                    CheckedListBox1.Items.Add(Chaine1)
+
+                Next j
+                myBinaryReader.ReadChars(1)
+            Next i
+
+        Finally
+            myBinaryReader.Close()
+            myBinaryReader.Dispose()
+        End Try
         GroupBox5.Show()
     End Sub
 

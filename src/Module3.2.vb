@@ -50,13 +50,13 @@ Partial Module Module3
                 Doc.ImportText(FichierTexteEntree, "A1")
                 Doc.RenameWorksheet(SLDocument.DefaultFirstSheetName, NomCourtFichierXlsx)
             End If
+            Doc.SaveAs(FichierXlsx)
         Catch ex As Exception
-            ' On any error nothing is saved; SaveAs is reached only after a successful import.
+            ' An error in the import or in the saving is shown; SaveAs is reached only after a
+            ' successful import.
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Eclats")
             Exit Sub
         End Try
-
-        Doc.SaveAs(FichierXlsx)
     End Sub
 
     ''' <summary>
@@ -227,12 +227,10 @@ Partial Module Module3
                     'blocage d'Eclats, inutile d'en dire plus ...
                 End Try
 
-                'Création d'un nouveau fichier texte temporaire
-                Dim SW = New StreamWriter(FichierTexteTemporaireEntree)
-
-                'lecture du fichier d'entrée
-                Using SR = New StreamReader(FichierTexteEntree, encodage)
-                    LigneFichierTexte = SR.ReadLine
+                'Création d'un nouveau fichier texte temporaire et lecture du fichier d'entrée
+                Using SW = New StreamWriter(FichierTexteTemporaireEntree), SR = New StreamReader(FichierTexteEntree, encodage)
+                    ' An empty file gives an empty header, which has a single field.
+                    LigneFichierTexte = If(SR.ReadLine, "")
                     Colonnes = LigneFichierTexte.Split(Separateur)
                     ' This is an upper bound, not a count. For example, "a;b;c" gives 2, and a
                     ' header with no separator gives 0.
@@ -277,6 +275,9 @@ Partial Module Module3
                     Do Until SR.EndOfStream()
                         LigneFichierTexte = SR.ReadLine
                         Colonnes = LigneFichierTexte.Split(Separateur)
+                        ' A line with fewer fields than the header, such as a blank line, gets
+                        ' empty ones; fields past the header's count are dropped.
+                        ReDim Preserve Colonnes(NombreColonnes)
                         LigneFichierTexteTemporaire = ""
                         For j = 0 To NombreColonnes
                             'Cas particulier : certaines colonnes sont conservées en texte, en fonction de la sélection de l'utilisateur

@@ -33,7 +33,7 @@ Partial Module Module3
                 ShapeLecture.EncodageDBF = "ASCII"
                 Return (System.Text.Encoding.GetEncoding(ShapeLecture.EncodageDBF).GetString(octets))
             Case "BIGENDIANUNICODE"
-                ShapeLecture.EncodageDBF = "BIGENDIANUNICODE"
+                ShapeLecture.EncodageDBF = "UNICODEFFFE"
                 Return (System.Text.Encoding.GetEncoding(ShapeLecture.EncodageDBF).GetString(octets))
             Case "UNICODE"
                 ShapeLecture.EncodageDBF = "UNICODE"

@@ -201,9 +201,9 @@ Partial Module Module3
         Catch
         End Try
 
-        Dim TextWriterTexte As New StreamWriter(LigneTexteTemporaire)
-        Using TextReaderTexte As New StreamReader(FichierAOuvrir, EncodageTexte)
-            ligne = TextReaderTexte.ReadLine
+        Using TextWriterTexte As New StreamWriter(LigneTexteTemporaire), TextReaderTexte As New StreamReader(FichierAOuvrir, EncodageTexte)
+            ' An empty file gives an empty header, which has a single field.
+            ligne = If(TextReaderTexte.ReadLine, "")
             ' CChar keeps only the first character of the delimiter. With no delimiter button
             ' checked, Delimiteur stays empty and CChar fails.
             NomChampsCsv = ligne.Split(CChar(Delimiteur))
@@ -256,9 +256,10 @@ Partial Module Module3
             Do While TextReaderTexte.EndOfStream = False
                 ligne = TextReaderTexte.ReadLine()
                 NomChampsCsv = ligne.Split(CChar(Delimiteur))
+                ' A row with fewer fields than the header, such as a blank line, gets empty ones.
+                ' Fields past the header's count are dropped.
+                ReDim Preserve NomChampsCsv(NbVarCsv)
                 entry = ""
-                ' Each data row must have at least as many fields as the header, or indexing
-                ' fails. Fields past the header's count are dropped.
                 For s = 0 To NbVarCsv
                     Select Case VariablesAConserverNumerique(s)
                         Case True
@@ -410,98 +411,103 @@ Partial Module Module3
         Dim fs1 As New FileStream(FichierAOuvrir, FileMode.Open, FileAccess.Read)
         Dim BR As BinaryReader
         BR = New BinaryReader(fs1)
-        ' Bytes 4 to 7 of the dBase header hold the record count as a little-endian Int32.
-        BR.BaseStream.Seek(4, SeekOrigin.Begin)
-        Longueur1 = BR.ReadInt32
-        BR.Dispose()
-        fs1.Close()
-        fs1.Dispose()
+        Try
+            ' Bytes 4 to 7 of the dBase header hold the record count as a little-endian Int32.
+            BR.BaseStream.Seek(4, SeekOrigin.Begin)
+            Longueur1 = BR.ReadInt32
+            BR.Dispose()
+            fs1.Close()
+            fs1.Dispose()
 
-        fs1 = New FileStream(FichierAOuvrir, FileMode.Open, FileAccess.Read)
-        BR = New BinaryReader(fs1)
-        ' The 32-byte file header is skipped. Field descriptors of 32 bytes each follow it.
-        entry1 = New String(BR.ReadChars(32))
+            fs1 = New FileStream(FichierAOuvrir, FileMode.Open, FileAccess.Read)
+            ' One byte per character, so that the fixed offsets of the header hold whatever the
+            ' encoding; field names and values are decoded with EncodageDBF.
+            BR = New BinaryReader(fs1, Encoding.GetEncoding(28591))
+            ' The 32-byte file header is skipped. Field descriptors of 32 bytes each follow it.
+            entry1 = New String(BR.ReadChars(32))
 
-        NombreDeVariablesDbf = 0
+            NombreDeVariablesDbf = 0
 
-        Dim SeparationDecimale As String
-        SeparationDecimale = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            Dim SeparationDecimale As String
+            SeparationDecimale = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-        Lireligne = ""
-        Do
-            entry1 = New String(BR.ReadChars(16))
-            NombreDeVariablesDbf = NombreDeVariablesDbf + 1
-            ReDim Preserve NomVarDbf(NombreDeVariablesDbf)
-            ReDim Preserve TypeVarDbf(NombreDeVariablesDbf)
-            ReDim Preserve LongueurVarDbf(NombreDeVariablesDbf)
+            Lireligne = ""
+            Do
+                entry1 = New String(BR.ReadChars(16))
+                NombreDeVariablesDbf = NombreDeVariablesDbf + 1
+                ReDim Preserve NomVarDbf(NombreDeVariablesDbf)
+                ReDim Preserve TypeVarDbf(NombreDeVariablesDbf)
+                ReDim Preserve LongueurVarDbf(NombreDeVariablesDbf)
 
-            ' The field name is the first 11 descriptor bytes and the type letter is the 12th.
-            object2 = Mid$(entry1, 1, 11)
-            object2 = NettoyerNomVarDBF(object2)
-            NomVarDbf(NombreDeVariablesDbf) = object2
-            TypeVarDbf(NombreDeVariablesDbf) = Mid$(entry1, 12, 1)
+                ' The field name is the first 11 descriptor bytes and the type letter is the 12th.
+                object2 = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid$(entry1, 1, 11)))
+                object2 = NettoyerNomVarDBF(object2)
+                NomVarDbf(NombreDeVariablesDbf) = object2
+                TypeVarDbf(NombreDeVariablesDbf) = Mid$(entry1, 12, 1)
 
-            ' Character fields get "_N_" appended to their column name unless the name is one of
-            ' those listed.
-            If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
-                Select Case UCase(object2)
-                    Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
-                        Lireligne = Lireligne & object2 & vbTab
-                    Case Else
-                        Lireligne = Lireligne & object2 & "_N_" & vbTab
-                End Select
-            Else
-                Lireligne = Lireligne & object2 & vbTab
-            End If
-
-            Dim ValRet5() As Byte
-            ' The field length is the single byte after the first 16 descriptor bytes. The
-            ' remaining 15 bytes are skipped.
-            ValRet5 = BR.ReadBytes(1)
-            LongueurVarDbf(NombreDeVariablesDbf) = ValRet5(0)
-            entry1 = New String(BR.ReadChars(15))
-            ' PeekChar returns 13 at the 0x0D header terminator, which ends the descriptor list.
-            ' At least one descriptor is always read.
-            object3 = BR.PeekChar
-        Loop Until object3 = "13"
-
-        BR.ReadChars(2)
-        Dim VariablesAConserver(NombreDeVariablesDbf) As String
-        TextWriterDbf.writeline(Mid(Lireligne, 1, Len(Lireligne) - 1))
-        ' With a record count of 0, only the header line is written.
-        For s = 1 To Longueur1
-            object4 = ""
-            Dim t As Long
-            For t = 1 To NombreDeVariablesDbf
-                Dim ValRet4() As Byte
-                ValRet4 = BR.ReadBytes(LongueurVarDbf(t))
-                object5 = ""
-
-                EncodageDBF = UCase(EncodageDBF)
-                object5 = EncoderDBF(EncodageDBF, ValRet4)
-
-                object5 = LTrim(object5)
-
-                object5 = RTrim(object5)
-
-                ' NUL padding is removed after trimming.
-                object5 = Replace(object5, Chr(0), "")
-                If TypeVarDbf(t) = "C" Then
-                    ' Character fields get a leading apostrophe so they read as text.
-                    object4 = object4 & "'" & object5 & vbTab
+                ' Character fields get "_N_" appended to their column name unless the name is one of
+                ' those listed.
+                If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
+                    Select Case UCase(object2)
+                        Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
+                            Lireligne = Lireligne & object2 & vbTab
+                        Case Else
+                            Lireligne = Lireligne & object2 & "_N_" & vbTab
+                    End Select
                 Else
-                    object4 = object4 & object5 & vbTab
+                    Lireligne = Lireligne & object2 & vbTab
                 End If
-            Next t
-            object4 = Mid(object4, 1, Len(object4) - 1)
-            BR.ReadChars(1)
-            TextWriterDbf.writeline(object4)
-        Next s
 
-        TextWriterDbf.close()
-        TextWriterDbf.dispose()
-        BR.Close()
-        BR.Dispose()
+                Dim ValRet5() As Byte
+                ' The field length is the single byte after the first 16 descriptor bytes. The
+                ' remaining 15 bytes are skipped.
+                ValRet5 = BR.ReadBytes(1)
+                LongueurVarDbf(NombreDeVariablesDbf) = ValRet5(0)
+                entry1 = New String(BR.ReadChars(15))
+                ' PeekChar returns 13 at the 0x0D header terminator, which ends the descriptor list.
+                ' At least one descriptor is always read.
+                object3 = BR.PeekChar
+            Loop Until object3 = "13"
+
+            BR.ReadChars(2)
+            Dim VariablesAConserver(NombreDeVariablesDbf) As String
+            TextWriterDbf.writeline(Mid(Lireligne, 1, Len(Lireligne) - 1))
+            ' With a record count of 0, only the header line is written.
+            For s = 1 To Longueur1
+                object4 = ""
+                Dim t As Long
+                For t = 1 To NombreDeVariablesDbf
+                    Dim ValRet4() As Byte
+                    ValRet4 = BR.ReadBytes(LongueurVarDbf(t))
+                    object5 = ""
+
+                    EncodageDBF = UCase(EncodageDBF)
+                    object5 = EncoderDBF(EncodageDBF, ValRet4)
+
+                    object5 = LTrim(object5)
+
+                    object5 = RTrim(object5)
+
+                    ' NUL padding is removed after trimming.
+                    object5 = Replace(object5, Chr(0), "")
+                    If TypeVarDbf(t) = "C" Then
+                        ' Character fields get a leading apostrophe so they read as text.
+                        object4 = object4 & "'" & object5 & vbTab
+                    Else
+                        object4 = object4 & object5 & vbTab
+                    End If
+                Next t
+                object4 = Mid(object4, 1, Len(object4) - 1)
+                BR.ReadChars(1)
+                TextWriterDbf.writeline(object4)
+            Next s
+
+        Finally
+            TextWriterDbf.close()
+            TextWriterDbf.dispose()
+            BR.Close()
+            BR.Dispose()
+        End Try
 
     End Sub
 

@@ -34,7 +34,6 @@ Module ShapeLecture
         ' encoding; field names and values are decoded with EncodageDBF.
         BinaryReaderDbf = New System.IO.BinaryReader(OpenFileDbf, Encoding.GetEncoding(28591))
         Try
-
             ' Offset 4 of the dBase header holds the record count as a little-endian Int32, and offset
             ' 8 holds the header length as an Int16.
             BinaryReaderDbf.BaseStream.Seek(4, System.IO.SeekOrigin.Begin)

@@ -5,9 +5,9 @@ Imports SpreadsheetLight
 ''' Tasks 04 (Form7: typing the columns of a sheet), 05 (Form8: .txt or .csv to .xlsx) and 06
 ''' (Form8: .dbf to .txt and .xlsx), through the module procedures the forms' buttons call. The
 ''' values the dialogs and lists would hold are set on fresh instances of the program's forms, as
-''' Form0's buttons give them. A message box would wait for a click: EnregistrerVariablesTypees and
-''' ConvertirPlusieursTxtCsv2Excel always end with one, so the first is replaced by its writing
-''' steps and the second is left to a run by hand.
+''' Form0's buttons give them. A message box would wait for a click: EnregistrerVariablesTypees
+''' ends with one, so it is replaced by its writing steps; ConvertirPlusieursTxtCsv2Excel runs
+''' with its messages answered.
 ''' </summary>
 Public Class Form7Form8Tests
 
@@ -32,7 +32,7 @@ Public Class Form7Form8Tests
             W.Write(New Byte(19) {})
             For Each c In Champs
                 Dim Descripteur(31) As Byte
-                Text.Encoding.ASCII.GetBytes(c.Nom).CopyTo(Descripteur, 0)
+                Text.Encoding.UTF8.GetBytes(c.Nom).CopyTo(Descripteur, 0)
                 Descripteur(11) = AscW(c.Type) : Descripteur(16) = c.Longueur
                 W.Write(Descripteur)
             Next
@@ -117,8 +117,9 @@ Public Class Form7Form8Tests
     Public Sub Tache05ConvertitUnFichierPointVirguleEtUnFichierTabulationEnMemesCellules()
         Dim Dossier = NouveauDossier("t05")
         Dim Lignes = {({"CODE", "NOM", "POP", "TAUX"}), ({"01001", "Abergement-Clémenciat", "776", "3.5"}), ({"01002", "Ambérieux", "248", "-1.25"})}
-        File.WriteAllText(Path.Combine(Dossier, "pv.csv"), String.Join(vbCrLf, Lignes.Select(Function(l) String.Join(";", l))) & vbCrLf)
-        File.WriteAllText(Path.Combine(Dossier, "tab.txt"), String.Join(vbCrLf, Lignes.Select(Function(l) String.Join(vbTab, l))) & vbCrLf)
+        ' Each file ends with a blank line.
+        File.WriteAllText(Path.Combine(Dossier, "pv.csv"), String.Join(vbCrLf, Lignes.Select(Function(l) String.Join(";", l))) & vbCrLf & vbCrLf)
+        File.WriteAllText(Path.Combine(Dossier, "tab.txt"), String.Join(vbCrLf, Lignes.Select(Function(l) String.Join(vbTab, l))) & vbCrLf & vbCrLf)
 
         ' Form8 after "Valider l'encodage": the default encoding, the header's columns with CODE
         ' and NOM ticked as text. CheckBox1 is ticked as ConvertirPlusieursTxtCsv2Excel runs it,
@@ -155,6 +156,22 @@ Public Class Form7Form8Tests
             Assert.Equal(-1.25, A.Cell(3, 4).GetDouble())
             Assert.True(A.Cell(4, 1).IsEmpty())
         End Using
+
+        ' Every .csv of the folder into one workbook (CheckBox2): an empty file is passed over
+        ' with a message.
+        File.WriteAllText(Path.Combine(Dossier, "vide.csv"), "")
+        FichierAOuvrir = Path.Combine(Dossier, "pv.csv")
+        F8.RadioButton2.Checked = True : F8.RadioButton3.Checked = False
+        F8.CheckBox2.Checked = True
+        FermerMessages(AddressOf ConvertirPlusieursTxtCsv2Excel)
+        Using Classeur As New XLWorkbook(Path.Combine(Dossier, RechercheResource("T0271") & ".xlsx"))
+            Assert.Equal({"pv"}, Classeur.Worksheets.Select(Function(w) w.Name))
+            Assert.Equal(-1.25, Classeur.Worksheet(1).Cell(3, 4).GetDouble())
+        End Using
+        ' "Valider" on the empty file lists one empty column.
+        FichierAOuvrir = Path.Combine(Dossier, "vide.csv")
+        GetType(Form8).GetMethod("Button4_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F8, {Nothing, EventArgs.Empty})
+        Assert.Equal({"X"}, F8.CheckedListBox1.Items.Cast(Of String)())
     End Sub
 
     <Fact>
@@ -203,7 +220,8 @@ Public Class Form7Form8Tests
         Dim Dossier = NouveauDossier("t06d")
         Dim Dbf = Path.Combine(Dossier, "noms.dbf")
         Dim Octets = Champ("Ambérieux", 12, Text.Encoding.UTF8)
-        EcrireDbf(Dbf, {("LIBELLE", "C"c, CByte(12))}, {Octets})
+        ' A field name of two-byte UTF-8 characters keeps the header's fixed offsets.
+        EcrireDbf(Dbf, {("LIBELLÉ", "C"c, CByte(12))}, {Octets})
 
         Eclats.My.MyProject.Forms.Form8 = Nothing
         Dim F8 = Eclats.My.MyProject.Forms.Form8
@@ -212,8 +230,12 @@ Public Class Form7Form8Tests
         FichierAOuvrir = Dbf
         ConvertirDbf2Txt()
 
-        Assert.Equal({"LIBELLE_N_", "'" & Text.Encoding.Default.GetString(Octets).Trim()},
+        Assert.Equal({"LIBELLÉ_N_", "'" & Text.Encoding.Default.GetString(Octets).Trim()},
                      File.ReadAllLines(Path.Combine(Dossier, "noms.txt"), Text.Encoding.Default))
+        ' The preview of the records reads the same header.
+        GetType(Form8).GetMethod("LireDicoVariablesDBF", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F8, {"00000"})
+        Assert.Equal({"LIBELLÉ"}, NomVarDbf.Skip(1))
+        Assert.Equal(Text.Encoding.Default.GetString(Octets).Trim(), F8.CheckedListBox1.Items(1))
     End Sub
 
 End Class
