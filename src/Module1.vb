@@ -158,9 +158,8 @@ Module Module1
         Form1.CheckedListBox6.Items.Clear()
 
         Dim inullcount As Integer = 0
-        ' iListBox45 is one plus the number of non-empty headers found from column 2. ListBox5
-        ' then reads columns 1 through that count. Example: headers in columns 1 to 4 give
-        ' iListBox45 = 4.
+        ' iListBox45 is the column of the last non-empty header found from column 2, or 1. ListBox5
+        ' then reads columns 1 through it. Example: headers in columns 1 to 4 give iListBox45 = 4.
         Dim iListBox45 As Integer = 1
 
         For i = 2 To nColsCodes
@@ -170,7 +169,7 @@ Module Module1
             If StatsII <> "" Then
                 Form1.ListBox2.Items.Add(StatsII)
                 Form1.ListBox4.Items.Add(StatsII)
-                iListBox45 += 1
+                iListBox45 = i
                 inullcount = 0
             Else
                 inullcount += 1
@@ -277,10 +276,12 @@ Module Module1
             End If
         Next
 
-        ' Removes every column whose header contains the localized text of resource T0054.
-        For j = 1 To nColsStats
+        ' Removes every column whose header contains the localized text of resource T0054. The
+        ' headers are read as the move above left them, from the right so that a removal does not
+        ' shift the columns still to test.
+        For j = nColsStats To 1 Step -1
             ' si le nom de colonne contient le mot valider (ou validé ou encore valid éé) il est supprimé
-            If InStr(1, TabColumns(j), ShapeSelection.RechercheResource("T0054")) > 0 Then
+            If InStr(1, FichierStats.GetCellValueAsString(LigneDebutStats, j), ShapeSelection.RechercheResource("T0054")) > 0 Then
                 FichierStats.DeleteColumn(j, 1)
             End If
         Next
@@ -506,14 +507,20 @@ Module Module1
         Dim cptr As Integer = 0
         Dim ligne As Integer
         Dim Statρ01, Statρ02, CodeII As String
+        ' ListBox5 leaves out empty headers, so the code column is found by its header.
+        Dim ColCodeIndex As Integer = 1
+        For j = 1 To nColsCodes
+            If FichierCodes.GetCellValueAsString(LigneDebutCodes, j) = Form1.ListBox5.SelectedItem.ToString Then
+                ColCodeIndex = j
+                Exit For
+            End If
+        Next
 
         'Créer une boucle pour la création d'un tableau de modalités et correspondance
         For ligne = LigneDebutCodes + 1 To nLignesCodes
-            ' The code is read from column ListBox5.SelectedIndex + 1, so ListBox5 item 0 is taken
-            ' as sheet column 1.
             If Stopper Then Exit Sub
             'Lecture de la colonne de manière à éliminer les lignes sans code commune (domaine maritime par exemple)
-            CodeII = FichierCodes.GetCellValueAsString(ligne, Form1.ListBox5.SelectedIndex + 1)
+            CodeII = FichierCodes.GetCellValueAsString(ligne, ColCodeIndex)
             Statρ01 = FichierCodes.GetCellValueAsString(ligne, ColInsee01Index)
             Statρ02 = FichierCodes.GetCellValueAsString(ligne, ColInsee02Index)
 
@@ -1463,10 +1470,9 @@ Skip1:
             If File.Exists(RepertoireStatistiques & "\Temp.xlsx") Then
                 File.Delete(RepertoireStatistiques & "\Temp.xlsx")
             End If
-            ' The copy is taken from the file on disk. Header changes made only in memory to
-            ' FichierStats (moving LIBGEO, renaming it NOM, removing columns) are therefore not in
-            ' Temp.xlsx.
-            File.Copy(FichierStatistiques, RepertoireStatistiques & "\Temp.xlsx")
+            ' The copy is saved from FichierStats, so it has the changes made in memory (LIBGEO
+            ' moved and renamed NOM, columns removed) on which the column lists are built.
+            FichierStats.SaveAs(RepertoireStatistiques & "\Temp.xlsx")
             FichierTemp = New SpreadsheetLight.SLDocument(RepertoireStatistiques & "\Temp.xlsx")
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical, "Eclats")

@@ -276,6 +276,7 @@ Module Module4
             End If
         Catch
             MsgBox(LibelleErreurTitre & vbCrLf & NomFichierShx & vbCrLf & LibelleErreur1 & vbCrLf & vbCrLf & LibelleErreur2, MsgBoxStyle.Exclamation, "Eclats")
+            Writer.Close()
             Exit Sub
         End Try
 
@@ -293,6 +294,8 @@ Module Module4
             End If
         Catch
             MsgBox(LibelleErreurTitre & vbCrLf & NomFichierDbf & vbCrLf & LibelleErreur1 & vbCrLf & vbCrLf & LibelleErreur2, MsgBoxStyle.Exclamation, "Eclats")
+            Writer.Close()
+            WriterShx.Close()
             Exit Sub
         End Try
 
@@ -406,9 +409,10 @@ Module Module4
                 Valeur = TabDbf(PositionVarCode, i)
                 RecValue = "**" & Valeur
                 ' Each new code is appended to TempStr1 with a "**" prefix. A code counts as new
-                ' only when InStr does not find its prefixed form there, and Numero becomes the
-                ' number of records the writing loop will produce.
-                If InStr(1, TempStr1, RecValue) <= 0 Then
+                ' only when InStr does not find its prefixed form, followed by "**" or the end,
+                ' there (so A is not taken for a part of AB), and Numero becomes the number of
+                ' records the writing loop will produce.
+                If InStr(1, TempStr1 & "**", RecValue & "**") <= 0 Then
                     Numero += 1
                     TempStr1 += RecValue
                 End If
@@ -428,11 +432,11 @@ Module Module4
         ' this gives 7 * 32 + 32 + 1 = 257. CShort raises an exception above 1020 variables.
         WriterDbf.Write(LongueurEntete)
 
-        ' Longueur max du code
+        ' Longueur max du code, en octets UTF-8 comme les enregistrements
         Longueur = 0
         For j = 1 To NombreEnregistrementsDBF
             Valeur = TabDbf(PositionVarCode, j)
-            LongueurVar = Len(Valeur)
+            LongueurVar = Encoding.UTF8.GetByteCount(Valeur)
             Longueur = Math.Max(Longueur, LongueurVar)
         Next
 
@@ -490,7 +494,7 @@ Module Module4
         TempBytes4dbf = New Byte(3) {}
         WriterDbf.Write(TempBytes4dbf)
 
-        ' The field width is the longest code in characters. A width above 255 makes the Byte
+        ' The field width is the longest code in UTF-8 bytes. A width above 255 makes the Byte
         ' conversion raise an OverflowException.
         CaractereDbf = CType(Longueur, Byte)
         WriterDbf.Write(CaractereDbf)
@@ -634,7 +638,7 @@ Module Module4
             ' This duplicate test must stay identical to the one in the counting pass. That pass's
             ' Numero is written as the dBase record count and used to patch both file lengths, so
             ' it has to equal the number of records written here.
-            If Form6.CheckBox1.Checked = False OrElse InStr(1, TempStr1, RecValue) <= 0 Then
+            If Form6.CheckBox1.Checked = False OrElse InStr(1, TempStr1 & "**", RecValue & "**") <= 0 Then
 
                 NumeroEnreg += 1
                 TempStr1 = TempStr1 + RecValue

@@ -492,9 +492,9 @@ Module Module5
                 Form7.Label8.Text = Renseignement & " " & RechercheResource("T0223") & " " & Lg.ToString & " / " & nLignesStats.ToString
                 Application.DoEvents()
             End If
-            For Col = 1 To nColonnes
-                ' Column Col takes its type from list item Col - 1, so nColonnes must not exceed
-                ' the ListView item count. Row 1 is styled too.
+            For Col = 1 To Math.Min(nColonnes, Form7.ListView1.Items.Count)
+                ' Column Col takes its type from list item Col - 1. The list stops at the first
+                ' blank header, and the columns after it keep their style. Row 1 is styled too.
                 Dim CouleurDeFond = Form7.ListView1.Items(Col - 1).BackColor()
                 Style = FichierStats.GetCellStyle(Lg, Col)
                 Select Case CouleurDeFond
@@ -526,11 +526,11 @@ Module Module5
         Dim CptBlancs As Integer = 0
         Dim CptColonne As Integer = 0
         ' 16384 columns and 1048576 rows are the worksheet limits of the format. The scan stops
-        ' after 10 consecutive blanks and counts only non-empty cells, so gaps lower the result:
-        ' headers in columns 1, 2 and 4 give nCols = 3.
+        ' after 10 consecutive blanks and gives the last non-empty cell found: headers in columns
+        ' 1, 2 and 4 give nCols = 4.
         For Colonne = 1 To 16384
             If FichierExcel.GetCellValueAsString(1, Colonne) <> "" Then
-                CptColonne += 1
+                CptColonne = Colonne
                 CptBlancs = 0
             Else
                 CptBlancs += 1
@@ -542,7 +542,7 @@ Module Module5
         Dim Ligne As Integer = 0
         For Lg = 1 To 1048576
             If FichierExcel.GetCellValueAsString(Lg, 1) <> "" Then
-                Ligne += 1
+                Ligne = Lg
                 CptVide = 0
             Else
                 CptVide += 1
@@ -561,7 +561,7 @@ Module Module5
         Dim FichierSource As New SLDocument(Infile)
         Dim FichierDestination As New SLDocument
         ' A new SLDocument starts with a default sheet named "Sheet1". The delete is repeated on
-        ' the saved file at the end.
+        ' the saved file at the end, unless a source sheet of that name was copied into it.
         FichierDestination.DeleteWorksheet("Sheet1")
         Dim nLignes, nCols As Integer
         Dim StyleCellule
@@ -571,7 +571,7 @@ Module Module5
         For Each N As String In SheetName
             Form7.Label8.Text = RechercheResource("T0224") & " «" & N & "»"
             Application.DoEvents()
-            FichierDestination.AddWorksheet(N)
+            If Not FichierDestination.AddWorksheet(N) Then FichierDestination.SelectWorksheet(N)
             FichierSource.SelectWorksheet(N)
             Excel_nCols_nLignes(nLignes, nCols, FichierSource)
             ' Index 0 is unused. Widths are read before the copy and applied after the sheet is
@@ -622,7 +622,7 @@ Module Module5
         FichierDestination.SaveAs(Outfile)
         FichierSource.CloseWithoutSaving()
         Dim FichierPourDelete As New SLDocument(Outfile)
-        FichierPourDelete.DeleteWorksheet("Sheet1")
+        If Not SheetName.Exists(Function(Nom) String.Compare(Nom, "Sheet1", True) = 0) Then FichierPourDelete.DeleteWorksheet("Sheet1")
         FichierPourDelete.SaveAs(Outfile)
     End Sub
 

@@ -82,10 +82,11 @@ Public Class Form1Tests
     End Sub
 
     Private Function CodesCommunes() As String
-        ' The first code row is the only one of region 11.
-        Return Classeur("codes.xlsx", "Communes", "CODGEO;DEP;REG;PMUN",
-                        "75056;75;11;2000", "01001;01;84;100", "01002;01;84;300", "01003;01;84;50",
-                        "13055;13;93;800", "13001;13;93;200")
+        ' The first code row is the only one of region 11. The code column comes last, after a
+        ' column without a header.
+        Return Classeur("codes.xlsx", "Communes", "DEP;;REG;PMUN;CODGEO",
+                        "75;;11;2000;75056", "01;;84;100;01001", "01;;84;300;01002", "01;;84;50;01003",
+                        "13;;93;800;13055", "13;;93;200;13001")
     End Function
 
     ''' <summary>Column 1 of rows 2.. of the workbook's first sheet.</summary>
@@ -131,15 +132,19 @@ Public Class Form1Tests
         Next
     End Sub
 
+    ''' <summary>
+    ''' LIBGEO is moved to column 2 and renamed NOM, and the two columns whose header holds the
+    ''' T0054 word are dropped, before REG is chosen.
+    ''' </summary>
     <Fact>
     Public Sub Tache03EcritUnClasseurParModaliteDUneColonneDeLaFeuille()
         OuvrirForm1(False, False)
         FichierStatistiques = Classeur("stats03.xlsx", "Donnees",
-                                       "CODGEO;NOM;REG;POPULATION;TAUXCHOM",
-                                       "01001;Ambérieu;84;100;10",
-                                       "75056;Paris;11;2000;8",
-                                       "01002;Ambronay;84;300;20",
-                                       "13055;Marseille;93;800;12")
+                                       "CODGEO;REG;" & RechercheResource("T0054") & "_2023;LIBGEO;" & RechercheResource("T0054") & "_2024;POPULATION;TAUXCHOM",
+                                       "01001;84;x;Ambérieu;x;100;10",
+                                       "75056;11;x;Paris;x;2000;8",
+                                       "01002;84;x;Ambronay;x;300;20",
+                                       "13055;93;x;Marseille;x;800;12")
         RepertoireStatistiques = Dossier
         ListeFeuillesStatistiques()
         F.ListBox3.SelectedIndex = 0
@@ -152,6 +157,7 @@ Public Class Form1Tests
 
         Assert.Equal({"75056"}, CodesLus("REG_11_.xlsx"))
         Assert.Equal({"01001", "01002"}, CodesLus("REG_84_.xlsx"))
+        Assert.Equal({"CODGEO", "NOM", "REG", "POPULATION_Q_"}, Enumerable.Range(1, 4).Select(Function(c) New SLDocument(Path.Combine(Dossier, "REG_84_.xlsx")).GetCellValueAsString(1, c)))
         Assert.True(File.Exists(Path.Combine(Dossier, "REG_84_.txt")))
         Assert.False(File.Exists(Path.Combine(Dossier, "REG_93_.xlsx")))
     End Sub

@@ -180,26 +180,27 @@ Public Class Form4Form6Tests
     End Sub
 
     ''' <summary>
-    ''' CheckBox1 keeps the first point of each code; the record count and the file lengths in the
-    ''' headers are then those of the points written.
+    ''' CheckBox1 keeps the first point of each code, D beside D4; the record count and the file
+    ''' lengths in the headers are then those of the points written. The code field is as wide as
+    ''' the longest code in bytes, BÉ taking three.
     ''' </summary>
     <Fact>
     Public Sub UnSeulPointParCode()
         Dim d = Dossier()
         Dossiers(d, "points")
-        File.WriteAllText(Path.Combine(d, "points.txt"), Texte)
+        File.WriteAllText(Path.Combine(d, "points.txt"), Texte & vbLf & "D;Dee;657000;6867000" & vbLf & "BÉ;Bee;658000;6868000")
         F6.RadioButton2.Checked = True
         VersShapefileFichierTXTLire(Path.Combine(d, "points.txt"))
         Creer("CODE", True)
 
         Dim Shp = Path.Combine(d, "sortie", "CODE.shp"), Shx = Path.Combine(d, "sortie", "CODE.shx")
-        Assert.Equal({652000.5, 6862000.25, 653000, 6863000.125, 656000.75, 6866000}, LirePoints(Shp))
-        Assert.Equal({"A1", "B2", "D4"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "_CODE"))
+        Assert.Equal({652000.5, 6862000.25, 653000, 6863000.125, 656000.75, 6866000, 657000, 6867000, 658000, 6868000}, LirePoints(Shp))
+        Assert.Equal({"A1", "B2", "D4", "D", "BÉ"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "_CODE"))
         For Each f In {Shp, Shx}
             Dim b = File.ReadAllBytes(f)
             Assert.Equal(b.Length \ 2, (CInt(b(24)) << 24) Or (CInt(b(25)) << 16) Or (CInt(b(26)) << 8) Or b(27))
         Next
-        Assert.Equal(100 + 3 * 8, New FileInfo(Shx).Length)
+        Assert.Equal(100 + 5 * 8, New FileInfo(Shx).Length)
     End Sub
 
     ''' <summary>The "other" separator is the one typed in Form6; a first line of values is kept as a record.</summary>

@@ -53,14 +53,19 @@ Public Class Form7Form8Tests
     <Fact>
     Public Sub Tache04TypeLesColonnesColorieEtRelitLesTypes()
         Dim Chemin = Path.Combine(NouveauDossier("t04"), "stats.xlsx")
+        ' A first sheet named like a new workbook's, then the sheet to type.
         Dim Doc As New SLDocument()
-        Doc.RenameWorksheet(SLDocument.DefaultFirstSheetName, "Feuil1")
+        Doc.SetCellValue(1, 1, "NOM") : Doc.SetCellValue(2, 1, "Bourg")
+        Doc.AddWorksheet("Feuil1")
         Dim Entetes = {"CODE", "POP", "TAUX", "AUTRE"}
         For c = 0 To 3
             Doc.SetCellValue(1, c + 1, Entetes(c))
         Next
         Doc.SetCellValue(2, 1, "01001") : Doc.SetCellValue(2, 2, 776.0) : Doc.SetCellValue(2, 3, 3.5) : Doc.SetCellValue(2, 4, 1.5)
         Doc.SetCellValue(3, 1, "01002") : Doc.SetCellValue(3, 2, 2.5) : Doc.SetCellValue(3, 3, -1.25) : Doc.SetCellValue(3, 4, 2.0)
+        ' A row without a code and a column after a blank header.
+        Doc.SetCellValue(4, 2, 5.0) : Doc.SetCellValue(5, 1, "01004")
+        Doc.SetCellValue(1, 6, "NOTE") : Doc.SetCellValue(2, 6, "n1")
         Doc.SaveAs(Chemin)
 
         ' SelectDataAtyper: the chosen file, its document and its sheets in ListBox2.
@@ -89,8 +94,12 @@ Public Class Form7Form8Tests
         ExcelCopyFile(Chemin, Chemin)
 
         Using Classeur As New XLWorkbook(Chemin)
-            Assert.Equal({"Feuil1"}, Classeur.Worksheets.Select(Function(w) w.Name))
-            Dim Feuille = Classeur.Worksheet(1)
+            Assert.Equal({"Feuil1", "Sheet1"}, Classeur.Worksheets.Select(Function(w) w.Name).OrderBy(Function(n) n))
+            Assert.Equal("Bourg", Classeur.Worksheet("Sheet1").Cell(2, 1).GetText())
+            Dim Feuille = Classeur.Worksheet("Feuil1")
+            Assert.Equal(5.0, Feuille.Cell(4, 2).GetDouble())
+            Assert.Equal("01004", Feuille.Cell(5, 1).GetText())
+            Assert.Equal("n1", Feuille.Cell(2, 6).GetText())
             Assert.Equal({"CODE_N_", "POP_Q_", "TAUX_R_", "AUTRE"}, Enumerable.Range(1, 4).Select(Function(c) Feuille.Cell(1, c).GetString()))
             For c = 1 To 3
                 Assert.Equal(Types(c - 1).Item2.ToArgb(), Feuille.Cell(2, c).Style.Fill.BackgroundColor.Color.ToArgb())

@@ -22,7 +22,8 @@ Public Class SpreadsheetTests
         Dim nLignes, nCols As Integer
         Module5.Excel_nCols_nLignes(nLignes, nCols, Relu)
         Assert.Equal(5, nLignes)
-        Assert.Equal(3, nCols)
+        ' The last header, past the blank third column.
+        Assert.Equal(4, nCols)
         Assert.Equal("500", Relu.GetCellValueAsString(5, 4))
         File.Delete(Chemin)
     End Sub
