@@ -306,6 +306,7 @@ Public Class Form0
             Application.DoEvents()
         Catch ex As Exception
             MsgBox(RechercheResource("T0131") & vbNewLine & vbNewLine & ex.Message.ToString & vbNewLine & vbNewLine & RechercheResource("T0063"), vbCritical, "Eclats")
+            DejaLuDBF = False
             RecoderSHP = False
             Form3.Hide()
             Form3.Dispose()

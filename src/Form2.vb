@@ -145,10 +145,10 @@ Public Class Form2
         tablogr = IO.Directory.GetFiles(LibraryName)
         For i = 0 To tablogr.Length - 1
             NomTotalFileIn = tablogr(i).ToString
-            Ext = Path.GetExtension(NomTotalFileIn)
-            If UCase(Ext) <> ".GPKG" And UCase(Ext) <> ".GEOJSON" Then
+            If UCase(Path.GetExtension(NomTotalFileIn)) <> ".GPKG" And UCase(Path.GetExtension(NomTotalFileIn)) <> ".GEOJSON" Then
                 Continue For
             End If
+            Ext = Path.GetExtension(NomTotalFileIn)
             NomFileIn = Path.GetFileNameWithoutExtension(NomTotalFileIn)
             ' Each GeoPackage gets its own folder next to it, while every GeoJSON goes into one
             ' shared folder. For C:\Data\roads.gpkg the output is C:\Data\roadsExport_Shapefiles.
@@ -229,8 +229,8 @@ Public Class Form2
             MsgBox(RechercheResource("T0241") & vbNewLine & vbNewLine & RechercheResource("T0242") & vbNewLine & vbNewLine & RechercheResource("T0283") & vbNewLine & vbNewLine & RechercheResource("T0284"), MsgBoxStyle.Exclamation, "Eclats")
             GoTo 150
         End If
-        ' Ext still holds the extension of the last file scanned, and that value selects the
-        ' summary text.
+        ' Ext still holds the extension of the last GeoPackage or GeoJSON file scanned, and that
+        ' value selects the summary text.
         Select Case UCase(Ext)
             Case ".GPKG"
                 MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0238") & II.ToString & vbNewLine & CheminNomNouveauFichier, MsgBoxStyle.Information, "Eclats")

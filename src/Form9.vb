@@ -184,17 +184,20 @@ Public Class Form9
         Repertoire2 = Trim(Repertoire2)
 
         Try
-            ' Deleting earlier output keeps old files out of the count made after conversion. If
-            ' the folder does not exist yet, the error is ignored.
-            Directory.Delete(Repertoire2, True)
-        Catch
-            'Rien à faire : on continue
-        End Try
-
-        Try
+            ' Deleting earlier output keeps old files out of the count made after conversion. A
+            ' folder that does not exist yet is no error; one that cannot be emptied or made stops
+            ' the run.
+            If Directory.Exists(Repertoire2) Then Directory.Delete(Repertoire2, True)
             Directory.CreateDirectory(Repertoire2)
-        Catch
-            'Rien à faire
+        Catch ex As Exception
+            MsgBox(ex.Message + vbCrLf & vbCrLf & RechercheResource("T0063"), MsgBoxStyle.Critical, "Eclats")
+            Me.Hide()
+            Me.Dispose()
+            Application.DoEvents()
+
+            Form0.Show()
+            Application.DoEvents()
+            Exit Sub
         End Try
 
 

@@ -109,6 +109,7 @@ Module ImporterSHP
                             Try
                                 tr = New IO.StreamReader(Repertoire & "\" & NomCourtFichierEntree & ".cpg", System.Text.Encoding.Default)
                                 EncodageDBF = tr.ReadToEnd
+                                tr.Close()
                                 EncodageDBF = UCase(EncodageDBF)
                             Catch ex As Exception
                             End Try
@@ -230,6 +231,7 @@ Module ImporterSHP
                     Try
                         tr = New IO.StreamReader(Repertoire & "\" & NomCourtFichierEntree & ".cpg", System.Text.Encoding.Default)
                         EncodageDBF = tr.ReadToEnd
+                        tr.Close()
                         EncodageDBF = UCase(EncodageDBF)
                     Catch ex As Exception
                     End Try
@@ -391,7 +393,7 @@ Module ImporterSHP
         FileStreamDBF.Close()
 
         Dim TexteEntree As String
-        TexteEntree = New IO.StreamReader(FichierDbf, System.Text.Encoding.Default).ReadToEnd
+        TexteEntree = File.ReadAllText(FichierDbf, System.Text.Encoding.Default)
 
         AdresseVarDbf = 33
         NombreDeVariablesDbf = 0
@@ -807,7 +809,7 @@ SuiteNomCalque3:
                     SHPShapeTypeIndiqué = "8 MultiPoint"
                 Case 11 '(PointZ)
                     SHPShapeTypeIndiqué = "11 PointZ"
-                Case 13, 25 'Valeurs traitées : 13 (polyline Z), 25 (polygon M)
+                Case 13, 15, 25 'Valeurs traitées : 13 (polyline Z), 15 (polygon Z), 25 (polygon M)
                     ' Lecture (40 octets)
                     BinaryReaderSHP.ReadBytes(32)
                     nLignesAssociees = BinaryReaderSHP.ReadInt32 ' Nombre de parties
@@ -932,7 +934,7 @@ SuiteNomCalque3:
         SHPShapeTypeIndiqué = ""
 
         Select Case ShapeType
-            Case 1, 3, 5, 13, 25 'Valeurs traitées : 1 (Point), 3 (polyline), 5 (polygon), 13 (polyline Z), 25 (polygon M)
+            Case 1, 3, 5, 13, 15, 25 'Valeurs traitées : 1 (Point), 3 (polyline), 5 (polygon), 13 (polyline Z), 15 (polygon Z), 25 (polygon M)
                 NumCalquesAI = NumCalquesAI + 1
                 ReDim Preserve FondAI(NumCalquesAI)
                 ReDim Preserve FondCoordGeo(NumCalquesAI)
@@ -971,7 +973,7 @@ SuiteNomCalque3:
                 NomCalques5 = NomCalques5 & ".L"
                 FondAI(NumCalquesAI).NomCalque = NomCalques5
                 FondCoordGeo(NumCalquesAI).NomCalque = NomCalques5
-            Case 5, 25
+            Case 5, 15, 25
                 NomCalques5 = NomCalques5 & ".S"
                 FondAI(NumCalquesAI).NomCalque = NomCalques5
                 FondCoordGeo(NumCalquesAI).NomCalque = NomCalques5
@@ -1041,9 +1043,9 @@ SuiteNomCalque3:
 
         NbExtremmesHorsLimites = 0
         If XminTousCalques < -180 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
-        If YminTousCalques < -180 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
+        If YminTousCalques < -90 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
         If XmaxTousCalques > 180 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
-        If YmaxTousCalques > 180 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
+        If YmaxTousCalques > 90 Then NbExtremmesHorsLimites = NbExtremmesHorsLimites + 1
 
 AfficherChoixProjection:
 
@@ -1116,7 +1118,7 @@ AfficherChoixProjection:
         Dim IndiceErreur As Long
         IndiceErreur = 0
         If XcentreT >= -180 And XcentreT <= 180 Then Else IndiceErreur = 1
-        If YcentreT >= -180 And YcentreT <= 180 Then Else IndiceErreur = 1
+        If YcentreT >= -90 And YcentreT <= 90 Then Else IndiceErreur = 1
 
         If IndiceErreur = 1 Then
             Beep()
@@ -1308,9 +1310,9 @@ TraitementFinOK:
                     Next
 
                     If TemoinIden = True Then
-                        If IndiceMaximum(IndiceVerifiant) < nPtsPoly Then
-                            IndiceMaximum(IndiceVerifiant) = nPtsPoly
-                            NumPolyIndiceMaximum(IndiceVerifiant) = NumPoly
+                        If IndiceMaximum(i) < nPtsPoly Then
+                            IndiceMaximum(i) = nPtsPoly
+                            NumPolyIndiceMaximum(i) = NumPoly
                         End If
                     Else
                         IndiceVerifiant = IndiceVerifiant + 1
@@ -1518,6 +1520,8 @@ NextJ5:
         For NumCalque5 = 1 To NumCalquesAI
 
             NbTotalCouche5 = FondAI(NumCalque5).nPolygones
+            ' A layer with no shape read has nothing to number.
+            If NbTotalCouche5 = 0 Then Continue For
 
             FondAI(NumCalque5).FondPolygone(1).NumSegment = 1
             FondAI(NumCalque5).FondPolygone(1).Iden = FondAI(NumCalque5).FondPolygone(1).Iden & "-1"

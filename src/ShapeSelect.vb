@@ -45,6 +45,8 @@ Module ShapeSelect
         For Each toutesLesCouvShp In toutesLesCouvsShp
 
             Form3.ListBox1.Items.Clear()
+            ' LireDBF refills the list only when DejaLuDBF is False.
+            DejaLuDBF = False
             Form3.CheckedListBox1.Items.Clear()
 
             Form3.Label2.Enabled = True
@@ -92,7 +94,7 @@ Module ShapeSelect
                 ' upper-cased, is taken as the encoding name.
                 If ExisteFichierCpg = True Then
                     Try
-                        EncodageDBF = New StreamReader(NomFichierCpg, System.Text.Encoding.Default).ReadToEnd()
+                        EncodageDBF = File.ReadAllText(NomFichierCpg, System.Text.Encoding.Default)
                         EncodageDBF = UCase(EncodageDBF)
                     Catch ex As Exception
                     End Try
@@ -238,7 +240,7 @@ Module ShapeSelect
         ' The whole file is decoded as one string and walked with Mid, so the character positions
         ' below match byte offsets only while each byte decodes to one character, as with a
         ' single-byte ANSI code page.
-        MonDbf = New StreamReader(FichierDbf, System.Text.Encoding.Default).ReadToEnd()
+        MonDbf = File.ReadAllText(FichierDbf, System.Text.Encoding.Default)
 
         ' Field descriptors are 32 bytes each and start at byte offset 32, which is Mid position
         ' 33.
@@ -407,7 +409,7 @@ Module ShapeSelect
 
         ' Encoding.ASCII decodes every byte above 127 as "?", so accented names and values read
         ' here lose those characters.
-        MonDbf = New StreamReader(FichierDbf, System.Text.Encoding.ASCII).ReadToEnd()
+        MonDbf = File.ReadAllText(FichierDbf, System.Text.Encoding.ASCII)
 
         DebutLigneTitre = 33
         NombreDeVariablesDbf = 0
@@ -1242,7 +1244,7 @@ NextValue:
                 Case """", "/", "\", "*", "?", "<", ">", "|", ":"
                     carNomFichier = ""
 
-                Case "À", "Á", "Â", "Ã", "Ä", "ÅÆ"   '326:Ã - 327:Ä - 328:Å - 329:Æ
+                Case "À", "Á", "Â", "Ã", "Ä", "Å", "Æ"   '326:Ã - 327:Ä - 328:Å - 329:Æ
 
                     carNomFichier = "A"
 
@@ -1499,11 +1501,9 @@ NextValue:
 
         ' Sorting on the whole line puts the lines of one MULTI group next to each other, which
         ' the group count and the group loop rely on. Descending order moves the empty slot 0 to
-        ' the end, where the shrink below removes it.
+        ' the end, so the nLignesCodes lines are LignesCodes(0) to LignesCodes(nLignesCodes - 1).
         Array.Sort(LignesCodes)
         Array.Reverse(LignesCodes)
-
-        nLignesCodes = nLignesCodes - 1
 
         ReDim Preserve LignesCodes(0 To nLignesCodes)
 
@@ -1520,7 +1520,7 @@ NextValue:
 
         For n = 1 To nLignesCodes
 
-            MaLigneCodes = LignesCodes(n)
+            MaLigneCodes = LignesCodes(n - 1)
 
             Select Case YaMulti
 
@@ -1662,7 +1662,7 @@ NextValue:
                     Dim nCodeMultiSuivant As Long = 0
                     For j = i To nLignesCodes
                         If ListeMulti(j) <> ValeurCodeMulti Then nCodeMultiSuivant = j - 1
-                        If j = nLignesCodes Then nCodeMultiSuivant = j
+                        If j = nLignesCodes And nCodeMultiSuivant = 0 Then nCodeMultiSuivant = j
                         iMemorise = j
                         If nCodeMultiSuivant > 0 Then Exit For
                     Next
@@ -1862,6 +1862,8 @@ NextValue:
         For Each toutesLesCouvShp In toutesLesCouvsShp
 
             Form3.ListBox1.Items.Clear()
+            ' LireDBF refills the list only when DejaLuDBF is False.
+            DejaLuDBF = False
             Form3.CheckedListBox1.Items.Clear()
 
             Application.DoEvents()
@@ -1886,7 +1888,7 @@ NextValue:
                 EncodageDBF = "DEFAULT"
                 If ExisteFichierCpg = True Then
                     Try
-                        EncodageDBF = New StreamReader(NomFichierCpg, System.Text.Encoding.Default).ReadToEnd()
+                        EncodageDBF = File.ReadAllText(NomFichierCpg, System.Text.Encoding.Default)
                         EncodageDBF = UCase(EncodageDBF)
                     Catch ex As Exception
                     End Try
@@ -2015,7 +2017,7 @@ NextValue:
 
         If ExisteFich = True Then
             Try
-                EncodageDBF = New StreamReader(NomFichierCPg, System.Text.Encoding.Default).ReadToEnd()
+                EncodageDBF = File.ReadAllText(NomFichierCPg, System.Text.Encoding.Default)
                 EncodageDBF = UCase(EncodageDBF)
             Catch ex As Exception
             End Try

@@ -82,11 +82,11 @@ Public Class Form1Tests
     End Sub
 
     Private Function CodesCommunes() As String
-        ' The first code row is the only one of region 11. The code column comes last, after a
-        ' column without a header.
-        Return Classeur("codes.xlsx", "Communes", "DEP;;REG;PMUN;CODGEO",
-                        "75;;11;2000;75056", "01;;84;100;01001", "01;;84;300;01002", "01;;84;50;01003",
-                        "13;;93;800;13055", "13;;93;200;13001")
+        ' The first code row is the only one of region 11. A column without a header comes before
+        ' REG and PMUN.
+        Return Classeur("codes.xlsx", "Communes", "CODGEO;DEP;;REG;PMUN",
+                        "75056;75;;11;2000", "01001;01;;84;100", "01002;01;;84;300", "01003;01;;84;50",
+                        "13055;13;;93;800", "13001;13;;93;200")
     End Function
 
     ''' <summary>Column 1 of rows 2.. of the workbook's first sheet.</summary>
