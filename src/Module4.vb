@@ -409,9 +409,9 @@ Module Module4
                 Valeur = TabDbf(PositionVarCode, i)
                 RecValue = "**" & Valeur
                 ' Each new code is appended to TempStr1 with a "**" prefix. A code counts as new
-                ' only when InStr does not find its prefixed form, followed by "**" or the end,
-                ' there (so A is not taken for a part of AB), and Numero becomes the number of
-                ' records the writing loop will produce.
+                ' only when InStr does not find it there between two "**" marks, the end closing
+                ' the last code, so that A is not taken for a part of AB. Numero becomes the number
+                ' of records the writing loop will produce.
                 If InStr(1, TempStr1 & "**", RecValue & "**") <= 0 Then
                     Numero += 1
                     TempStr1 += RecValue
