@@ -191,12 +191,8 @@ Public Class Form9
             Directory.CreateDirectory(Repertoire2)
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf & vbCrLf & RechercheResource("T0063"), MsgBoxStyle.Critical, "Eclats")
-            Me.Hide()
-            Me.Dispose()
-            Application.DoEvents()
-
-            Form0.Show()
-            Application.DoEvents()
+            ' Back to Form0 as the quit button does.
+            Button2_Click(sender, e)
             Exit Sub
         End Try
 
