@@ -119,8 +119,8 @@ Module ShapeLecture
             BinaryReaderDbf.Close()
         End Try
 
-        ' The list is filled only on the first read. DejaLuDBF must be reset before it can be
-        ' refreshed. Empty names are stored back as "X".
+        ' The list is filled only on the first read made while Form3 is shown. DejaLuDBF must be
+        ' reset before it can be refreshed. Empty names are stored back as "X".
         If DejaLuDBF = False Then
             If Form3.Visible = True Then
                 Form3.ListBox1.Items.Clear()
@@ -129,9 +129,8 @@ Module ShapeLecture
                    if NomVarDbf(k)="" then NomVarDbf(k) = "X"
                    Form3.ListBox1.Items.Add(NomVarDbf(k))
                 Next
+                DejaLuDBF = True
             End If
-
-            DejaLuDBF = True
         End If
     End Sub
     Public sub LireCPG (NomFichierCpg As String, byRef EncodageDBF As String)

@@ -11,6 +11,8 @@ Public Class Form3Tests
         Dim Dossier = NouveauDossier()
         EcrireShapefile(Dossier, "communes")
         Dim F3 = PreparerForm3(False)
+        ' Une tâche précédente (12, 15) a lu un .dbf, Form3 caché.
+        LireDBF(Dossier & "\communes.dbf", "UTF-8")
         F3.Panel4.Hide()
         F3.Show()
         F3.Panel1.Visible = True
