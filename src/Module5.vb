@@ -541,7 +541,8 @@ Module Module5
         Dim CptVide As Integer = 0
         Dim Ligne As Integer = 0
         For Lg = 1 To 1048576
-            If FichierExcel.GetCellValueAsString(Lg, 1) <> "" Then
+            ' A row counts when one of its cells under a header is filled, the first one or not.
+            If Enumerable.Range(1, Math.Max(nCols, 1)).Any(Function(Col) FichierExcel.GetCellValueAsString(Lg, Col) <> "") Then
                 Ligne = Lg
                 CptVide = 0
             Else

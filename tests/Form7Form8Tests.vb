@@ -63,8 +63,8 @@ Public Class Form7Form8Tests
         Next
         Doc.SetCellValue(2, 1, "01001") : Doc.SetCellValue(2, 2, 776.0) : Doc.SetCellValue(2, 3, 3.5) : Doc.SetCellValue(2, 4, 1.5)
         Doc.SetCellValue(3, 1, "01002") : Doc.SetCellValue(3, 2, 2.5) : Doc.SetCellValue(3, 3, -1.25) : Doc.SetCellValue(3, 4, 2.0)
-        ' A row without a code and a column after a blank header.
-        Doc.SetCellValue(4, 2, 5.0) : Doc.SetCellValue(5, 1, "01004")
+        ' Rows without a code, the last one too, and a column after a blank header.
+        Doc.SetCellValue(4, 2, 5.0) : Doc.SetCellValue(5, 1, "01004") : Doc.SetCellValue(6, 3, 7.5)
         Doc.SetCellValue(1, 6, "NOTE") : Doc.SetCellValue(2, 6, "n1")
         Doc.SaveAs(Chemin)
 
@@ -99,6 +99,7 @@ Public Class Form7Form8Tests
             Dim Feuille = Classeur.Worksheet("Feuil1")
             Assert.Equal(5.0, Feuille.Cell(4, 2).GetDouble())
             Assert.Equal("01004", Feuille.Cell(5, 1).GetText())
+            Assert.Equal(7.5, Feuille.Cell(6, 3).GetDouble())
             Assert.Equal("n1", Feuille.Cell(2, 6).GetText())
             Assert.Equal({"CODE_N_", "POP_Q_", "TAUX_R_", "AUTRE"}, Enumerable.Range(1, 4).Select(Function(c) Feuille.Cell(1, c).GetString()))
             For c = 1 To 3
