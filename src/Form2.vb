@@ -92,7 +92,6 @@ Public Class Form2
         Dim LibraryName As String
         Dim Folder, Folder0 As Windows.Forms.FolderBrowserDialog
         Dim CheminNomNouveauFichier As String
-        Dim NomNouveauFichier As String
         Dim NomTotalFileIn As String
         Dim NomFileIn As String
         Dim DossierFileOut As String
@@ -104,7 +103,6 @@ Public Class Form2
         Dim i As Integer
         Dim Cvex As Process
         Dim CheminNomNouveauFichierGpkg, CheminNomNouveauFichierGeoJson, ChPourArgs As String
-        Dim Message As String
         Dim GeoJsonName As String
         Dim CheminSHP As String
 

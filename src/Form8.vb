@@ -567,7 +567,6 @@ Public Class Form8
         Dim ListeStr2 As New List(Of String)
         Dim CodeSurListBox As String
         Dim i, valeur As Long
-        Dim Trouve As Object
         Dim NbEnregistrements As Long
         Dim Pointeur As Long
 
@@ -576,7 +575,7 @@ Public Class Form8
 
         NbEnregistrements = (Encoding.GetEncodings.Length) - 1
 
-        Dim RechercheEncodage, RechercheEncodage2, RechercheEncodage3 As String
+        Dim RechercheEncodage, RechercheEncodage2 As String
         Dim Valeur2 As Integer
 
         For i = 0 To NbEnregistrements
@@ -644,18 +643,13 @@ Public Class Form8
 
     Private Sub LireDicoVariablesDBF(EncodageDBF As String)
 
-        Dim Trouve As Object
         Dim ValeurEnChiffres As Long
 
         Dim Chaine1 As String
         Dim Chaine2 As String
-        Dim Chaine3 As String
-        Dim Chaine4 As String
-        Dim NomVar As String
         Dim ContenuDeLaChaine As String
         Dim Chaine8 As String
         Dim Chaine10 As String
-        Dim TypeDeVar As String
         Dim Bytes As Byte()
 
         ' The field arrays are 1-based and index 0 is never filled. NombreDeVariablesDbf ends

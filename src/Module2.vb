@@ -303,7 +303,7 @@ Partial Module Module2
         Dim MsgResultat3 As String = RechercheResource("T0129")        'Ou vous n'avez pas les droits en lecture pour le répertoire
         Dim MsgResultat4 As String = RechercheResource("T0225")
         Dim NomFichier As String
-        Dim Extension1 As String, AvantDernierPoint As Long, Extension2 As String
+        Dim Extension1 As String, AvantDernierPoint As Long
 
         Dim TestFichier As Object = New System.IO.DirectoryInfo(DossierBaseCarto).GetFiles()
         NumBaseCarto = 0
