@@ -8,14 +8,14 @@ Public Class Form0
 
         TraitementEnCours = Button1.Text
 
-        Dim Degre As Long
+        Dim PositionCrochet As Long
         ' InStr is 1-based and returns 0 when there is no "[", so the whole text is kept then.
         ' Otherwise Mid keeps what precedes the bracket, trailing space included: "13. Recodage
         ' ... shapefile [ caractères ... ]" becomes "13. Recodage ... shapefile ". The text is the
         ' resource loaded in Form0_Load, not the designer text.
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -101,10 +101,10 @@ Public Class Form0
 
         TraitementEnCours = Button4.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -122,10 +122,10 @@ Public Class Form0
 
         TraitementEnCours = Button6.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -150,10 +150,10 @@ Public Class Form0
 
         TraitementEnCours = Button13.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -192,10 +192,10 @@ Public Class Form0
 
         TraitementEnCours = Button16.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -271,11 +271,11 @@ Public Class Form0
 
         TraitementEnCours = Button5.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
 
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -397,10 +397,10 @@ Public Class Form0
 
         TraitementEnCours = Button14.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -434,10 +434,10 @@ Public Class Form0
 
         TraitementEnCours = Button11.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -457,10 +457,10 @@ Public Class Form0
 
         TraitementEnCours = Button12.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try
@@ -478,10 +478,10 @@ Public Class Form0
 
         TraitementEnCours = Button17.Text
 
-        Dim Degre As Long
-        Degre = InStr(1, TraitementEnCours, "[")
-        If Degre > 0 Then
-            TraitementEnCours = Mid(TraitementEnCours, 1, Degre - 1)
+        Dim PositionCrochet As Long
+        PositionCrochet = InStr(1, TraitementEnCours, "[")
+        If PositionCrochet > 0 Then
+            TraitementEnCours = Mid(TraitementEnCours, 1, PositionCrochet - 1)
         End If
 
         Try

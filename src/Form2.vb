@@ -4,27 +4,27 @@ Imports System.Threading
 Public Class Form2
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Arg As String
-        Dim LibraryName As String
-        Dim II As Long
+        Dim TitreDeuxLignes As String
+        Dim PositionCoupure As Long
         Dim Lang As String
         Try
             Arg = "ogr2ogr --version"
-            Dim Cvex As New Process
-            LibraryName = ""
+            Dim ProcessusVersion As New Process
+            TitreDeuxLignes = ""
 
-            Cvex.StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
-            Cvex.StartInfo.UseShellExecute = False
-            Cvex.StartInfo.CreateNoWindow = True
-            Cvex.StartInfo.Arguments = Arg
-            Cvex.StartInfo.RedirectStandardOutput = True
-            Cvex.Start()
+            ProcessusVersion.StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
+            ProcessusVersion.StartInfo.UseShellExecute = False
+            ProcessusVersion.StartInfo.CreateNoWindow = True
+            ProcessusVersion.StartInfo.Arguments = Arg
+            ProcessusVersion.StartInfo.RedirectStandardOutput = True
+            ProcessusVersion.Start()
             ' Output is read to the end before WaitForExit so a full output pipe cannot stall the
             ' child process. If the executable cannot start, the Catch shows the unknown-version
             ' text instead.
-            Label1.Text = "Version : " & Cvex.StandardOutput.ReadToEnd
-            Cvex.WaitForExit()
-            Cvex.Close()
-            Cvex = Nothing
+            Label1.Text = "Version : " & ProcessusVersion.StandardOutput.ReadToEnd
+            ProcessusVersion.WaitForExit()
+            ProcessusVersion.Close()
+            ProcessusVersion = Nothing
         Catch
             Label1.Text = "Version inconnue"
         End Try
@@ -37,9 +37,9 @@ Public Class Form2
         ' Splits the title into two lines at the first space after the midpoint. For "aaa bb cc
         ' dd" (length 12) the search starts at 6, finds the space at 7, and gives "aaa bb" and "
         ' cc dd".
-        II = InStr(CInt(Len(TraitementEnCours) / 2), TraitementEnCours, " ") - 1
-        LibraryName = Mid(TraitementEnCours, 1, II) & vbNewLine & Mid(TraitementEnCours, II + 1)
-        Label9.Text = LibraryName
+        PositionCoupure = InStr(CInt(Len(TraitementEnCours) / 2), TraitementEnCours, " ") - 1
+        TitreDeuxLignes = Mid(TraitementEnCours, 1, PositionCoupure) & vbNewLine & Mid(TraitementEnCours, PositionCoupure + 1)
+        Label9.Text = TitreDeuxLignes
         ' Label9 is AutoSize, so its width follows the new text; this keeps its right edge on the
         ' panel's right edge.
         Label9.Left = Panel1.Width - Label9.Width
@@ -88,22 +88,21 @@ Public Class Form2
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim Ext As String
-        Dim II As Long
-        Dim LibraryName As String
+        Dim NbFichiersCrees As Long
+        Dim DossierChoisi As String
         Dim Folder, Folder0 As Windows.Forms.FolderBrowserDialog
         Dim CheminNomNouveauFichier As String
         Dim NomTotalFileIn As String
         Dim NomFileIn As String
         Dim DossierFileOut As String
         Dim NomFullFileOut As String
-        Dim AppliAEcrire As String
         Dim ChainePourArgs As String
         Dim TestExistDirectory As Boolean
-        Dim tablogr As String()
+        Dim FichiersDossier As String()
         Dim i As Integer
-        Dim Cvex As Process
+        Dim ProcessusVersShp As Process
         Dim CheminNomNouveauFichierGpkg, CheminNomNouveauFichierGeoJson, ChPourArgs As String
-        Dim GeoJsonName As String
+        Dim DossierGeoJson As String
         Dim CheminSHP As String
 
         ' Both buttons stay hidden until the dialog closes, so a second conversion cannot start
@@ -115,7 +114,7 @@ Public Class Form2
         If TypeConversionGPKG = "ShapefilesVersGpkg" Or TypeConversionGPKG = "ShapefilesVersGeoJson" Then
             GoTo 100
         End If
-        LibraryName = ""
+        DossierChoisi = ""
         Folder = New Windows.Forms.FolderBrowserDialog
         With Folder
             .ShowNewFolderButton = False
@@ -123,7 +122,7 @@ Public Class Form2
             .Description = RechercheResource("T0236")
         End With
         If Folder.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            LibraryName = Folder.SelectedPath
+            DossierChoisi = Folder.SelectedPath
         Else
             MsgBox(RechercheResource("T0240") & vbNewLine & vbNewLine & RechercheResource("T0063"), MsgBoxStyle.Critical, "Eclats")
             Me.Hide()
@@ -134,15 +133,14 @@ Public Class Form2
             Exit Sub
         End If
         TestExistDirectory = False
-        II = 0
+        NbFichiersCrees = 0
         ChainePourArgs = ""
         CheminNomNouveauFichier = ""
-        AppliAEcrire = ""
         Ext = ""
         ' Only files directly in the chosen folder are scanned; subfolders are not.
-        tablogr = IO.Directory.GetFiles(LibraryName)
-        For i = 0 To tablogr.Length - 1
-            NomTotalFileIn = tablogr(i).ToString
+        FichiersDossier = IO.Directory.GetFiles(DossierChoisi)
+        For i = 0 To FichiersDossier.Length - 1
+            NomTotalFileIn = FichiersDossier(i).ToString
             If UCase(Path.GetExtension(NomTotalFileIn)) <> ".GPKG" And UCase(Path.GetExtension(NomTotalFileIn)) <> ".GEOJSON" Then
                 Continue For
             End If
@@ -186,9 +184,9 @@ Public Class Form2
 
             ' Each conversion waits for ogr2ogr to exit, so files are processed one at a time.
             ' Success is judged by whether the output exists, not by the exit code.
-            Cvex = New Process
+            ProcessusVersShp = New Process
             Try
-                With Cvex
+                With ProcessusVersShp
                     .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
                     .StartInfo.UseShellExecute = False
                     .StartInfo.CreateNoWindow = True
@@ -200,12 +198,12 @@ Public Class Form2
                     Select Case UCase(Ext)
                         Case ".GPKG"
                             If Directory.Exists(DossierFileOut) Then
-                                II += 1
+                                NbFichiersCrees += 1
                                 CheminNomNouveauFichier += DossierFileOut & vbNewLine
                             End If
                         Case ".GEOJSON"
                             If File.Exists(NomFullFileOut) Then
-                                II += 1
+                                NbFichiersCrees += 1
                                 CheminNomNouveauFichier += NomFullFileOut & vbNewLine
                             End If
 
@@ -221,9 +219,9 @@ Public Class Form2
                 Exit Sub
             End Try
         Next
-        ' II counts only outputs that were found on disk, so zero means nothing was produced, even
+        ' NbFichiersCrees counts only outputs that were found on disk, so zero means nothing was produced, even
         ' if GeoJSON or GeoPackage files were present.
-        If II = 0 Then
+        If NbFichiersCrees = 0 Then
             MsgBox(RechercheResource("T0241") & vbNewLine & vbNewLine & RechercheResource("T0242") & vbNewLine & vbNewLine & RechercheResource("T0283") & vbNewLine & vbNewLine & RechercheResource("T0284"), MsgBoxStyle.Exclamation, "Eclats")
             GoTo 150
         End If
@@ -231,13 +229,13 @@ Public Class Form2
         ' value selects the summary text.
         Select Case UCase(Ext)
             Case ".GPKG"
-                MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0238") & II.ToString & vbNewLine & CheminNomNouveauFichier, MsgBoxStyle.Information, "Eclats")
+                MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0238") & NbFichiersCrees.ToString & vbNewLine & CheminNomNouveauFichier, MsgBoxStyle.Information, "Eclats")
             Case ".GEOJSON"
-                MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0289") & II.ToString & vbNewLine & CheminNomNouveauFichier, MsgBoxStyle.Information, "Eclats")
+                MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0289") & NbFichiersCrees.ToString & vbNewLine & CheminNomNouveauFichier, MsgBoxStyle.Information, "Eclats")
         End Select
         GoTo 150
 100:
-        LibraryName = ""
+        DossierChoisi = ""
         Folder0 = New Windows.Forms.FolderBrowserDialog
         With Folder0
             .ShowNewFolderButton = False
@@ -245,7 +243,7 @@ Public Class Form2
             .Description = RechercheResource("T0278")
         End With
         If Folder0.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            LibraryName = Folder0.SelectedPath
+            DossierChoisi = Folder0.SelectedPath
         Else
             MsgBox(RechercheResource("T0240") & vbNewLine & vbNewLine & RechercheResource("T0063"), MsgBoxStyle.Critical, "Eclats")
             Me.Hide()
@@ -266,14 +264,14 @@ Public Class Form2
         End If
 
 250:
-        Dim Cvex1 As Process
-        Cvex1 = New Process
+        Dim ProcessusVersGpkg As Process
+        ProcessusVersGpkg = New Process
         Try
-            With Cvex1
+            With ProcessusVersGpkg
                 ' The whole folder is passed as the source, so ogr2ogr reads the Shapefiles in it
                 ' into a single Export_GPKG.gpkg inside that same folder.
-                CheminNomNouveauFichierGpkg = LibraryName & "\" & "Export_GPKG" & ".gpkg"
-                ChPourArgs = " -f " & Chr(34) & "GPKG" & Chr(34) & " " & Chr(34) & CheminNomNouveauFichierGpkg & Chr(34) & " " & Chr(34) & LibraryName & Chr(34)
+                CheminNomNouveauFichierGpkg = DossierChoisi & "\" & "Export_GPKG" & ".gpkg"
+                ChPourArgs = " -f " & Chr(34) & "GPKG" & Chr(34) & " " & Chr(34) & CheminNomNouveauFichierGpkg & Chr(34) & " " & Chr(34) & DossierChoisi & Chr(34)
                 .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
                 .StartInfo.UseShellExecute = False
                 .StartInfo.CreateNoWindow = True
@@ -301,18 +299,18 @@ Public Class Form2
 300:
         ' The GeoJSON folder is deleted and recreated on every run, so exports from earlier runs
         ' are removed. Errors from either step are ignored.
-        GeoJsonName = LibraryName & "\" & "Export_GeoJson"
+        DossierGeoJson = DossierChoisi & "\" & "Export_GeoJson"
         Try
-            Directory.Delete(GeoJsonName, True)
+            Directory.Delete(DossierGeoJson, True)
         Catch
         End Try
         Try
             ' Création du répertoire GeoJson
-            Directory.CreateDirectory(GeoJsonName)
+            Directory.CreateDirectory(DossierGeoJson)
         Catch
         End Try
         ' Only .shp files are converted, each to a .geojson file of the same base name.
-        For Each NomTotalFileIn In Directory.GetFiles(LibraryName)
+        For Each NomTotalFileIn In Directory.GetFiles(DossierChoisi)
             NomFileIn = ""
             Ext = ""
             NomFileIn = Path.GetFileNameWithoutExtension(NomTotalFileIn)
@@ -321,11 +319,10 @@ Public Class Form2
             If UCase(Ext) <> ".SHP" Then
                 Continue For
             End If
-            CheminNomNouveauFichierGeoJson = GeoJsonName & "\" & NomFileIn & ".geojson"
-            Dim Cvex3 As New Process
+            CheminNomNouveauFichierGeoJson = DossierGeoJson & "\" & NomFileIn & ".geojson"
+            Dim ProcessusVersGeoJson As New Process
             Try
-                With Cvex3
-                    AppliAEcrire = ""
+                With ProcessusVersGeoJson
                     ChainePourArgs = ""
                     ChainePourArgs = " -f " & Chr(34) & "GEOJSON" & Chr(34) & " " & Chr(34) & CheminNomNouveauFichierGeoJson & Chr(34) & " " & Chr(34) & NomTotalFileIn & Chr(34)
                     .StartInfo.FileName = Application.StartupPath & "\GDAL\bin\ogr2ogr.exe"
@@ -348,7 +345,7 @@ Public Class Form2
                 End
             End Try
         Next
-        MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0288") & vbNewLine & GeoJsonName & vbNewLine, MsgBoxStyle.Information, "Eclats")  ' Résumé final
+        MsgBox(RechercheResource("T0237") & vbNewLine & vbNewLine & RechercheResource("T0288") & vbNewLine & DossierGeoJson & vbNewLine, MsgBoxStyle.Information, "Eclats")  ' Résumé final
 
 150:
 

@@ -88,25 +88,25 @@ Public Class Form8
         End If
 
         RepertoireTexte = Path.GetDirectoryName(FichierAOuvrir)
-        Dim FileInfo = New DirectoryInfo(RepertoireTexte)
-        Dim VarFichiersDansDossier = FileInfo.GetFiles()
-        Dim VarFichierAtraiter, NomFichier, Extension As String
+        Dim InfoDossier = New DirectoryInfo(RepertoireTexte)
+        Dim VarFichiersDansDossier = InfoDossier.GetFiles()
+        Dim ExtensionFichier, NomFichier, Extension As String
         Dim RefFichier As Object
         Extension = UCase(Path.GetExtension(FichierAOuvrir))
 
         For Each RefFichier In VarFichiersDansDossier
             NomFichier = RefFichier.name
             NomFichier = Replace(NomFichier, "\\", "\")
-            VarFichierAtraiter = UCase(Path.GetExtension(RefFichier.name))
+            ExtensionFichier = UCase(Path.GetExtension(RefFichier.name))
             If ConversionDBF Then
-                If VarFichierAtraiter = ".TXT" Or VarFichierAtraiter = ".XLSX" Then
+                If ExtensionFichier = ".TXT" Or ExtensionFichier = ".XLSX" Then
                     Try
                         File.Delete(RepertoireTexte & "\" & NomFichier)
                     Catch
                     End Try
                 End If
             Else
-                If VarFichierAtraiter = ".XLSX" Then
+                If ExtensionFichier = ".XLSX" Then
                     Try
                         File.Delete(RepertoireTexte & "\" & NomFichier)
                     Catch
@@ -120,9 +120,9 @@ Public Class Form8
         Dim car As String
 
         car = TextBox2.Text
-        Dim lena As Long
-        lena = Len(car)
-        If lena <= 0 Or lena > 31 Then
+        Dim LongueurNom As Long
+        LongueurNom = Len(car)
+        If LongueurNom <= 0 Or LongueurNom > 31 Then
             Beep()
             TextBox2.BackColor = Color.Red
             TextBox2.Text = RechercheResource("T0194")
@@ -134,17 +134,16 @@ Public Class Form8
             Exit Sub
         End If
 
-        Dim ContenuTexte As String
+        Dim Caractere As String
         Dim i As Long
 
-        ContenuTexte = 0
-        For i = 1 To lena
-            ContenuTexte = Mid(car, i, 1)
-            Select Case ContenuTexte
+        For i = 1 To LongueurNom
+            Caractere = Mid(car, i, 1)
+            Select Case Caractere
                 Case "<", ">", ":", Chr(34), "|", "?", "*", ".", "/", "\", "[", "]", "(", ")", "@"
                     Beep()
                     TextBox2.BackColor = Color.Red
-                    TextBox2.Text = RechercheResource("T0195") & " " & ContenuTexte
+                    TextBox2.Text = RechercheResource("T0195") & " " & Caractere
                     Application.DoEvents()
                     Threading.Thread.Sleep(1000)
                     TextBox2.Text = ""
@@ -155,8 +154,8 @@ Public Class Form8
         Next
 
         car = TextBox3.Text
-        lena = Len(car)
-        If lena <= 0 Then
+        LongueurNom = Len(car)
+        If LongueurNom <= 0 Then
             Beep()
             TextBox3.BackColor = Color.Red
             TextBox3.Text = RechercheResource("T0194")
@@ -168,14 +167,13 @@ Public Class Form8
             Exit Sub
         End If
 
-        ContenuTexte = 0
-        For i = 1 To lena
-            ContenuTexte = Mid(car, i, 1)
-            Select Case ContenuTexte
+        For i = 1 To LongueurNom
+            Caractere = Mid(car, i, 1)
+            Select Case Caractere
                 Case "<", ">", ":", Chr(34), "|", "?", "*", ".", "/", "\", "(", ")", "@"
                     Beep()
                     TextBox3.BackColor = Color.Red
-                    TextBox3.Text = RechercheResource("T0195") & " " & ContenuTexte
+                    TextBox3.Text = RechercheResource("T0195") & " " & Caractere
                     Application.DoEvents()
                     Threading.Thread.Sleep(1000)
                     TextBox3.Text = ""
@@ -203,7 +201,7 @@ Public Class Form8
             Dim ListeNomFichiers As New List(Of String)
             Dim ListeNomTabs As New List(Of String)
             Dim InfosFichiers As String
-            Dim NomFichier, VarFichierAtraiter, Extension As String
+            Dim NomFichier, ExtensionFichier, Extension As String
             Dim NbFichiersAConvertir As Long
             InfosFichiers = ""
 
@@ -221,8 +219,8 @@ Public Class Form8
                 For Each RefFichier In filesList
                     NomFichier = RefFichier.name
                     NomFichier = Replace(NomFichier, "\\", "\")
-                    VarFichierAtraiter = UCase(Path.GetExtension(RefFichier.name))
-                    If VarFichierAtraiter = ".DBF" Then
+                    ExtensionFichier = UCase(Path.GetExtension(RefFichier.name))
+                    If ExtensionFichier = ".DBF" Then
                         ' FichierAOuvrir is the input for ConvertirDbf2Txt and is overwritten for
                         ' each file. After the loop it holds the last file found.
                         FichierAOuvrir = RepertoireTexte & "\" & NomFichier
@@ -257,8 +255,8 @@ Public Class Form8
                 For Each RefFichier In filesList
                     NomFichier = RefFichier.name
                     NomFichier = Replace(NomFichier, "\\", "\")
-                    VarFichierAtraiter = UCase(Path.GetExtension(RefFichier.name))
-                    If VarFichierAtraiter = ".TXT" Then
+                    ExtensionFichier = UCase(Path.GetExtension(RefFichier.name))
+                    If ExtensionFichier = ".TXT" Then
                         FichierAOuvrir = RepertoireTexte & "\" & NomFichier
                         NbFichiersAConvertir = NbFichiersAConvertir + 1
                         Label1.Text = RechercheResource("T0276") & vbCrLf & RechercheResource("T0215") & ": " & NomFichier
@@ -367,10 +365,10 @@ Public Class Form8
 
             CheckedListBox1.SelectionMode = SelectionMode.One
 
-            Dim Delimiteur As String = Chr(9)
+            Dim Delimiteur As String = vbTab
 
             If RadioButton3.Checked = True Then
-                Delimiteur = Chr(9)
+                Delimiteur = vbTab
             End If
 
             If RadioButton1.Checked = True Then
@@ -386,22 +384,22 @@ Public Class Form8
             End If
 
             If TextBox1.Text = "" Then
-                TextBox1.Text = Chr(9)
+                TextBox1.Text = vbTab
             End If
 
             If RadioButton5.Checked = True Then
                 Delimiteur = TextBox1.Text
             End If
 
-            Dim CodeSurListBox, VariableTemporaire As String
-            Dim CrAupArobase As Object
+            Dim CodeSurListBox, LigneEntete As String
+            Dim PositionEspace As Object
             Dim CodeSurListBoxEnInteger As Integer
 
             ' The encoding code is the text before the first space. "00000" becomes 0 and is then
             ' replaced by Encoding.Default.
             CodeSurListBox = ListBox1.Items(ListBox1.SelectedIndex)
-            CrAupArobase = InStr(1, CodeSurListBox, " ")
-            CodeSurListBox = Mid(CodeSurListBox, 1, CrAupArobase - 1)
+            PositionEspace = InStr(1, CodeSurListBox, " ")
+            CodeSurListBox = Mid(CodeSurListBox, 1, PositionEspace - 1)
             CodeSurListBoxEnInteger = Val(CodeSurListBox)
 
             Dim EncodageCsv As Encoding = Nothing
@@ -413,21 +411,21 @@ Public Class Form8
             ' Only the first line is read. Its fields become the list of columns; an empty file
             ' gives one empty column.
             Using objreader = New StreamReader(FichierAOuvrir, EncodageCsv)
-                VariableTemporaire = If(objreader.ReadLine(), "")
-                Dim VarEntier1Txt As String() = VariableTemporaire.Split(CChar(Delimiteur))
+                LigneEntete = If(objreader.ReadLine(), "")
+                Dim NomsColonnes As String() = LigneEntete.Split(CChar(Delimiteur))
 
                 Dim limite As Long
                 Dim i As Long
-                limite = UBound(VarEntier1Txt)
+                limite = UBound(NomsColonnes)
                 CheckedListBox1.Items.Clear()
 
                 For i = 0 To limite
                     ' Empty header cells are shown as "X". The same rule applies to empty values
                     ' in the DBF preview.
-                    If VarEntier1Txt(i) = "" Then
-                        VarEntier1Txt(i) = "X"
+                    If NomsColonnes(i) = "" Then
+                        NomsColonnes(i) = "X"
                     End If
-                    CheckedListBox1.Items.Add(VarEntier1Txt(i))
+                    CheckedListBox1.Items.Add(NomsColonnes(i))
                 Next
 
             End Using
@@ -444,10 +442,10 @@ Public Class Form8
             CheckedListBox1.SelectionMode = SelectionMode.None
             EncodageDBF = ListBox1.SelectedItem
 
-            Dim CrAupArobase As Object
-            CrAupArobase = InStr(1, EncodageDBF, " ")
+            Dim PositionEspace As Object
+            PositionEspace = InStr(1, EncodageDBF, " ")
             ' Keeps only the code, so "1252 <name>" becomes "1252".
-            EncodageDBF = Mid(EncodageDBF, 1, CrAupArobase - 1)
+            EncodageDBF = Mid(EncodageDBF, 1, PositionEspace - 1)
 
             LireDicoVariablesDBF(EncodageDBF)
             TextBox2.Text = Path.GetFileNameWithoutExtension(FichierAOuvrir)
@@ -494,11 +492,11 @@ Public Class Form8
         e.DrawBackground()
 
         Dim CodeSurListBox As String
-        Dim CrAupArobase As Long
+        Dim PositionEspace As Long
 
         CodeSurListBox = ListBox1.Items(e.Index)
-        CrAupArobase = InStr(1, CodeSurListBox, " ")
-        CodeSurListBox = Mid(CodeSurListBox, 1, CrAupArobase - 1)
+        PositionEspace = InStr(1, CodeSurListBox, " ")
+        CodeSurListBox = Mid(CodeSurListBox, 1, PositionEspace - 1)
 
         If CodeSurListBox = "00000" Or CodeSurListBox = "1252" Or CodeSurListBox = "12000" Or CodeSurListBox = "65001" Then
             e.Graphics.DrawString(ListBox1.Items(e.Index).ToString(), e.Font, Brushes.ForestGreen, New PointF(e.Bounds.X, e.Bounds.Y))
@@ -566,27 +564,27 @@ Public Class Form8
         Dim ListeStr As New List(Of String)
         Dim ListeStr2 As New List(Of String)
         Dim CodeSurListBox As String
-        Dim i, valeur As Long
-        Dim NbEnregistrements As Long
+        Dim i, PositionEspace As Long
+        Dim DernierIndexEncodage As Long
         Dim Pointeur As Long
 
         CodeSurListBox = "00000" & " " & RechercheResource("T0254")
         ListeStr.Add(CodeSurListBox)
 
-        NbEnregistrements = (Encoding.GetEncodings.Length) - 1
+        DernierIndexEncodage = (Encoding.GetEncodings.Length) - 1
 
-        Dim RechercheEncodage, RechercheEncodage2 As String
-        Dim Valeur2 As Integer
+        Dim NomEncodage, CodeEncodage As String
+        Dim NumeroEncodage As Integer
 
-        For i = 0 To NbEnregistrements
-            RechercheEncodage = Encoding.GetEncodings()(i).DisplayName.ToString
-            Valeur2 = Encoding.GetEncodings()(i).CodePage
-            RechercheEncodage2 = Valeur2.ToString
+        For i = 0 To DernierIndexEncodage
+            NomEncodage = Encoding.GetEncodings()(i).DisplayName.ToString
+            NumeroEncodage = Encoding.GetEncodings()(i).CodePage
+            CodeEncodage = NumeroEncodage.ToString
 
-            If RechercheEncodage2 = "12000" Or RechercheEncodage2 = "1252" Or RechercheEncodage2 = "65001" Then
-                ListeStr.Add(RechercheEncodage2 & " " & RechercheEncodage)
+            If CodeEncodage = "12000" Or CodeEncodage = "1252" Or CodeEncodage = "65001" Then
+                ListeStr.Add(CodeEncodage & " " & NomEncodage)
             Else
-                ListeStr2.Add(RechercheEncodage2 & " " & RechercheEncodage)
+                ListeStr2.Add(CodeEncodage & " " & NomEncodage)
             End If
         Next i
 
@@ -610,15 +608,15 @@ Public Class Form8
             ListBox1.Items.Add(CodeSurListBox)
         Next
 
-        Dim T(0 To ((NbEnregistrements) + 1)) As Long
+        Dim T(0 To ((DernierIndexEncodage) + 1)) As Long
         Dim Code, CodeEnInteger As String
         Pointeur = -1
         For Each Element As Object In ListBox1.Items
             Pointeur = Pointeur + 1
             ' Every list item has the form "<code> <name>", and all parsers take the text before
             ' the first space. An item without a space makes Mid get a length of -1.
-            valeur = InStr(1, Element, " ")
-            Code = Mid(Element, 1, valeur - 1)
+            PositionEspace = InStr(1, Element, " ")
+            Code = Mid(Element, 1, PositionEspace - 1)
             CodeEnInteger = Val(Code)
             T(Pointeur) = CodeEnInteger
         Next
@@ -643,12 +641,12 @@ Public Class Form8
 
     Private Sub LireDicoVariablesDBF(EncodageDBF As String)
 
-        Dim ValeurEnChiffres As Long
+        Dim NombreEnregistrements As Long
 
         Dim Chaine1 As String
-        Dim Chaine2 As String
+        Dim NomChamp As String
         Dim ContenuDeLaChaine As String
-        Dim Chaine8 As String
+        Dim LigneEntete As String
         Dim Chaine10 As String
         Dim Bytes As Byte()
 
@@ -668,7 +666,7 @@ Public Class Form8
         ' Bytes 4 to 7 of the dBase header hold the record count as a 32-bit little-endian
         ' integer. The file is then reopened so that reading starts again at offset 0.
         myBinaryReader.BaseStream.Seek(4, SeekOrigin.Begin)
-        ValeurEnChiffres = myBinaryReader.ReadInt32()
+        NombreEnregistrements = myBinaryReader.ReadInt32()
         myBinaryReader.Dispose()
         myFileStream.Close()
         myFileStream.Dispose()
@@ -682,8 +680,8 @@ Public Class Form8
             ' here, 1 length byte, then 15 chars (16 + 1 + 15 = 32).
             Chaine1 = New String(myBinaryReader.ReadChars(32))
             NombreDeVariablesDbf = 0
-            Dim [Decimal] As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
-            Chaine8 = ""
+            Dim SeparateurDecimal As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            LigneEntete = ""
             Do
                 Chaine1 = New String(myBinaryReader.ReadChars(16))
                 NombreDeVariablesDbf = NombreDeVariablesDbf + 1
@@ -691,20 +689,20 @@ Public Class Form8
                 ReDim Preserve TypeVarDbf(0 To NombreDeVariablesDbf)
                 ReDim Preserve LongueurVarDbf(0 To NombreDeVariablesDbf)
                 ' The name is the first 11 bytes of the descriptor and the type letter is the 12th.
-                Chaine2 = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(Chaine1, 1, 11)))
-                Chaine2 = NettoyerNomVarDBF(Chaine2)
-                NomVarDbf(NombreDeVariablesDbf) = Chaine2
+                NomChamp = DecoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(Chaine1, 1, 11)))
+                NomChamp = NettoyerNomVarDBF(NomChamp)
+                NomVarDbf(NombreDeVariablesDbf) = NomChamp
                 TypeVarDbf(NombreDeVariablesDbf) = Mid(Chaine1, 12, 1)
 
                 If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
-                    Select Case UCase(Chaine2)
+                    Select Case UCase(NomChamp)
                         Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
-                            Chaine8 = Chaine8 & Chaine2 & Chr(9)
+                            LigneEntete = LigneEntete & NomChamp & vbTab
                         Case Else
-                            Chaine8 = Chaine8 & Chaine2 & "_N_" & Chr(9)
+                            LigneEntete = LigneEntete & NomChamp & "_N_" & vbTab
                     End Select
                 Else
-                    Chaine8 = Chaine8 & Chaine2 & Chr(9)
+                    LigneEntete = LigneEntete & NomChamp & vbTab
                 End If
 
                 Bytes = myBinaryReader.ReadBytes(1)
@@ -721,7 +719,7 @@ Public Class Form8
 
             Chaine10 = RechercheResource("T0261")
 
-            For i As Long = 1 To ValeurEnChiffres
+            For i As Long = 1 To NombreEnregistrements
 
                 Chaine1 = Chaine10 & i.ToString & " ----------------------------------------------------"
 
@@ -740,7 +738,7 @@ Public Class Form8
                     ContenuDeLaChaine = ""
 
                     EncodageDBF = UCase(EncodageDBF)
-                    ContenuDeLaChaine = EncoderDBF(EncodageDBF, Bytes)
+                    ContenuDeLaChaine = DecoderDBF(EncodageDBF, Bytes)
                     ContenuDeLaChaine = LTrim(ContenuDeLaChaine)
                     ContenuDeLaChaine = RTrim(ContenuDeLaChaine)
                     ContenuDeLaChaine = Replace(ContenuDeLaChaine, Chr(0), "")
@@ -749,7 +747,7 @@ Public Class Form8
                     If TypeVarDbf(j) = "N" Then
                         ' Numeric fields are stored with "." as the decimal point. Under a culture
                         ' using "," the value "12.5" is shown as "12,5".
-                        Chaine1 = Replace(ContenuDeLaChaine, ".", [Decimal])
+                        Chaine1 = Replace(ContenuDeLaChaine, ".", SeparateurDecimal)
                     Else
                         Chaine1 = ContenuDeLaChaine
                     End If

@@ -22,8 +22,8 @@ Public Class Form9
         Dim Commande As String
         Try
             Commande = "ogr2ogr --version"
-            Dim NosinfoOgr2Ogr = New Process
-            With NosinfoOgr2Ogr
+            Dim ProcessusVersion = New Process
+            With ProcessusVersion
                 .StartInfo.FileName = Application.StartupPath + "\GDAL\bin\ogr2ogr.exe"
                 .StartInfo.UseShellExecute = False
                 .StartInfo.CreateNoWindow = True
@@ -178,17 +178,17 @@ Public Class Form9
             ShapeReference = Mid(ShapeReference, 1, pos - 1)
         End If
 
-        Dim Repertoire2 As String = Repertoire + "\EPSG_" + ShapeReference
+        Dim RepertoireSortie As String = Repertoire + "\EPSG_" + ShapeReference
         ' Trim removes that trailing space, e.g. "C:\Cartes\EPSG_4326 " becomes
         ' "C:\Cartes\EPSG_4326", so the folder name ends with the code.
-        Repertoire2 = Trim(Repertoire2)
+        RepertoireSortie = Trim(RepertoireSortie)
 
         Try
             ' Deleting earlier output keeps old files out of the count made after conversion. A
             ' folder that does not exist yet is no error; one that cannot be emptied or made stops
             ' the run.
-            If Directory.Exists(Repertoire2) Then Directory.Delete(Repertoire2, True)
-            Directory.CreateDirectory(Repertoire2)
+            If Directory.Exists(RepertoireSortie) Then Directory.Delete(RepertoireSortie, True)
+            Directory.CreateDirectory(RepertoireSortie)
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf & vbCrLf & RechercheResource("T0063"), MsgBoxStyle.Critical, "Eclats")
             ' Back to Form0 as the quit button does.
@@ -208,7 +208,7 @@ Public Class Form9
                 'on a trouvé un fichier Shape
                 NbreShapeAvant = NbreShapeAvant + 1
                 NomShapeAvant = Path.GetFileNameWithoutExtension(NomFichier)
-                NomShapeApres = Repertoire2 + "\" + NomShapeAvant + ".shp"
+                NomShapeApres = RepertoireSortie + "\" + NomShapeAvant + ".shp"
 
                 OptionConv = " -f ""ESRI Shapefile"" "
 
@@ -269,8 +269,8 @@ Public Class Form9
         Next
 
         Dim NbreShapeApres As Long = 0
-        Dim ListeFichierShape2 As String() = Directory.GetFiles(Repertoire2)
-        For Each FichierShape In ListeFichierShape2
+        Dim ListeFichierShapeSortie As String() = Directory.GetFiles(RepertoireSortie)
+        For Each FichierShape In ListeFichierShapeSortie
             NomFichier = FichierShape.ToString
             If UCase(Path.GetExtension(NomFichier)) = ".SHP" Then
                 'on a trouvé un fichier Shape
@@ -280,7 +280,7 @@ Public Class Form9
 
         'on a fini de convertir des fichiers SHP et on réalise le contrôle des résultats obtenus
 
-        Dim diff As Long = CLng(NbreShapeApres) - CLng(NbreShapeAvant)
+        Dim diff As Long = NbreShapeApres - NbreShapeAvant
 
         Select Case diff
             ' Every file found has a converted counterpart, including the case where no .shp file
@@ -288,14 +288,14 @@ Public Class Form9
             Case 0
                 'on n'a pas trouvé de fichier SHP et on affiche un message à l'utilisateur
                 ShapeReference = RechercheResource("T0241") + vbCrLf + vbCrLf
-                ShapeReference = ShapeReference + CStr(NbreShapeApres) + " " + RechercheResource("T0296") + " : " + vbCrLf + Repertoire2
+                ShapeReference = ShapeReference + CStr(NbreShapeApres) + " " + RechercheResource("T0296") + " : " + vbCrLf + RepertoireSortie
                 MsgBox(ShapeReference, MsgBoxStyle.Information, "Eclats")
 
             Case Is < 0
                 'qu'est-ce qui ne va pas?
                 ShapeReference = RechercheResource("T0241") + vbCrLf + vbCrLf
                 ShapeReference = ShapeReference + CStr(Abs(diff)) + " " + RechercheResource("T0297") + " : " + vbCrLf + Repertoire + vbCrLf + vbCrLf
-                ShapeReference = ShapeReference + RechercheResource("T0298") + " : " + Repertoire2
+                ShapeReference = ShapeReference + RechercheResource("T0298") + " : " + RepertoireSortie
                 MsgBox(ShapeReference, MsgBoxStyle.Exclamation, "Eclats")
 
         End Select

@@ -94,14 +94,14 @@ Partial Module Module3
         Dim Colonnes() As String
         Dim i, j As Long
         Dim NewWorkBook As Boolean
-        Dim NomInterval As String
+        Dim TexteMessage As String
         Dim ExtensionAOuvrir As String
         Dim NombreColonnes As Long
         Dim ColonneEnTexte() As Boolean
         Dim SeparateurDecimal As String
         Dim encodage As Encoding
         Dim PageDeCodes As String
-        Dim Dialecte As String
+        Dim FichierTemporaireAttendu As String
         Dim Fichiers As Object
         Dim Element As Object
         Dim NombreElementsCheckListBox As Long
@@ -178,7 +178,7 @@ Partial Module Module3
         Separateur = ""
         If Form8.RadioButton1.Checked = True Then Separateur = ","
         If Form8.RadioButton2.Checked = True Then Separateur = ";"
-        If Form8.RadioButton3.Checked = True Then Separateur = ChrW(&H9)
+        If Form8.RadioButton3.Checked = True Then Separateur = vbTab
         If Form8.RadioButton4.Checked = True Then Separateur = " "
         If Form8.RadioButton5.Checked = True Then Separateur = Form8.TextBox1.Text
 
@@ -238,9 +238,9 @@ Partial Module Module3
 
                     'Cas ou il existe une erreur dans le fichier d'entrée (pas de séparateur trouvé, un seul champ)
                     If NombreColonnes <= 0 Then
-                        NomInterval = RechercheResource("T0216") & vbCrLf & FichierTexteEntree & vbCrLf & RechercheResource("T0218") & vbCrLf & vbCrLf
-                        NomInterval = NomInterval & RechercheResource("T0217")
-                        MsgBox(NomInterval, MsgBoxStyle.Exclamation, "Eclats")
+                        TexteMessage = RechercheResource("T0216") & vbCrLf & FichierTexteEntree & vbCrLf & RechercheResource("T0218") & vbCrLf & vbCrLf
+                        TexteMessage = TexteMessage & RechercheResource("T0217")
+                        MsgBox(TexteMessage, MsgBoxStyle.Exclamation, "Eclats")
                         Try
                             SR.Close() : SR.Dispose()
                             SW.Close() : SW.Dispose()
@@ -310,8 +310,8 @@ Partial Module Module3
                 'affichage d'un message d'information
                 Try
                     'création du fichier XLSX
-                    NomInterval = RechercheResource("T0271")
-                    FichierExcelSortie = NomInterval & ".xlsx"
+                    TexteMessage = RechercheResource("T0271")
+                    FichierExcelSortie = TexteMessage & ".xlsx"
                     FichierExcelSortie = RepertoireTexte & "\" & FichierExcelSortie
                     FichierExcelSortie = Replace(FichierExcelSortie, "\\", "\")
 
@@ -371,12 +371,12 @@ Partial Module Module3
 
                         NouveauDoc.ImportText(FichierTexteTemporaireEntree, "A1", Options)
                         Try
-                            Dialecte = RepertoireTexte & "\temp.txt"
-                            Dialecte = Replace(Dialecte, "\\", "\")
-                            If FichierTexteTemporaireEntree = Dialecte Then
+                            FichierTemporaireAttendu = RepertoireTexte & "\temp.txt"
+                            FichierTemporaireAttendu = Replace(FichierTemporaireAttendu, "\\", "\")
+                            If FichierTexteTemporaireEntree = FichierTemporaireAttendu Then
                                 ' The temporary file is deleted only when its path is the expected
                                 ' temp.txt.
-                                Call File.Delete(Dialecte)
+                                Call File.Delete(FichierTemporaireAttendu)
                             End If
                         Catch
                             'laisser le fichier dans le répertoire: ce n'est pas grave
@@ -400,10 +400,10 @@ Partial Module Module3
                     'enregistrer le fichier xlsx
                     NouveauDoc.SaveAs(FichierExcelSortie)
                 Catch ex As Exception
-                    NomInterval = RechercheResource("T0131") & vbCrLf
-                    NomInterval = NomInterval & ex.Message & vbCrLf & vbCrLf
-                    NomInterval = NomInterval & RechercheResource("T0158")
-                    MsgBox(NomInterval, MsgBoxStyle.Critical, "Eclats")
+                    TexteMessage = RechercheResource("T0131") & vbCrLf
+                    TexteMessage = TexteMessage & ex.Message & vbCrLf & vbCrLf
+                    TexteMessage = TexteMessage & RechercheResource("T0158")
+                    MsgBox(TexteMessage, MsgBoxStyle.Critical, "Eclats")
                 End Try
             End If
 PassageSuivant:
@@ -415,27 +415,27 @@ PassageSuivant:
         If File.Exists(FichierTexteTemporaireEntree) Then File.Delete(FichierTexteTemporaireEntree)
         ' An empty list of names means no file was converted, so a different message is shown.
         If NomsFichiers <> "" Then
-            NomInterval = RechercheResource("T0211") & vbCrLf & NomsFichiers & vbCrLf & vbCrLf
+            TexteMessage = RechercheResource("T0211") & vbCrLf & NomsFichiers & vbCrLf & vbCrLf
             If NombreFichiersTraites <= 5 Then
                 ' All files share one workbook, so the last output path names it.
-                NomInterval = NomInterval & RechercheResource("T0212") & """" & FichierExcelSortie & """ ."
-                NomInterval = Replace(NomInterval, "\\", "\")
-                MsgBox(NomInterval, MsgBoxStyle.Information, "Eclats")
+                TexteMessage = TexteMessage & RechercheResource("T0212") & """" & FichierExcelSortie & """ ."
+                TexteMessage = Replace(TexteMessage, "\\", "\")
+                MsgBox(TexteMessage, MsgBoxStyle.Information, "Eclats")
             Else
-                NomInterval = NomInterval & RechercheResource("T0267")
+                TexteMessage = TexteMessage & RechercheResource("T0267")
                 ' The same singular and plural choice, applied to the files beyond the first five.
                 If NombreFichiersTraites - 5 = 1 Then
-                    NomInterval = NomInterval & " 1 " & RechercheResource("T0273")
+                    TexteMessage = TexteMessage & " 1 " & RechercheResource("T0273")
                 Else
-                    NomInterval = NomInterval & " " & (NombreFichiersTraites - 5).ToString & " " & RechercheResource("T0274")
+                    TexteMessage = TexteMessage & " " & (NombreFichiersTraites - 5).ToString & " " & RechercheResource("T0274")
                 End If
-                NomInterval = NomInterval & vbCrLf & vbCrLf & RechercheResource("T0212") & """" & FichierExcelSortie & """ ."
-                NomInterval = Replace(NomInterval, "\\", "\")
-                MsgBox(NomInterval, MsgBoxStyle.Information, "Eclats")
+                TexteMessage = TexteMessage & vbCrLf & vbCrLf & RechercheResource("T0212") & """" & FichierExcelSortie & """ ."
+                TexteMessage = Replace(TexteMessage, "\\", "\")
+                MsgBox(TexteMessage, MsgBoxStyle.Information, "Eclats")
             End If
         Else
-            NomInterval = RechercheResource("T0219")
-            MsgBox(NomInterval, MsgBoxStyle.Information, "Eclats")
+            TexteMessage = RechercheResource("T0219")
+            MsgBox(TexteMessage, MsgBoxStyle.Information, "Eclats")
         End If
     End Sub
 

@@ -7,7 +7,7 @@ Partial Module Module3
     ''' Nothing for octets makes GetString throw ArgumentNullException, and an empty array gives an
     ''' empty string.
     ''' </summary>
-    Public Function EncoderDBF(Encodage As String, octets As Byte()) As Object
+    Public Function DecoderDBF(Encodage As String, octets As Byte()) As Object
         ' This must run before any GetEncoding call below. On .NET only UTF-8, UTF-16, UTF-32,
         ' ASCII and Latin-1 are built in. The DOS, Windows, Mac, EBCDIC and East Asian code pages
         ' come from CodePagesEncodingProvider, and without it GetEncoding throws for those names.

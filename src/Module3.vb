@@ -62,7 +62,6 @@ Partial Module Module3
 
         Application.DoEvents()
 
-        Dim t As String = Encoding.Default.CodePage
         Form8.ListBox1.SetSelected(0, True)
 
         Application.DoEvents()
@@ -133,13 +132,13 @@ Partial Module Module3
         Encoding.RegisterProvider(System.Text.CodePagesEncodingProvider.Instance)
 
         Dim entry, SeparationDecimale As String
-        Dim object1 As Object
+        Dim PositionEspace As Object
         Dim ligne As String
         Dim VariablesAConserver() As Boolean
         Dim NomChampsAImporter() As String
         Dim Choix As Integer
-        Dim Sel1 As Long, Sel2 As Long, s As Long, t As Long, u As Long
-        Dim NbVarCsv As Long, VariablesAConserverNumerique() As Boolean
+        Dim DernierIndexListe As Long, s As Long, t As Long, u As Long
+        Dim NbVarCsv As Long, ColonneEnTexte() As Boolean
         Dim NomChampsCsv() As String
 
         Dim EncodageTexte As Encoding
@@ -149,13 +148,12 @@ Partial Module Module3
         ' Western" gives Choix = 1252. Code 0 never reaches GetEncoding, whose code-pages provider
         ' asks Windows for its ANSI code page.
         entry = Form8.ListBox1.Items(Form8.ListBox1.SelectedIndex)
-        object1 = InStr(1, entry, " ", CompareMethod.Binary)
-        entry = Mid(entry, 1, object1 - 1)
+        PositionEspace = InStr(1, entry, " ", CompareMethod.Binary)
+        entry = Mid(entry, 1, PositionEspace - 1)
         Choix = CInt(Val(entry))
         If Choix <> 0 Then EncodageTexte = Encoding.GetEncoding(Choix)
         If Choix = 0 Then EncodageTexte = Encoding.Default
 
-        Sel1 = Sel1 + 1
 
         Form8.Label1.Text = RechercheResource("T0196") & vbCrLf _
         & RechercheResource("T0215") & ": " & Form8.TextBox3.Text & ".xlsx"
@@ -167,9 +165,9 @@ Partial Module Module3
 
         SeparationDecimale = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-        Sel2 = Form8.CheckedListBox1.Items.Count() - 1
-        ReDim VariablesAConserver(Sel2)
-        ReDim NomChampsAImporter(Sel2)
+        DernierIndexListe = Form8.CheckedListBox1.Items.Count() - 1
+        ReDim VariablesAConserver(DernierIndexListe)
+        ReDim NomChampsAImporter(DernierIndexListe)
         s = -1
         For Each itm In Form8.CheckedListBox1.Items
             s = s + 1
@@ -189,19 +187,19 @@ Partial Module Module3
         If Form8.RadioButton4.Checked Then Delimiteur = " "
         If Form8.RadioButton5.Checked Then Delimiteur = Form8.TextBox1.Text
 
-        Dim LigneTexteTemporaire As String
+        Dim FichierTexteTemporaire As String
         ' The temp file always has the fixed name temp.txt in the source folder. Any earlier copy
         ' is deleted first, and a failed delete is ignored.
-        LigneTexteTemporaire = RepertoireTexte & "\temp.txt"
+        FichierTexteTemporaire = RepertoireTexte & "\temp.txt"
         ' GetDirectoryName keeps the trailing backslash for a drive root. This collapses the
         ' doubled separator.
-        LigneTexteTemporaire = Replace(LigneTexteTemporaire, "\\", "\")
+        FichierTexteTemporaire = Replace(FichierTexteTemporaire, "\\", "\")
         Try
-            If File.Exists(LigneTexteTemporaire) Then File.Delete(LigneTexteTemporaire)
+            If File.Exists(FichierTexteTemporaire) Then File.Delete(FichierTexteTemporaire)
         Catch
         End Try
 
-        Using TextWriterTexte As New StreamWriter(LigneTexteTemporaire), TextReaderTexte As New StreamReader(FichierAOuvrir, EncodageTexte)
+        Using TextWriterTexte As New StreamWriter(FichierTexteTemporaire), TextReaderTexte As New StreamReader(FichierAOuvrir, EncodageTexte)
             ' An empty file gives an empty header, which has a single field.
             ligne = If(TextReaderTexte.ReadLine, "")
             ' CChar keeps only the first character of the delimiter. With no delimiter button
@@ -227,7 +225,7 @@ Partial Module Module3
                 Try
                     entry = RepertoireTexte & "\temp.txt"
                     entry = Replace(entry, "\\", "\")
-                    If LigneTexteTemporaire = entry Then File.Delete(LigneTexteTemporaire)
+                    If FichierTexteTemporaire = entry Then File.Delete(FichierTexteTemporaire)
                 Catch
                 End Try
                 Exit Sub
@@ -236,18 +234,18 @@ Partial Module Module3
             TextWriterTexte.WriteLine(ligne)
 
             NbVarCsv = UBound(NomChampsCsv)
-            ReDim VariablesAConserverNumerique(NbVarCsv)
+            ReDim ColonneEnTexte(NbVarCsv)
 
             ' Checked names are matched to header positions by name. Header columns with no
             ' matching list item stay False, so they are treated as numeric. Duplicate header
             ' names all take the same setting.
-            For t = 0 To Sel2
+            For t = 0 To DernierIndexListe
                 For u = 0 To NbVarCsv
                     If NomChampsAImporter(t) = NomChampsCsv(u) Then
                         If VariablesAConserver(t) Then
-                            VariablesAConserverNumerique(u) = True
+                            ColonneEnTexte(u) = True
                         Else
-                            VariablesAConserverNumerique(u) = False
+                            ColonneEnTexte(u) = False
                         End If
                     End If
                 Next
@@ -261,7 +259,7 @@ Partial Module Module3
                 ReDim Preserve NomChampsCsv(NbVarCsv)
                 entry = ""
                 For s = 0 To NbVarCsv
-                    Select Case VariablesAConserverNumerique(s)
+                    Select Case ColonneEnTexte(s)
                         Case True
                             ' Columns checked in the list are written with a leading apostrophe so
                             ' they stay as text.
@@ -315,14 +313,14 @@ Partial Module Module3
                 Creation = True
             End If
 
-            Dim stilo As SLTextImportOptions
+            Dim OptionsImport As SLTextImportOptions
 
             Try
-                stilo = New SLTextImportOptions()
-                If Form8.RadioButton1.Checked Then stilo.UseCommaDelimiter = True
-                If Form8.RadioButton2.Checked Then stilo.UseSemicolonDelimiter = True
-                If Form8.RadioButton3.Checked Then stilo.UseTabDelimiter = True
-                If Form8.RadioButton4.Checked Then stilo.UseSpaceDelimiter = True
+                OptionsImport = New SLTextImportOptions()
+                If Form8.RadioButton1.Checked Then OptionsImport.UseCommaDelimiter = True
+                If Form8.RadioButton2.Checked Then OptionsImport.UseSemicolonDelimiter = True
+                If Form8.RadioButton3.Checked Then OptionsImport.UseTabDelimiter = True
+                If Form8.RadioButton4.Checked Then OptionsImport.UseSpaceDelimiter = True
                 If Form8.RadioButton5.Checked Then
                     ' An empty custom delimiter ends the conversion with a beep. No workbook is
                     ' saved and temp.txt is left behind.
@@ -330,12 +328,12 @@ Partial Module Module3
                         Beep()
                         Exit Sub
                     Else
-                        stilo.UseCustomDelimiter = True
-                        stilo.CustomDelimiter = CChar(Form8.TextBox1.Text)
+                        OptionsImport.UseCustomDelimiter = True
+                        OptionsImport.CustomDelimiter = CChar(Form8.TextBox1.Text)
                     End If
                 End If
 
-                sl.ImportText(LigneTexteTemporaire, "A1", stilo)
+                sl.ImportText(FichierTexteTemporaire, "A1", OptionsImport)
 
                 If Creation Then
                     sl.RenameWorksheet(SLDocument.DefaultFirstSheetName, Path.GetFileNameWithoutExtension(Form8.TextBox2.Text))
@@ -370,7 +368,7 @@ Partial Module Module3
         Try
             entry = RepertoireTexte & "\temp.txt"
             entry = Replace(entry, "\\", "\")
-            If LigneTexteTemporaire = entry Then File.Delete(LigneTexteTemporaire)
+            If FichierTexteTemporaire = entry Then File.Delete(FichierTexteTemporaire)
         Catch
         End Try
     End Sub
@@ -388,8 +386,8 @@ Partial Module Module3
         Dim EncodageTexte As Encoding
 
         entry1 = Form8.ListBox1.Items(Form8.ListBox1.SelectedIndex)
-        Dim object1 As Object = InStr(1, entry1, " ", CompareMethod.Binary)
-        entry1 = Mid(entry1, 1, object1 - 1)
+        Dim PositionEspace As Object = InStr(1, entry1, " ", CompareMethod.Binary)
+        entry1 = Mid(entry1, 1, PositionEspace - 1)
         Dim Choix As Integer
         Choix = CInt(Val(entry1))
         If Choix <> 0 Then EncodageTexte = Encoding.GetEncoding(Choix)
@@ -405,8 +403,8 @@ Partial Module Module3
         Dim Fi As New FileInfo(FichierAOuvrir)
         Dim TailleFichier As Long = Fi.Length
 
-        Dim Longueur1 As Long
-        Dim object2, Lireligne, object3, object4, object5 As String
+        Dim NombreEnregistrements As Long
+        Dim NomChamp, LigneEntete, CaractereSuivant, LigneSortie, ValeurChamp As String
 
         Dim fs1 As New FileStream(FichierAOuvrir, FileMode.Open, FileAccess.Read)
         Dim BR As BinaryReader
@@ -414,7 +412,7 @@ Partial Module Module3
         Try
             ' Bytes 4 to 7 of the dBase header hold the record count as a little-endian Int32.
             BR.BaseStream.Seek(4, SeekOrigin.Begin)
-            Longueur1 = BR.ReadInt32
+            NombreEnregistrements = BR.ReadInt32
             BR.Dispose()
             fs1.Close()
             fs1.Dispose()
@@ -428,10 +426,8 @@ Partial Module Module3
 
             NombreDeVariablesDbf = 0
 
-            Dim SeparationDecimale As String
-            SeparationDecimale = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-            Lireligne = ""
+            LigneEntete = ""
             Do
                 entry1 = New String(BR.ReadChars(16))
                 NombreDeVariablesDbf = NombreDeVariablesDbf + 1
@@ -440,66 +436,65 @@ Partial Module Module3
                 ReDim Preserve LongueurVarDbf(NombreDeVariablesDbf)
 
                 ' The field name is the first 11 descriptor bytes and the type letter is the 12th.
-                object2 = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid$(entry1, 1, 11)))
-                object2 = NettoyerNomVarDBF(object2)
-                NomVarDbf(NombreDeVariablesDbf) = object2
+                NomChamp = DecoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid$(entry1, 1, 11)))
+                NomChamp = NettoyerNomVarDBF(NomChamp)
+                NomVarDbf(NombreDeVariablesDbf) = NomChamp
                 TypeVarDbf(NombreDeVariablesDbf) = Mid$(entry1, 12, 1)
 
                 ' Character fields get "_N_" appended to their column name unless the name is one of
                 ' those listed.
                 If TypeVarDbf(NombreDeVariablesDbf) = "C" Then
-                    Select Case UCase(object2)
+                    Select Case UCase(NomChamp)
                         Case "NOM", "NAME", "NOMBRE", "NOME", "NUME"
-                            Lireligne = Lireligne & object2 & vbTab
+                            LigneEntete = LigneEntete & NomChamp & vbTab
                         Case Else
-                            Lireligne = Lireligne & object2 & "_N_" & vbTab
+                            LigneEntete = LigneEntete & NomChamp & "_N_" & vbTab
                     End Select
                 Else
-                    Lireligne = Lireligne & object2 & vbTab
+                    LigneEntete = LigneEntete & NomChamp & vbTab
                 End If
 
-                Dim ValRet5() As Byte
+                Dim OctetLongueur() As Byte
                 ' The field length is the single byte after the first 16 descriptor bytes. The
                 ' remaining 15 bytes are skipped.
-                ValRet5 = BR.ReadBytes(1)
-                LongueurVarDbf(NombreDeVariablesDbf) = ValRet5(0)
+                OctetLongueur = BR.ReadBytes(1)
+                LongueurVarDbf(NombreDeVariablesDbf) = OctetLongueur(0)
                 entry1 = New String(BR.ReadChars(15))
                 ' PeekChar returns 13 at the 0x0D header terminator, which ends the descriptor list.
                 ' At least one descriptor is always read.
-                object3 = BR.PeekChar
-            Loop Until object3 = "13"
+                CaractereSuivant = BR.PeekChar
+            Loop Until CaractereSuivant = "13"
 
             BR.ReadChars(2)
-            Dim VariablesAConserver(NombreDeVariablesDbf) As String
-            TextWriterDbf.writeline(Mid(Lireligne, 1, Len(Lireligne) - 1))
+            TextWriterDbf.writeline(Mid(LigneEntete, 1, Len(LigneEntete) - 1))
             ' With a record count of 0, only the header line is written.
-            For s = 1 To Longueur1
-                object4 = ""
+            For s = 1 To NombreEnregistrements
+                LigneSortie = ""
                 Dim t As Long
                 For t = 1 To NombreDeVariablesDbf
-                    Dim ValRet4() As Byte
-                    ValRet4 = BR.ReadBytes(LongueurVarDbf(t))
-                    object5 = ""
+                    Dim OctetsChamp() As Byte
+                    OctetsChamp = BR.ReadBytes(LongueurVarDbf(t))
+                    ValeurChamp = ""
 
                     EncodageDBF = UCase(EncodageDBF)
-                    object5 = EncoderDBF(EncodageDBF, ValRet4)
+                    ValeurChamp = DecoderDBF(EncodageDBF, OctetsChamp)
 
-                    object5 = LTrim(object5)
+                    ValeurChamp = LTrim(ValeurChamp)
 
-                    object5 = RTrim(object5)
+                    ValeurChamp = RTrim(ValeurChamp)
 
                     ' NUL padding is removed after trimming.
-                    object5 = Replace(object5, Chr(0), "")
+                    ValeurChamp = Replace(ValeurChamp, Chr(0), "")
                     If TypeVarDbf(t) = "C" Then
                         ' Character fields get a leading apostrophe so they read as text.
-                        object4 = object4 & "'" & object5 & vbTab
+                        LigneSortie = LigneSortie & "'" & ValeurChamp & vbTab
                     Else
-                        object4 = object4 & object5 & vbTab
+                        LigneSortie = LigneSortie & ValeurChamp & vbTab
                     End If
                 Next t
-                object4 = Mid(object4, 1, Len(object4) - 1)
+                LigneSortie = Mid(LigneSortie, 1, Len(LigneSortie) - 1)
                 BR.ReadChars(1)
-                TextWriterDbf.writeline(object4)
+                TextWriterDbf.writeline(LigneSortie)
             Next s
 
         Finally

@@ -202,24 +202,24 @@ Module Module4
 
         ' Variables propres au dbf
 
-        Dim Longueur4 As Long
-        Dim Longueur5 As Integer
+        Dim SommeLongueursVarDbf As Long
+        Dim LongueurSequence As Integer
         Dim LongueurEntete As Short
-        Dim Longueur6 As Short
+        Dim LongueurEnregDbf As Short
         Dim NombreEnregDbf As Integer
         Dim ShapeVar As String
         Dim Caractere As String
         Dim CaractereDbf As Byte
         Dim ValeurVar As String
         Dim LigneDbf As String
-        Dim LongueurVarEnByte As Long
+        Dim Decalage As Long
         Dim ValeurVar_Byte() As Byte
         Dim BufferByte() As Byte
         Dim BufferStr As String
 
         ' Variables diverses
 
-        Dim TempStr1 As String
+        Dim CodesDejaVus As String
         Dim RecValue As String
         Dim PositionVarCode As Long
         Dim PositionVarX As Long
@@ -227,7 +227,7 @@ Module Module4
         Dim Numero As Long
         Dim NomFichierPrjShape As String
 
-        Const EnTetete As Integer = 100  ' Longueur de l'entête en Bytes
+        Const LongueurEnTeteShp As Integer = 100  ' Longueur de l'entête en Bytes
 
         Dim Writer As BinaryWriter
         Dim FileStreamShp As FileStream
@@ -240,7 +240,7 @@ Module Module4
 
         '-------Nom fichier shapefile
 
-        Dim SauvegardeVar0 As String
+        Dim NomBaseSortie As String
 
         Dim LibelleErreurTitre, LibelleErreur1, LibelleErreur2 As String
         LibelleErreurTitre = ShapeSelection.RechercheResource("T0189")
@@ -248,27 +248,27 @@ Module Module4
         LibelleErreur2 = ShapeSelection.RechercheResource("T0188")
 
         ' All output files take the name of the selected code column.
-        SauvegardeVar0 = Form6.ListBox2.SelectedItem
+        NomBaseSortie = Form6.ListBox2.SelectedItem
 
-        Dim NomFichierEcran As String = RepertoireSelection & SauvegardeVar0 & ".shp"
+        Dim NomFichierShp As String = RepertoireSelection & NomBaseSortie & ".shp"
 
         Try
-            If IO.File.Exists(NomFichierEcran) Then
-                IO.File.Delete(NomFichierEcran)
+            If IO.File.Exists(NomFichierShp) Then
+                IO.File.Delete(NomFichierShp)
             End If
         Catch
-            MsgBox(LibelleErreurTitre & vbCrLf & NomFichierEcran & vbCrLf & LibelleErreur1 & vbCrLf & vbCrLf & LibelleErreur2, MsgBoxStyle.Exclamation, "Eclats")
+            MsgBox(LibelleErreurTitre & vbCrLf & NomFichierShp & vbCrLf & LibelleErreur1 & vbCrLf & vbCrLf & LibelleErreur2, MsgBoxStyle.Exclamation, "Eclats")
             Exit Sub
         End Try
         ' CreateNew raises an exception if the file exists. The deletion above has either freed
         ' the name or already exited the routine.
-        FileStreamShp = New FileStream(NomFichierEcran, FileMode.CreateNew, FileAccess.Write)
+        FileStreamShp = New FileStream(NomFichierShp, FileMode.CreateNew, FileAccess.Write)
         Writer = New BinaryWriter(FileStreamShp)
         Writer.BaseStream.Seek(0, SeekOrigin.Begin)
 
         '-------Nom fichier index
 
-        Dim NomFichierShx As String = RepertoireSelection & SauvegardeVar0 & ".shx"
+        Dim NomFichierShx As String = RepertoireSelection & NomBaseSortie & ".shx"
 
         Try
             If IO.File.Exists(NomFichierShx) Then
@@ -286,7 +286,7 @@ Module Module4
 
         '-------Nom fichier dbf
 
-        Dim NomFichierDbf As String = RepertoireSelection & SauvegardeVar0 & ".dbf"
+        Dim NomFichierDbf As String = RepertoireSelection & NomBaseSortie & ".dbf"
 
         Try
             If IO.File.Exists(NomFichierDbf) Then
@@ -310,12 +310,12 @@ Module Module4
         YmaxGlobal = -1.0E+99
 
         Longueur = 0
-        Longueur5 = 0
+        LongueurSequence = 0
 
         ' Entete shp et shx
 
         ' Longueur du fichier en mots de 16 bits
-        Dim FileLength As Integer = CInt((EnTetete + (28 * NombreEnregistrementsDBF)) / 2)
+        Dim FileLength As Integer = CInt((LongueurEnTeteShp + (28 * NombreEnregistrementsDBF)) / 2)
         ' Only the file code, the five unused words and the file length are big-endian.
         ' BinaryWriter writes the version, shape type and bounds that follow little-endian, which
         ' is the layout the shapefile header requires.
@@ -397,7 +397,7 @@ Module Module4
             Form6.ProgressBar1.Maximum = NombreEnregistrementsDBF
             Form6.ProgressBar1.Visible = True
             Application.DoEvents()
-            TempStr1 = ""
+            CodesDejaVus = ""
             Numero = 0
             For i = 1 To NombreEnregistrementsDBF
                 ' This is true only for multiples of 100, so the progress bar is refreshed every
@@ -408,13 +408,13 @@ Module Module4
                 End If
                 Valeur = TabDbf(PositionVarCode, i)
                 RecValue = "**" & Valeur
-                ' Each new code is appended to TempStr1 with a "**" prefix. A code counts as new
+                ' Each new code is appended to CodesDejaVus with a "**" prefix. A code counts as new
                 ' only when InStr does not find it there between two "**" marks, the end closing
                 ' the last code, so that A is not taken for a part of AB. Numero becomes the number
                 ' of records the writing loop will produce.
-                If InStr(1, TempStr1 & "**", RecValue & "**") <= 0 Then
+                If InStr(1, CodesDejaVus & "**", RecValue & "**") <= 0 Then
                     Numero += 1
-                    TempStr1 += RecValue
+                    CodesDejaVus += RecValue
                 End If
             Next
             Form6.ProgressBar1.Value = Form6.ProgressBar1.Maximum
@@ -440,30 +440,30 @@ Module Module4
             Longueur = Math.Max(Longueur, LongueurVar)
         Next
 
-        ' Str puts a leading space before a positive number and Mid drops it. Longueur5 is
+        ' Str puts a leading space before a positive number and Mid drops it. LongueurSequence is
         ' therefore the digit count of the record total, e.g. 1234 gives 4.
         ValeurVar = Str(NombreEnregistrementsDBF)
 
         ValeurVar = Mid(ValeurVar, 2)
         LongueurVar = Len(ValeurVar)
-        Longueur5 = LongueurVar
+        LongueurSequence = LongueurVar
 
-        '"+ Longueur5" pour laisser de la place à l'affichage du numéro d'enregistrement
-        Longueur6 = Longueur + Longueur5
+        '"+ LongueurSequence" pour laisser de la place à l'affichage du numéro d'enregistrement
+        LongueurEnregDbf = Longueur + LongueurSequence
 
         'Calcul de la longueur de chaque enregistrement
-        Longueur4 = 0
+        SommeLongueursVarDbf = 0
         For i = 1 To NombreDeVariablesDbf
-            Longueur4 = Longueur4 + LongueurVarDbf(i)
+            SommeLongueursVarDbf = SommeLongueursVarDbf + LongueurVarDbf(i)
         Next
 
         ' The record length covers the deletion flag byte, the code field, the SEQUENCE field and
         ' every source field. For example, with codes up to 6 characters, 1234 records and fields
-        ' of 254 + 80 + 80: 6 + 4 + 414 + 1 = 425. Longueur6 is a Short, so the total must stay
+        ' of 254 + 80 + 80: 6 + 4 + 414 + 1 = 425. LongueurEnregDbf is a Short, so the total must stay
         ' below 32768.
-        Longueur6 = Longueur6 + Longueur4 + 1
+        LongueurEnregDbf = LongueurEnregDbf + SommeLongueursVarDbf + 1
 
-        WriterDbf.Write(Longueur6)     ' RecordLength
+        WriterDbf.Write(LongueurEnregDbf)     ' RecordLength
 
         TempBytes4dbf = New Byte(19) {}  ' Reserved bytes
         WriterDbf.Write(TempBytes4dbf)
@@ -525,7 +525,7 @@ Module Module4
         WriterDbf.Write(TempBytes4dbf)
 
         ' Ecriture de la longueur de la variable SEQUENCE
-        CaractereDbf = CType(Longueur5, Byte)
+        CaractereDbf = CType(LongueurSequence, Byte)
         WriterDbf.Write(CaractereDbf)
 
         ' Réserve 15 caractères
@@ -615,7 +615,7 @@ Module Module4
         ' Position du premier enregistrement = longueur de l'entête (100 octets) en mots de 16 bits
         PositionRecord = 50
         NumeroEnreg = 0
-        TempStr1 = ""
+        CodesDejaVus = ""
 
         Form6.ProgressBar1.Minimum = 0
         Form6.ProgressBar1.Maximum = NombreEnregistrementsDBF
@@ -638,10 +638,10 @@ Module Module4
             ' This duplicate test must stay identical to the one in the counting pass. That pass's
             ' Numero is written as the dBase record count and used to patch both file lengths, so
             ' it has to equal the number of records written here.
-            If Form6.CheckBox1.Checked = False OrElse InStr(1, TempStr1 & "**", RecValue & "**") <= 0 Then
+            If Form6.CheckBox1.Checked = False OrElse InStr(1, CodesDejaVus & "**", RecValue & "**") <= 0 Then
 
                 NumeroEnreg += 1
-                TempStr1 = TempStr1 + RecValue
+                CodesDejaVus = CodesDejaVus + RecValue
 
                 ' Ecriture du fichier shapefile (en-tête d'enregistrement en Big Endian)
                 TempBytes4 = New Byte(3) {}
@@ -723,14 +723,14 @@ Module Module4
 
                     If TypeVarDbf(PositionVarCode) = "N" Then
 
-                        LongueurVarEnByte = Longueur - LongueurVar
+                        Decalage = Longueur - LongueurVar
 
-                        For j = 0 To LongueurVarEnByte - 1
+                        For j = 0 To Decalage - 1
                             BufferByte(j) = Asc(" ")
                         Next
 
                         For j = 0 To UBound(ValeurVar_Byte)
-                            BufferByte(LongueurVarEnByte + j) = ValeurVar_Byte(j)
+                            BufferByte(Decalage + j) = ValeurVar_Byte(j)
                         Next
 
                     Else
@@ -766,10 +766,10 @@ Module Module4
                 ValeurVar = Trim(Mid(Str(i), 2))
                 ' SEQUENCE holds the source row number i, not NumeroEnreg, so the numbers have
                 ' gaps when duplicates are dropped. The value is left-aligned and space-padded to
-                ' Longueur5, e.g. 7 with width 4 gives "7   ".
+                ' LongueurSequence, e.g. 7 with width 4 gives "7   ".
                 LongueurVar = Len(ValeurVar)
 
-                For j = 1 To Longueur5 - LongueurVar
+                For j = 1 To LongueurSequence - LongueurVar
                     ValeurVar = ValeurVar & " "
                 Next
 
@@ -810,15 +810,15 @@ Module Module4
 
                             Case "N" ' si numérique
 
-                                LongueurVarEnByte = LongueurVarDbf(j) - LongueurVar
+                                Decalage = LongueurVarDbf(j) - LongueurVar
 
                                 ' Alignement à droite
-                                For k = 0 To LongueurVarEnByte - 1
+                                For k = 0 To Decalage - 1
                                     BufferByte(k) = Asc(" ")
                                 Next
 
                                 For k = 0 To UBound(ValeurVar_Byte)
-                                    BufferByte(LongueurVarEnByte + k) = ValeurVar_Byte(k)
+                                    BufferByte(Decalage + k) = ValeurVar_Byte(k)
                                 Next
 
                             ' D values are copied without padding, so any unused bytes stay zero.
@@ -874,7 +874,7 @@ Module Module4
             ' records were written, so the lengths written earlier from NombreEnregistrementsDBF
             ' are replaced. For 7 records the .shp becomes (100 + 196) / 2 = 148 words and the
             ' .shx becomes 50 + 28 = 78.
-            ShapeSelection.EcrireBigEndian32(CInt((EnTetete + (28 * Numero)) / 2), TempBytes4)
+            ShapeSelection.EcrireBigEndian32(CInt((LongueurEnTeteShp + (28 * Numero)) / 2), TempBytes4)
             Writer.Write(TempBytes4)
             WriterShx.Seek(24, SeekOrigin.Begin)
             ShapeSelection.EcrireBigEndian32(50 + 4 * Numero, TempBytes4)
@@ -906,20 +906,18 @@ Module Module4
 
         ' The .prj is looked up next to the source file and copied under the output name,
         ' overwriting any existing file.
-        Dim InfoFichierPrj As Object = New IO.FileInfo(NomFichierPrj)
-
-        Dim YaFichierPrj As Object = InfoFichierPrj.Exists
+        Dim YaFichierPrj As Object = New IO.FileInfo(NomFichierPrj).Exists
         NomFichierPrjShape = ""
 
         If YaFichierPrj = True Then
-            NomFichierPrjShape = RepertoireSelection & SauvegardeVar0 & ".prj"
+            NomFichierPrjShape = RepertoireSelection & NomBaseSortie & ".prj"
             ' Copier le fichier .prj du répertoire d'origine à celui du nouveau shape
             FileIO.FileSystem.CopyFile(NomFichierPrj, NomFichierPrjShape, True) ' True pour écrasement si le fichier existe
         End If
 
         ' Ecriture du fichier .cpg (lié au .dbf)
 
-        SwCPG = New StreamWriter(RepertoireSelection & SauvegardeVar0 & ".cpg")
+        SwCPG = New StreamWriter(RepertoireSelection & NomBaseSortie & ".cpg")
         ' The .cpg names the encoding of the .dbf text, so readers decode the file with the same
         ' code page.
         Try
@@ -1060,11 +1058,11 @@ Module Module4
 
         Dim TempStr1 As String
         Dim Separateur As String
-        Dim Valeur As Object
+        Dim Champs As Object
         Dim TempStr2 As String
         Dim Pos As Long
-        Dim Numero As Long
-        Dim NumTable As Long
+        Dim SommeValeursNoms As Long
+        Dim NumLigne As Long
         Dim SaisieNumeriqueVariables As Boolean
         Dim SeparateurDecimal As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
@@ -1088,7 +1086,7 @@ Module Module4
 
         ' Première lecture pour connaitre le nombre de lignes et le nombre de variables
 
-        NumTable = 0
+        NumLigne = 0
 
         Dim StreamReader = New System.IO.StreamReader(FichierTXT)
 
@@ -1096,19 +1094,19 @@ Module Module4
 
             Do
                 TempStr1 = StreamReader.ReadLine ' Lecture d'une ligne
-                NumTable += 1
+                NumLigne += 1
 
                 ' Lecture de la première ligne contenant les noms de variable
-                If NumTable = 1 Then
+                If NumLigne = 1 Then
 
                     ' Converting to Char keeps only the first character of the separator, so a
                     ' longer custom separator splits on its first character alone.
-                    Valeur = TempStr1.Split(CType(Separateur, Char))
-                    Chp = UBound(Valeur)
+                    Champs = TempStr1.Split(CType(Separateur, Char))
+                    Chp = UBound(Champs)
 
                     ReDim NomVarDbf(Chp + 1)
                     For i As Long = 0 To Chp
-                        TempStr2 = Valeur(i)
+                        TempStr2 = Champs(i)
                         TempStr2 = Trim(TempStr2)
                         TempStr2 = UCase(TempStr2)
 
@@ -1140,12 +1138,12 @@ Module Module4
         ' Si la première ligne contient des valeurs numériques, les variables sont nommées Var1, Var2...
         Chp += 1
         SaisieNumeriqueVariables = False
-        Numero = 0
+        SommeValeursNoms = 0
         For i = 2 To Chp
-            Numero += Val(NomVarDbf(i))
+            SommeValeursNoms += Val(NomVarDbf(i))
         Next
 
-        If Numero <> 0 Then
+        If SommeValeursNoms <> 0 Then
             SaisieNumeriqueVariables = True
             For i = 1 To Chp
                 NomVarDbf(i) = "Var" & i.ToString
@@ -1154,7 +1152,7 @@ Module Module4
 
         ' Création du tableau pour récupérer les valeurs
 
-        ReDim TabDbf(Chp, NumTable)
+        ReDim TabDbf(Chp, NumLigne)
         ReDim LongueurVarDbf(Chp)
         ReDim TypeVarDbf(Chp)
 
@@ -1163,7 +1161,7 @@ Module Module4
             TabDbf(j, 0) = NomVarDbf(j)
         Next
 
-        NumTable = 0
+        NumLigne = 0
         NombreEnregistrementsDBF = 0  'initialisation du nombre d'enregistrements valables
 
         ' Ouverture pour lecture
@@ -1175,16 +1173,16 @@ Module Module4
             Do
                 TempStr1 = StreamReader1.ReadLine
                 ' Fields beyond the first Chp are ignored.
-                Valeur = TempStr1.Split(CType(Separateur, Char))
-                NumTable += 1
+                Champs = TempStr1.Split(CType(Separateur, Char))
+                NumLigne += 1
 
                 ' Traitement des enregistrements sans la première ligne contenant les noms de variables
-                If NumTable <> 1 OrElse SaisieNumeriqueVariables = True Then
+                If NumLigne <> 1 OrElse SaisieNumeriqueVariables = True Then
 
                     ' Une ligne contenant une valeur manquante est ignorée
 
                     For i = 1 To Chp
-                        TempStr2 = CType(Valeur(i - 1), String)
+                        TempStr2 = CType(Champs(i - 1), String)
                         TempStr2 = Trim(TempStr2)
                         TempStr2 = UCase(TempStr2)
                         ' The current culture's decimal separator is replaced by ".", so that Val
@@ -1236,7 +1234,7 @@ Module Module4
                     NombreEnregistrementsDBF += 1
 
                     For j = 1 To Chp
-                        TempStr2 = CType(Valeur(j - 1), String)
+                        TempStr2 = CType(Champs(j - 1), String)
                         TempStr2 = Trim(TempStr2)
                         TempStr2 = UCase(TempStr2)
                         TempStr2 = Replace(TempStr2, SeparateurDecimal, ".")
@@ -1292,11 +1290,11 @@ Module Module4
 
         Dim i As Long
         Dim Longueur As Long
-        Dim Longueur2 As Integer
+        Dim LongueurMax As Integer
         Dim Valeur As String
         Dim PositionPoint As Long
 
-        Longueur2 = 0
+        LongueurMax = 0
         ' Recherche de la précision décimale max
         For i = 1 To NombreEnregistrementsDBF
             Valeur = TabDbf(PositionVariable, i)
@@ -1312,11 +1310,11 @@ Module Module4
                 Longueur = 0
 
             End If
-            Longueur2 = Math.Max(Longueur2, Longueur)
+            LongueurMax = Math.Max(LongueurMax, Longueur)
 
         Next
 
-        Return Longueur2
+        Return LongueurMax
 
     End Function
 

@@ -61,7 +61,7 @@ Module ShapeLecture
                 NombreDeVariablesDbf = NombreDeVariablesDbf + 1
 
                 ReDim Preserve NomVarDbf(NombreDeVariablesDbf), TypeVarDbf(NombreDeVariablesDbf), LongueurVarDbf(NombreDeVariablesDbf)
-                NomVarsDBF = EncoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(ChaineVars, 1, 11)))
+                NomVarsDBF = DecoderDBF(UCase(EncodageDBF), Encoding.GetEncoding(28591).GetBytes(Mid(ChaineVars, 1, 11)))
                 NomVarsDBF=NettoyerNomVarDBF(NomVarsDBF)
                 NomVarDbf(NombreDeVariablesDbf) = NomVarsDBF
                 TypeVarDbf(NombreDeVariablesDbf) = Mid(ChaineVars, 12, 1)
@@ -103,7 +103,7 @@ Module ShapeLecture
                     Dim ValeurAsByte() As Byte = BinaryReaderDbf.ReadBytes((LongueurVarDbf(k)))
                     Dim ValeurAsString As String = ""
                     EncodageDBF=UCase(EncodageDBF)
-                    ValeurAsString = EncoderDBF(EncodageDBF, ValeurAsByte)
+                    ValeurAsString = DecoderDBF(EncodageDBF, ValeurAsByte)
                     ValeurAsString = LTrim(ValeurAsString)
                     ValeurAsString = RTrim(ValeurAsString)
                     ValeurAsString=Replace(ValeurAsString,Chr(0),"")

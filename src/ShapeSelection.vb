@@ -24,7 +24,7 @@ Module ShapeSelection
         End If
 
         Dim RepertoireFichier As String = Path.GetDirectoryName(FichierSHP)
-        Dim FilesEtape1 As Object = New IO.DirectoryInfo(RepertoireFichier).GetFiles
+        Dim FichiersRepertoire As Object = New IO.DirectoryInfo(RepertoireFichier).GetFiles
         RepertoireOrigine = Path.GetDirectoryName(FichierSHP)
         NomFichierOrigine = Path.GetFileNameWithoutExtension(FichierSHP)
         ' Output paths are built by plain concatenation onto RepertoireDestination, so the
@@ -34,7 +34,7 @@ Module ShapeSelection
         If Not IO.Directory.Exists(RepertoireDestination) Then IO.Directory.CreateDirectory(RepertoireDestination)
 
         Dim Nfichiers As Long = 0
-        For Each File As Object In FilesEtape1
+        For Each File As Object In FichiersRepertoire
             Form3.ListBox1.Items.Clear()
             Form3.CheckedListBox1.Items.Clear()
             Form3.Label2.Enabled = True
@@ -141,23 +141,23 @@ Module ShapeSelection
     ''' </summary>
     Private Function NommerFichierImporter() As String
 
-        Dim NfichierASavoir As String = ""
+        Dim NfichierChoisi As String = ""
 
-        Dim LeFichierASavoir As New OpenFileDialog
-        With LeFichierASavoir
+        Dim OpenFileDialogShp As New OpenFileDialog
+        With OpenFileDialogShp
             .FileName = ""
             .Title = RechercheResource("T0058")
             .Filter = "SHP/DBF (*.shp)|*.shp"
         End With
-        If LeFichierASavoir.ShowDialog = vbOK Then
-            NfichierASavoir = LeFichierASavoir.FileName
+        If OpenFileDialogShp.ShowDialog = vbOK Then
+            NfichierChoisi = OpenFileDialogShp.FileName
         Else
             MsgBox(RechercheResource("T0245") & vbNewLine & vbNewLine &
                     RechercheResource("T0239"),
                     MsgBoxStyle.Critical, "Eclats")
         End If
 
-        Return NfichierASavoir
+        Return NfichierChoisi
 
     End Function 'NommerFichierImporter
 
@@ -245,8 +245,7 @@ VariableDejaPresente:
         For kModalite1 = 1 To nModalites
             ' An empty value is shown as X.
             If Modalites(kModalite1) = "" Then Modalites(kModalite1) = "X"
-            Dim LaModalite As String = Modalites(kModalite1)
-            Form3.CheckedListBox1.Items.Add(LaModalite)
+            Form3.CheckedListBox1.Items.Add(Modalites(kModalite1))
             Try
                 Select Case kModalite1
                     Case Is > ProgressionBarre
@@ -394,7 +393,7 @@ VariableDejaPresente:
             csvSortieDBF = New StreamWriter(NfichierSortieDbf, True, System.Text.Encoding.Default)
         End Try
 
-        Dim LongueurENreg(3) As Byte
+        Dim TempBytes4Shx(3) As Byte
         Dim NbCaracteresShp As Long = 100
         Dim NumEnregistrementSHP As Long = 0
         Dim NombreEnregistrementsSortie As Long = 0
@@ -439,15 +438,13 @@ VariableDejaPresente:
             Dim buffer6(RecordLength2Int32) As Byte
             buffer6 = br.ReadBytes(RecordLength2Int32)
 
-            Dim RetenirEnregistrementDBF_Var As Object = RetenirEnregistrement(TabVarExtraire, NombreVariablesAextraire, i)
-
             Dim LigneEnregDBF As String
             Dim buffer3Char As String = ""
             Dim BuffDBFvar As Byte()
             Dim BuffDBFoutput As Byte()
             '   --------------------------------
 
-            If RetenirEnregistrementDBF_Var = True Then
+            If RetenirEnregistrement(TabVarExtraire, NombreVariablesAextraire, i) = True Then
 
                 ' In dBase this first byte is the deletion flag, and a space marks the record as
                 ' not deleted.
@@ -539,10 +536,10 @@ VariableDejaPresente:
 
 
                 '   Ecriture SHX
-                EcrireBigEndian32(NbCaracteresShp / 2, LongueurENreg)
-                bw3.Write(LongueurENreg)
-                EcrireBigEndian32(RecordLength2Int32 / 2, LongueurENreg)
-                bw3.Write(LongueurENreg)
+                EcrireBigEndian32(NbCaracteresShp / 2, TempBytes4Shx)
+                bw3.Write(TempBytes4Shx)
+                EcrireBigEndian32(RecordLength2Int32 / 2, TempBytes4Shx)
+                bw3.Write(TempBytes4Shx)
 
                 NbCaracteresShp = NbCaracteresShp + RecordLength2Int32 + 8
             End If
@@ -585,8 +582,7 @@ VariableDejaPresente:
         ' the 72 remaining bytes from the source.
         bw2.Write(buffer)
 
-        Dim ftinfo As New FileInfo(NfichierTempSHP)
-        Dim longueurFichier As Long = ftinfo.Length
+        Dim longueurFichier As Long = New FileInfo(NfichierTempSHP).Length
         Dim longueurFichierArray(3) As Byte
         ' The header length is in 16-bit words and includes the 100-byte header. For example, 1000
         ' bytes of records give (1000 + 100) / 2 = 550.
@@ -615,8 +611,7 @@ VariableDejaPresente:
         bw3.BaseStream.Seek(0, SeekOrigin.Begin)
         bw3.Write(buffer2)
 
-        Dim ftinfo2 As New FileInfo(NfichierTempSHX)
-        longueurFichier = ftinfo2.Length
+        longueurFichier = New FileInfo(NfichierTempSHX).Length
         ' Each SHX entry is 8 bytes, so n kept records give (8n + 100) / 2 words.
         EcrireBigEndian32((longueurFichier + 100) / 2, longueurFichierArray)
         bw3.Write(longueurFichierArray)
@@ -634,11 +629,11 @@ VariableDejaPresente:
         '   - Modifier le nombre de records dans header dbf
         '   -----------------------------
 
-        Dim csvEntree3 As FileStream
+        Dim csvSortie4 As FileStream
         Dim bw4 As BinaryWriter
 
-        csvEntree3 = New FileStream(NfichierSortieDbf, FileMode.Open, FileAccess.Write)
-        bw4 = New BinaryWriter(csvEntree3)
+        csvSortie4 = New FileStream(NfichierSortieDbf, FileMode.Open, FileAccess.Write)
+        bw4 = New BinaryWriter(csvSortie4)
         ' Bytes 4 to 7 of a dBase header hold the record count as a little-endian 32-bit integer,
         ' which is how BinaryWriter writes an Integer.
         bw4.BaseStream.Seek(4, SeekOrigin.Begin)
@@ -646,8 +641,8 @@ VariableDejaPresente:
         Dim NombreEnregistrementsDBFout As Integer = NombreEnregistrementsSortie
         bw4.Write(NombreEnregistrementsDBFout)
 
-        csvEntree3.Close()
-        csvEntree3.Dispose()
+        csvSortie4.Close()
+        csvSortie4.Dispose()
         bw4.Close()
 
         Form3.Label11.Hide()
@@ -658,9 +653,9 @@ VariableDejaPresente:
 
         If YaMulti = False Then
             ' In MULTI mode the caller copies the projection under the layer name instead.
-            Dim FichierPrj1 As Object = New FileInfo(NomFichierPrj).Exists
+            Dim YaFichierPrj As Object = New FileInfo(NomFichierPrj).Exists
             Dim NfichierSortiePrj As String = ""
-            If FichierPrj1 = True Then
+            If YaFichierPrj = True Then
                 NfichierSortiePrj = RepertoireDestination & NomCourtFichierEntree & RechercheResource("T0066") & ".prj"
                 FileIO.FileSystem.CopyFile(NomFichierPrj, NfichierSortiePrj, True)
             End If
@@ -690,9 +685,8 @@ VariableDejaPresente:
     Private Function LireBigEndian32(ChaineBytes() As Byte) As Long
 
         Array.Reverse(ChaineBytes)
-        Dim LeLong As Long = BitConverter.ToInt32(ChaineBytes, 0)
         '   BitConverter.cs : in low-endian order with lowest order bytes first and highest order bytes last.
-        Return LeLong
+        Return BitConverter.ToInt32(ChaineBytes, 0)
 
     End Function
 
@@ -704,8 +698,8 @@ VariableDejaPresente:
     Public Sub EcrireBigEndian32(Valeur As Long, ByRef ChaineBytes() As Byte)
 
         Dim HexValue As String = Hex(Valeur)
-        Dim LonValue As Long = Len(HexValue)
-        For LoopCompleter = 1 To 8 - LonValue
+        Dim LongueurHex As Long = Len(HexValue)
+        For LoopCompleter = 1 To 8 - LongueurHex
             HexValue = "0" & HexValue
         Next LoopCompleter
         '  INVERSION POUR FORMAT BIG ENDIAN
@@ -725,14 +719,14 @@ VariableDejaPresente:
 
     End Sub 'EcrireBigEndian32
 
-    Private Function RetenirEnregistrement(TabModal() As String, kList As Long, kEnregistrement As Long) As Boolean
+    Private Function RetenirEnregistrement(TabModal() As String, NombreModal As Long, kEnregistrement As Long) As Boolean
 
         RetenirEnregistrement = False
         Dim kVariable As Long = Form3.ListBox1.SelectedIndex
         ' An empty value is listed, and so ticked, as X.
         Dim Valeur As String = UCase(Trim(TabDbf(kVariable, kEnregistrement)))
         If Valeur = "" Then Valeur = "X"
-        For kModal = 1 To kList
+        For kModal = 1 To NombreModal
             If Valeur = UCase(Trim(TabModal(kModal))) Then
                 RetenirEnregistrement = True
                 Exit For
@@ -752,14 +746,14 @@ VariableDejaPresente:
 
         NomFichierListeCode = ""
 
-        Dim LeFichierASavoir As New OpenFileDialog
-        With LeFichierASavoir
+        Dim OpenFileDialogCodes As New OpenFileDialog
+        With OpenFileDialogCodes
             .FileName = ""
             .Filter = FiltreFichier
             .Title = Titre
         End With
-        If LeFichierASavoir.ShowDialog = vbOK Then
-            NomFichierListeCode = LeFichierASavoir.FileName
+        If OpenFileDialogCodes.ShowDialog = vbOK Then
+            NomFichierListeCode = OpenFileDialogCodes.FileName
         End If
 
     End Sub 'OuvrirFichierListeCodes
@@ -837,16 +831,16 @@ VariableDejaPresente:
         ' Sprache.spr is read from the folder of the running assembly, whose path must contain
         ' Eclats.exe for this to work.
         Dim CheminTraduction As String = System.Reflection.Assembly.GetExecutingAssembly().Location
-        Dim LongChemin = InStr(1, CheminTraduction, "Eclats.exe")
-        CheminTraduction = Mid(CheminTraduction, 1, LongChemin - 1) & "Sprache.spr"
+        Dim PositionNomExe = InStr(1, CheminTraduction, "Eclats.exe")
+        CheminTraduction = Mid(CheminTraduction, 1, PositionNomExe - 1) & "Sprache.spr"
 
         '   SpracheREAD
-        Dim csvSpacheREAD = New StreamReader(CheminTraduction, Text.Encoding.Default)
+        Dim LecteurSprache = New StreamReader(CheminTraduction, Text.Encoding.Default)
         nRessource = 0
         Dim LigneRessource As String
         ' A blank line compares equal to Nothing and ends the reading, just as end of file does.
         Do
-            LigneRessource = csvSpacheREAD.ReadLine
+            LigneRessource = LecteurSprache.ReadLine
             Dim Car1 As String = ""
             If Len(LigneRessource) > 0 Then Car1 = Mid(LigneRessource, 1, 1)
             ' Lines starting with * are skipped. All other lines, blank ones included, are kept.
@@ -858,7 +852,7 @@ VariableDejaPresente:
         ' The last stored line is the one that ended the loop, so it is dropped.
         nRessource = nRessource - 1
         ReDim Preserve ResourceTraduction(nRessource)
-        csvSpacheREAD.Close()
+        LecteurSprache.Close()
         LangueShort = "_A"
 
     End Sub 'LireTraduction
@@ -898,11 +892,11 @@ VariableDejaPresente:
     Public Function LireLangue() As String
 
         LireLangue = ""
-        Dim csvSpacheREAD As StreamReader
+        Dim LecteurChoixLangue As StreamReader
         Try
-            csvSpacheREAD = New StreamReader(CheminMesDocumentsRennodex & "ChoixLangue.ttt", Text.Encoding.Default)
-            LireLangue = csvSpacheREAD.ReadLine
-            csvSpacheREAD.Close()
+            LecteurChoixLangue = New StreamReader(CheminMesDocumentsRennodex & "ChoixLangue.ttt", Text.Encoding.Default)
+            LireLangue = LecteurChoixLangue.ReadLine
+            LecteurChoixLangue.Close()
         Catch
             LireLangue = "Français"
         End Try
@@ -911,10 +905,10 @@ VariableDejaPresente:
 
     Public Sub EcrireLangue(Langue As String)
 
-        Dim csvSortie1 As String = "ChoixLangue.ttt"
+        Dim NomFichierChoixLangue As String = "ChoixLangue.ttt"
         Dim csvSortieWRITE As Object
         Try
-            csvSortieWRITE = New StreamWriter(CheminMesDocumentsRennodex & csvSortie1, False, Text.Encoding.Default)
+            csvSortieWRITE = New StreamWriter(CheminMesDocumentsRennodex & NomFichierChoixLangue, False, Text.Encoding.Default)
             csvSortieWRITE.writeline(Langue)
             csvSortieWRITE.close()
         Catch
@@ -1076,9 +1070,9 @@ VariableDejaPresente:
                 Next kMod
                 ' When no code matches, nothing is ticked and no projection is copied.
                 If Ncodes <= 0 Then Exit Sub
-                Dim FichierPrj1 As Object = New FileInfo(NomFichierPrj).Exists
+                Dim YaFichierPrj As Object = New FileInfo(NomFichierPrj).Exists
                 Dim NfichierSortiePrj As String = ""
-                If FichierPrj1 = True Then
+                If YaFichierPrj = True Then
                     NfichierSortiePrj = RepertoireDestination & NomCourtFichierEntree & RechercheResource("T0066") & ".prj"
                     FileIO.FileSystem.CopyFile(NomFichierPrj, NfichierSortiePrj, True)
                 End If
@@ -1179,9 +1173,9 @@ VariableDejaPresente:
                         ' which is cleaned and cut to 30 characters inside ExtraireSHP_DBF.
                         ExtraireSHP_DBF(NomFichierDbf, NomFichierShp, NomFichierShx, RepertoireDestination, NomCouverture & "_" & Path.GetFileNameWithoutExtension(NomFichierShx))
 
-                        Dim FichierPrj1 As Object = New FileInfo(NomFichierPrj).Exists
+                        Dim YaFichierPrj As Object = New FileInfo(NomFichierPrj).Exists
                         Dim NfichierSortiePrj As String = ""
-                        If FichierPrj1 = True Then
+                        If YaFichierPrj = True Then
                             ' NomCouvertureACreer is set by the ExtraireSHP_DBF call above, so the
                             ' projection gets the same base name as the layer files.
                             NfichierSortiePrj = RepertoireDestination & Mid(NomCouvertureACreer, 1, 30) & ".prj"
@@ -1207,11 +1201,11 @@ VariableDejaPresente:
 
         Form3.GroupBox2.Hide()
 
-        Dim MessageError As String = RechercheResource("T0073") & vbNewLine & vbNewLine
-        MessageError = MessageError & RechercheResource("T0074") & vbNewLine & RepertoireOrigine & vbNewLine & vbNewLine
-        MessageError = MessageError & RechercheResource("T0075") & Str(Nfichiers) & vbNewLine & vbNewLine
-        MessageError = MessageError & RechercheResource("T0076")
-        MsgBox(MessageError, vbInformation, "Eclats")
+        Dim MessageFin As String = RechercheResource("T0073") & vbNewLine & vbNewLine
+        MessageFin = MessageFin & RechercheResource("T0074") & vbNewLine & RepertoireOrigine & vbNewLine & vbNewLine
+        MessageFin = MessageFin & RechercheResource("T0075") & Str(Nfichiers) & vbNewLine & vbNewLine
+        MessageFin = MessageFin & RechercheResource("T0076")
+        MsgBox(MessageFin, vbInformation, "Eclats")
         DejaLuDBF = False
         Form3.Hide()
         Form0.Show()
@@ -1239,7 +1233,7 @@ VariableDejaPresente:
         End If
 
         Dim RepertoireFichier As String = Path.GetDirectoryName(FichierSHP)
-        Dim FilesEtapeToutSHP As Object = New IO.DirectoryInfo(RepertoireFichier).GetFiles
+        Dim FichiersRepertoire As Object = New IO.DirectoryInfo(RepertoireFichier).GetFiles
         RepertoireOrigine = Path.GetDirectoryName(FichierSHP)
         NomFichierOrigine = Path.GetFileNameWithoutExtension(FichierSHP)
         ' Unlike the selection, the recoding output folder is always deleted and rebuilt.
@@ -1268,16 +1262,16 @@ VariableDejaPresente:
 
         ' Every .shp in the folder is recoded in turn, not only the chosen one, and each waits for
         ' the user's choice.
-        For Each File As Object In FilesEtapeToutSHP
+        For Each File As Object In FichiersRepertoire
             Form3.ListBox1.Items.Clear()
             Application.DoEvents()
 
             '  Vérifier que le shape est accessible
-            Dim FileIsSHP As String = UCase(Path.GetExtension(File.name))
-            If FileIsSHP = ".SHP" Then
+            Dim ExtensionFichier As String = UCase(Path.GetExtension(File.name))
+            If ExtensionFichier = ".SHP" Then
                 Dim Filename As String = File.Name
                 ' The base name ends at the first .SHP found in the name, with case ignored.
-                Dim LongueurNomFichier As Long = (InStr(1, UCase(Filename), FileIsSHP)) - 1
+                Dim LongueurNomFichier As Long = (InStr(1, UCase(Filename), ExtensionFichier)) - 1
                 NomCourtFichierEntree = Mid(Filename, 1, LongueurNomFichier)
                 NomFichierShp = RepertoireFichier & "\" & NomCourtFichierEntree & ".shp"
                 NomFichierDbf = RepertoireFichier & "\" & NomCourtFichierEntree & ".dbf"
@@ -1418,25 +1412,25 @@ VariableDejaPresente:
         bw.BaseStream.Seek(0, SeekOrigin.Begin)
 
         '   Corriger le header DBF pour modifier la largeur de la table
-        Dim ValInt32 As Byte()
+        Dim OctetsInt16 As Byte()
         ' Bytes 8-9 of a dBase header give the header length and bytes 10-11 the record length,
         ' both as little-endian 16-bit values. One 32-byte field descriptor is added to the first,
         ' and 254 bytes (the new field width) to the second. HeaderDBF is changed in place.
-        Dim LongDBF1 As Long = BitConverter.ToInt16(HeaderDBF, 8)
-        Dim LongDBF2 As Long = LongDBF1 + 32
-        Dim LongHeader As Long
-        ValInt32 = BitConverter.GetBytes(CType(LongDBF2, Short))
-        HeaderDBF(8) = ValInt32(0)
-        HeaderDBF(9) = ValInt32(1)
+        Dim LongueurEnTete As Long = BitConverter.ToInt16(HeaderDBF, 8)
+        Dim NouvelleLongueurEnTete As Long = LongueurEnTete + 32
+        Dim LongueurEnregistrement As Long
+        OctetsInt16 = BitConverter.GetBytes(CType(NouvelleLongueurEnTete, Short))
+        HeaderDBF(8) = OctetsInt16(0)
+        HeaderDBF(9) = OctetsInt16(1)
         ' With one source field the header is 32 + 32 + 1 = 97 bytes. It grows to 129: the new
         ' descriptor fills bytes 96 to 127, over the old 0x0D terminator, and byte 128 gets 0x0D
         ' again.
-        ReDim Preserve HeaderDBF(LongDBF2 - 1)
+        ReDim Preserve HeaderDBF(NouvelleLongueurEnTete - 1)
         '     Corriger le header DBF pour modifier la longeur de l'enregistrement
-        LongHeader = BitConverter.ToInt16(HeaderDBF, 10) + 254
-        ValInt32 = BitConverter.GetBytes(CType(LongHeader, Short))
-        HeaderDBF(10) = ValInt32(0)
-        HeaderDBF(11) = ValInt32(1)
+        LongueurEnregistrement = BitConverter.ToInt16(HeaderDBF, 10) + 254
+        OctetsInt16 = BitConverter.GetBytes(CType(LongueurEnregistrement, Short))
+        HeaderDBF(10) = OctetsInt16(0)
+        HeaderDBF(11) = OctetsInt16(1)
 
         ' The new field takes the name of the target column chosen in ListBox2.
         Dim NomVarARecoder As String = Form3.ListBox2.SelectedItem.ToString
@@ -1459,10 +1453,9 @@ VariableDejaPresente:
         Next
 
         For k = 1 To Len(NomVarARecoder)
-            HeaderDBF(LongDBF1 - 2 + k) = Asc(Mid(NomVarARecoder, k, 1))
+            HeaderDBF(LongueurEnTete - 2 + k) = Asc(Mid(NomVarARecoder, k, 1))
         Next
-        Dim bbr As Byte = BitConverter.GetBytes(13)(0)
-        HeaderDBF(UBound(HeaderDBF)) = bbr
+        HeaderDBF(UBound(HeaderDBF)) = BitConverter.GetBytes(13)(0)
 
         ' The record count at bytes 4 to 7 is kept as is, because every source record is written,
         ' only widened.
@@ -1488,10 +1481,10 @@ VariableDejaPresente:
         '   Modifie le tableau TabDbf avant écriture du fichier
         '   Ajout du champ de recodage :
         numVarRecode = Form3.ListBox1.SelectedIndex
-        ' Column 1 of the code file holds the source values. cmp2 points at the column chosen in
+        ' Column 1 of the code file holds the source values. ColonneCible points at the column chosen in
         ' ListBox2, counted from 1.
-        Dim cmp2 As Integer = Form3.ListBox2.SelectedIndex + 1
-        Dim cmpbr As Integer = 1
+        Dim ColonneCible As Integer = Form3.ListBox2.SelectedIndex + 1
+        Dim ColonneSource As Integer = 1
         Dim NombreTotalEnregistrements As Long = 0
         Dim CodeRecodage As String = ""
         Dim NombreEnregistrementsNonRecodes As Long = 0
@@ -1508,8 +1501,8 @@ VariableDejaPresente:
                     ' Matching is exact on the trimmed value, case included, and the first
                     ' matching code line wins.
                     For i As Long = 1 To nLignesRecode
-                        If LaVarTrimmed = CodesRecodage(cmpbr, i) Then
-                            CodeRecodage = CodesRecodage(cmp2, i)
+                        If LaVarTrimmed = CodesRecodage(ColonneSource, i) Then
+                            CodeRecodage = CodesRecodage(ColonneCible, i)
                             Exit For
                         End If
                     Next i
@@ -1604,9 +1597,9 @@ VariableDejaPresente:
         '   - Fichier PROJECTION
         '   -----------------------------
 
-        Dim FichierPrj1 As Object = New FileInfo(NomFichierPrj).Exists
+        Dim YaFichierPrj As Object = New FileInfo(NomFichierPrj).Exists
         Dim NfichierSortiePrj As String = ""
-        If FichierPrj1 = True Then
+        If YaFichierPrj = True Then
             NfichierSortiePrj = RepertoireDestination & NomCourtFichierEntree & RechercheResource("T0105") & ".prj"
             FileIO.FileSystem.CopyFile(NomFichierPrj, NfichierSortiePrj, True)
         End If
@@ -1618,9 +1611,9 @@ VariableDejaPresente:
         Dim NfichierEntreeShp As String = RepertoireOrigine & "\" & NomCourtFichierEntree & ".shp"
         ' The geometry and index are copied unchanged, since the records keep their number and
         ' order.
-        Dim FichierSHP As Object = New FileInfo(NfichierEntreeShp).Exists
+        Dim YaFichierShp As Object = New FileInfo(NfichierEntreeShp).Exists
         Dim NfichierSortieShp As String = ""
-        If FichierSHP = True Then
+        If YaFichierShp = True Then
             NfichierSortieShp = RepertoireDestination & NomCourtFichierEntree & RechercheResource("T0105") & ".shp"
             FileIO.FileSystem.CopyFile(NfichierEntreeShp, NfichierSortieShp, True)
         End If
@@ -1630,9 +1623,9 @@ VariableDejaPresente:
         '   -----------------------------
 
         Dim NfichierEntreeShx As String = RepertoireOrigine & "\" & NomCourtFichierEntree & ".shx"
-        Dim FichierSHX As Object = New FileInfo(NfichierEntreeShx).Exists
+        Dim YaFichierShx As Object = New FileInfo(NfichierEntreeShx).Exists
         Dim NfichierSortieShx As String = ""
-        If FichierSHX = True Then
+        If YaFichierShx = True Then
             NfichierSortieShx = RepertoireDestination & NomCourtFichierEntree & RechercheResource("T0105") & ".shx"
             FileIO.FileSystem.CopyFile(NfichierEntreeShx, NfichierSortieShx, True)
         End If
@@ -1700,8 +1693,7 @@ VariableDejaPresente:
 
 
         CheminShapefileATraiter = Path.GetDirectoryName(FichierSHP)
-        Dim ODBF As String = Path.GetFileNameWithoutExtension(FichierSHP)
-        Form4.TextBox1.Text = ODBF
+        Form4.TextBox1.Text = Path.GetFileNameWithoutExtension(FichierSHP)
         Form4.Panel1.Show()
         Application.DoEvents()
         Form4.TextBox2.Select(1, 1)
