@@ -59,7 +59,7 @@ Public Class Form5
     Private Sub Button6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         Dim IndexBoucle As Integer
-        Dim TexteEntre As String, ChaineMinuscule As String
+        Dim TexteEntre As String
 
         TexteEntre = TextBox2.Text
         If Len(TexteEntre) = 0 Then Exit Sub
@@ -72,10 +72,9 @@ Public Class Form5
             IndexBoucle = -1
             For Each ObjetVariable In CheckedListBox1.Items
                 IndexBoucle = IndexBoucle + 1
-                ChaineMinuscule = CStr(ObjetVariable)
                 ' A result of 1 means a case-sensitive prefix match. A match found further inside
                 ' the item does not count.
-                If InStr(1, ChaineMinuscule, TexteEntre, vbBinaryCompare) = 1 Then
+                If InStr(1, CStr(ObjetVariable), TexteEntre, vbBinaryCompare) = 1 Then
                     If CheckedListBox1.GetItemCheckState(IndexBoucle) = CheckState.Unchecked Then
                         CheckedListBox1.SetItemChecked(IndexBoucle, True)
                         Exit For
@@ -316,7 +315,7 @@ EnregPasSuivant:
     End Sub
     Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
 
-        Dim CompteurBoucle As Integer, TexteEntre As String, ChaineMinuscule As String
+        Dim CompteurBoucle As Integer, TexteEntre As String
         TexteEntre = TextBox1.Text
 
         If Len(TexteEntre) <> 0 Then
@@ -324,8 +323,7 @@ EnregPasSuivant:
             CompteurBoucle = -1
             For Each ObjetVariable In CheckedListBox1.Items
                 CompteurBoucle = CompteurBoucle + 1
-                ChaineMinuscule = CStr(ObjetVariable)
-                If InStr(1, ChaineMinuscule, TexteEntre, vbBinaryCompare) = 1 Then
+                If InStr(1, CStr(ObjetVariable), TexteEntre, vbBinaryCompare) = 1 Then
                     CheckedListBox1.TopIndex = CompteurBoucle
                     TextBox1.BackColor = Color.LightGreen
                     Exit Sub

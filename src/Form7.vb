@@ -201,8 +201,7 @@ Public Class Form7
                     nNonType = nNonType + 1
                 End If
             Next i
-            ValeurItem0 = RechercheResource("T0171") & nNonType.ToString
-            Label2.Text = ValeurItem0
+            Label2.Text = RechercheResource("T0171") & nNonType.ToString
             Application.DoEvents()
             ' The flag stays set after the first change, so the save button reappears on every
             ' later change until the form loads again.

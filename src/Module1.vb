@@ -158,9 +158,9 @@ Module Module1
         Form1.CheckedListBox6.Items.Clear()
 
         Dim inullcount As Integer = 0
-        ' iListBox45 is the column of the last non-empty header found from column 2, or 1. ListBox5
-        ' then reads columns 1 through it. Example: headers in columns 1 to 4 give iListBox45 = 4.
-        Dim iListBox45 As Integer = 1
+        ' DerniereColonneEntete is the column of the last non-empty header found from column 2, or 1. ListBox5
+        ' then reads columns 1 through it. Example: headers in columns 1 to 4 give DerniereColonneEntete = 4.
+        Dim DerniereColonneEntete As Integer = 1
 
         For i = 2 To nColsCodes
             ' Remplir les listes codes des statistiques (LB2) et celles des couvertures (LB4)
@@ -169,7 +169,7 @@ Module Module1
             If StatsII <> "" Then
                 Form1.ListBox2.Items.Add(StatsII)
                 Form1.ListBox4.Items.Add(StatsII)
-                iListBox45 = i
+                DerniereColonneEntete = i
                 inullcount = 0
             Else
                 inullcount += 1
@@ -182,7 +182,7 @@ Module Module1
         Next
 
         ' Remplir la liste codes des couvertures (LB5)
-        For i = 1 To iListBox45
+        For i = 1 To DerniereColonneEntete
             RefCodeII = FichierCodes.GetCellValueAsString(LigneDebutCodes, i)
             If RefCodeII <> "" Then
                 Form1.ListBox5.Items.Add(RefCodeII)
@@ -393,17 +393,17 @@ Module Module1
         ' ColonneFichierStats starts at 2 and gains one per tag decision, so three tagged columns
         ' leave it at 5. It later bounds the formula check and the header style search.
         Dim ColonneFichierStats As Integer = 2 ' Pointe la première colonne de statistique (la deuxième) dans le fichier stat
-        Dim nColCode As String
+        Dim NomColStats As String
 
         Dim stat As String
 
         For k = 2 To nColsStats
-            nColCode = FichierStats.GetCellValueAsString(LigneDebutStats, k)
-            If nColCode <> "" Then
+            NomColStats = FichierStats.GetCellValueAsString(LigneDebutStats, k)
+            If NomColStats <> "" Then
                 ' Here only "NOM" keeps its header untagged; the path without codes also spares
                 ' NAME, NOMBRE, NOME and NUME.
-                If nColCode <> "NOM" Then   'Eliminer le libellé
-                    Dim StatII As String = nColCode
+                If NomColStats <> "NOM" Then   'Eliminer le libellé
+                    Dim StatII As String = NomColStats
                     ' A name ticked in CheckedListBox1 gets _N_ here. After that it no longer
                     ' equals any CheckedListBox2 item, so a column ticked in both lists ends up
                     ' tagged _N_ only.
@@ -506,7 +506,7 @@ Module Module1
         ' hold the deduplicated entries.
         Dim cptr As Integer = 0
         Dim ligne As Integer
-        Dim Statρ01, Statρ02, CodeII As String
+        Dim Stat01, Stat02, CodeII As String
         ' ListBox5 leaves out empty headers, so the code column is found by its header.
         Dim ColCodeIndex As Integer = 1
         For j = 1 To nColsCodes
@@ -521,8 +521,8 @@ Module Module1
             If Stopper Then Exit Sub
             'Lecture de la colonne de manière à éliminer les lignes sans code commune (domaine maritime par exemple)
             CodeII = FichierCodes.GetCellValueAsString(ligne, ColCodeIndex)
-            Statρ01 = FichierCodes.GetCellValueAsString(ligne, ColInsee01Index)
-            Statρ02 = FichierCodes.GetCellValueAsString(ligne, ColInsee02Index)
+            Stat01 = FichierCodes.GetCellValueAsString(ligne, ColInsee01Index)
+            Stat02 = FichierCodes.GetCellValueAsString(ligne, ColInsee02Index)
 
             ' Vérifier que le libellé ne soit pas déjà existant
             For a = 1 To ligne - 1
@@ -535,8 +535,8 @@ Module Module1
             ' from the ListBox4 column.
             cptr = cptr + 1
             Codes(cptr, 1) = CodeII
-            Codes(cptr, 2) = Statρ01
-            Codes(cptr, 3) = Statρ02
+            Codes(cptr, 2) = Stat01
+            Codes(cptr, 3) = Stat02
             TabIntermediaire(cptr) = CodeII
 SkipThisLine:
         Next
@@ -559,14 +559,14 @@ SkipThisLine:
         '----------------------------------------
         Dim kj As Integer = 0
         ' TabMerge is indexed by statistics row number and holds the category for that row.
-        Dim merg01, merg02, MergI As String
+        Dim CodeTableau, ModaliteTableau, CodeLigneStats As String
 
-        Dim nColListeFinale As String = Form1.ListBox5.SelectedItem
+        Dim NomColJointure As String = Form1.ListBox5.SelectedItem
 
         ' The join column is looked up by name in header row 1 of the statistics sheet.
         For k = 1 To nColsStats
             ' Déterminer le numéro de colonne pour le champ dans lequel le MERGE va s'effectuer
-            If nColListeFinale = FichierStats.GetCellValueAsString(1, k) Then
+            If NomColJointure = FichierStats.GetCellValueAsString(1, k) Then
                 kj = k
                 Exit For
             End If
@@ -589,7 +589,7 @@ SkipThisLine:
         'Lire le fichier stat fichier ouvert.xlsx
         For l = LigneDebutStats + 1 To nLignesStats
             If Stopper Then Exit Sub
-            MergI = FichierStats.GetCellValueAsString(l, kj)
+            CodeLigneStats = FichierStats.GetCellValueAsString(l, kj)
 
             ' True only when l is a multiple of 100, so the status text is refreshed every hundred
             ' rows.
@@ -606,10 +606,10 @@ SkipThisLine:
             For b = LigneDebutCodes To nLignesCodes
                 ' Codes is deduplicated on column 1, so at most one entry matches. Rows with no
                 ' match leave TabMerge empty for that row and go to no output file.
-                merg01 = Codes(b, 1)
-                merg02 = Codes(b, 2)
-                If merg01 = MergI Then
-                    TabMerge(l) = merg02
+                CodeTableau = Codes(b, 1)
+                ModaliteTableau = Codes(b, 2)
+                If CodeTableau = CodeLigneStats Then
+                    TabMerge(l) = ModaliteTableau
                 End If
             Next
 
@@ -654,12 +654,12 @@ SkipThisLine:
             ListerModalites(Codes, LigneDebutCodes, nLignesCodes)
 
             ' Boucle de création des fichiers des statistiques par modalité de la liste codes (ListBox5) 
-            Dim FichierCsv
+            Dim FichierTemp
             Try
                 ' Output is built from a saved copy, Temp.xlsx, so the row and column deletions
                 ' below never reach the source file. The copy is deleted at the end.
                 FichierStats.SaveAs(RepertoireStatistiques & "\Temp.xlsx")    'supprimer FichierStats  chargé précédemment
-                FichierCsv = New SpreadsheetLight.SLDocument(RepertoireStatistiques & "\Temp.xlsx")
+                FichierTemp = New SpreadsheetLight.SLDocument(RepertoireStatistiques & "\Temp.xlsx")
             Catch ex As Exception
                 MsgBox(ex.Message, vbCritical, "Eclats")
                 Form1.Hide()
@@ -670,7 +670,7 @@ SkipThisLine:
                 Exit Sub
             End Try
             'Supprimer les premières lignes du fichier statistiques avant l'entête de colonnes
-            FichierCsv.DeleteRow(1, LigneDebutStats - 1)
+            FichierTemp.DeleteRow(1, LigneDebutStats - 1)
 
             stat = ShapeSelection.RechercheResource("T0037") & Form1.CheckedListBox6.CheckedItems.Count.ToString & ShapeSelection.RechercheResource("T0038") & TimeString  '"2. Lecture du fichier stat;  " 
             Form1.Label11.Text = stat
@@ -697,32 +697,32 @@ SkipThisLine:
                 ' column 2, so ticked columns are removed here. Deleting from the highest index
                 ' down keeps the positions of the columns still to delete unchanged.
                 For iCol As Integer = ColListeFichier To 1 Step -1
-                    FichierCsv.DeleteColumn(ColTransfA(iCol) + 2, 1)
+                    FichierTemp.DeleteColumn(ColTransfA(iCol) + 2, 1)
                 Next
             End If
 
             ' Recherche nombre de colonnes du fichier stat à évaluer après la destruction des colonnes inutiles
-            Dim FichierStatsColonnes As Integer = FichierCsv.GetWorksheetStatistics.EndColumnIndex
+            Dim FichierStatsColonnes As Integer = FichierTemp.GetWorksheetStatistics.EndColumnIndex
             'Rechercher le nombre de colonnes - sans calculer la matrice entière
             Dim nbcol As Long = 0
             ' Columns are counted up to the first empty header. Headers in A to E with F empty
             ' give 5.
             For j = 1 To FichierStatsColonnes
-                stat = FichierCsv.GetCellValueAsString(1, j)
+                stat = FichierTemp.GetCellValueAsString(1, j)
                 If stat = "" Then Exit For
                 nbcol = nbcol + 1
             Next
             FichierStatsColonnes = nbcol
 
             'Sélectionner l'activ cell en première case de tableau
-            FichierCsv.SetActiveCell("A1")
+            FichierTemp.SetActiveCell("A1")
 
             ' Déterminer la liste des colonnes dont les données ont un type Q, R, N
             Dim TabQRN(FichierStatsColonnes + 1) As String
             ' The slot after the last column is tagged too, as "" (text). _Q_ is tested before _R_
             ' and _N_, so a name holding several tags takes the first in that order.
             For I = 1 To FichierStatsColonnes + 1
-                stat = FichierCsv.GetCellValueAsString(1, I)
+                stat = FichierTemp.GetCellValueAsString(1, I)
                 If InStr(1, stat, "_Q_") > 0 Then
                     TabQRN(I) = "Q"
                 ElseIf InStr(1, stat, "_R_") > 0 Then
@@ -741,7 +741,7 @@ SkipThisLine:
             System.Threading.Thread.Sleep(2000)
 
             ' Créer les nouveaux fichiers de sortie par modalité de substitution de codeINSEE existant dans ListeCode de la listbox5
-            Dim NbLignesparModalite As Long
+            Dim LigneCelluleVide As Long
 
             ' TabMsgFin holds at most one warning per category, indexed like ListeModal.
             Dim TabMsgFin(kModal) As String
@@ -754,12 +754,12 @@ SkipThisLine:
             For kModal01 = 0 To kModal - 1
                 If Stopper Then Exit Sub ' quitter la procédure exécutée dans un Task
                 '-------------- à inclure en cas de choix des couvertures seulement
-                Dim Modal00 As String = ListeModal(kModal01)
+                Dim ModaliteEnCours As String = ListeModal(kModal01)
                 ' Only categories ticked in CheckedListBox6 are written; any other jumps to Skip1.
                 For Each item In Form1.CheckedListBox6.CheckedItems
                     'Avec seulement les  modalités dont la case est cochée du control CheckBoxList6
                     stat = item.ToString
-                    If stat = Modal00 Then GoTo ModaliteCochee
+                    If stat = ModaliteEnCours Then GoTo ModaliteCochee
                 Next
 
                 GoTo Skip1
@@ -770,7 +770,7 @@ ModaliteCochee:
                 FichierSortie = New SpreadsheetLight.SLDocument
 
                 For I = 1 To FichierStatsColonnes
-                    stat = FichierCsv.GetCellValueAsString(1, I)
+                    stat = FichierTemp.GetCellValueAsString(1, I)
                     FichierSortie.SetCellValue(1, I, stat)
                 Next
 
@@ -781,7 +781,7 @@ ModaliteCochee:
                 ' Width and header style are set one column past the last one, matching the extra
                 ' TabQRN slot.
                 For I04 As Integer = 1 To FichierStatsColonnes + 1
-                    stat = FichierCsv.GetCellValueAsString(1, I04)
+                    stat = FichierTemp.GetCellValueAsString(1, I04)
                     StyleCode01 = FichierSortie.GetCellStyle(1, I04)
                     Dim taille As Object
                     Select Case I04
@@ -799,11 +799,11 @@ ModaliteCochee:
                     End Select
                     FichierSortie.SetColumnWidth(I04, taille)
                     For i2 = 1 To ColonneFichierStats + 1
-                        Statρ01 = FichierSortie.GetCellValueAsString(1, i2)
-                        If stat = Statρ01 Then
+                        Stat01 = FichierSortie.GetCellValueAsString(1, i2)
+                        If stat = Stat01 Then
                             ' The header style starts from the source header cell of the same
                             ' column, then gets the fill of its tag.
-                            Dim cell = FichierCsv.GetCellStyle(1, I04)
+                            Dim cell = FichierTemp.GetCellStyle(1, I04)
                             StyleCode01 = DirectCast(cell, SpreadsheetLight.SLStyle)
                             Select Case TabQRN(I04)
                                 Case "Q"
@@ -841,13 +841,13 @@ ModaliteCochee:
                 Dim StyleTab(FichierStatsColonnes + 1) As SpreadsheetLight.SLStyle
 
                 For i4 = 1 To FichierStatsColonnes + 1
-                    stat = FichierCsv.GetCellValueAsString(1, i4)
+                    stat = FichierTemp.GetCellValueAsString(1, i4)
                     For i5 = 1 To ColonneFichierStats + 1
-                        Statρ01 = FichierSortie.GetCellValueAsString(1, i5)
-                        If stat = Statρ01 Then
+                        Stat01 = FichierSortie.GetCellValueAsString(1, i5)
+                        If stat = Stat01 Then
                             ' Data cell styles start from row 2, the first data row of the source,
                             ' before the tag fill is applied.
-                            Dim cell = FichierCsv.GetCellStyle(2, i4)
+                            Dim cell = FichierTemp.GetCellStyle(2, i4)
                             StyleCode02 = DirectCast(cell, SpreadsheetLight.SLStyle)
                             Select Case TabQRN(i4)
                                 Case "Q"
@@ -878,13 +878,13 @@ ModaliteCochee:
                 Next
 
                 'Determiner la hauteur des lignes
-                Dim rowHauteur As Double = FichierCsv.GetHeight(3, 2)
+                Dim rowHauteur As Double = FichierTemp.GetHeight(3, 2)
                 ' Row height for the output is taken from the working copy, less 0.25.
                 rowHauteur = rowHauteur - 0.25
 
 
                 'Sans migraine inutile : chercher le nombre de lignes de FichierStats
-                nLignesStats = FichierCsv.GetWorksheetStatistics.EndrowIndex
+                nLignesStats = FichierTemp.GetWorksheetStatistics.EndrowIndex
                 ' ExistModal limits the empty-cell warning to one per category: the first empty
                 ' cell met.
                 Dim ExistModal As Boolean = False
@@ -894,20 +894,20 @@ ModaliteCochee:
                 ' only while the working copy keeps those same row numbers, which holds while
                 ' LigneDebutStats is 1 and the DeleteRow call above removes no rows.
                 For i3 = 2 To nLignesStats
-                    ' Copier la ligne du fichier stat dans la feuille de sortie si MERGE = Modal00
+                    ' Copier la ligne du fichier stat dans la feuille de sortie si MERGE = ModaliteEnCours
 
-                    If TabMerge(i3) = Modal00 Then
+                    If TabMerge(i3) = ModaliteEnCours Then
                         iModal += 1
                         For i4 = 1 To FichierStatsColonnes
-                            stat = FichierCsv.GetCellValueAsString(i3, i4)
+                            stat = FichierTemp.GetCellValueAsString(i3, i4)
                             If stat = "" Then
                                 If Not ExistModal Then
-                                    ' NbLignesparModalite is the output row of that first empty
+                                    ' LigneCelluleVide is the output row of that first empty
                                     ' cell; output row 1 is the header.
-                                    NbLignesparModalite = iModal + 1
+                                    LigneCelluleVide = iModal + 1
 
-                                    Dim MsgModal As String = ShapeSelection.RechercheResource("T0137") & NbLignesparModalite.ToString & ShapeSelection.RechercheResource("T0138") _
-                                            & i4.ToString & " !" & vbCrLf & Form1.ListBox2.SelectedItem.ToString & " = " & Modal00 & vbCrLf
+                                    Dim MsgModal As String = ShapeSelection.RechercheResource("T0137") & LigneCelluleVide.ToString & ShapeSelection.RechercheResource("T0138") _
+                                            & i4.ToString & " !" & vbCrLf & Form1.ListBox2.SelectedItem.ToString & " = " & ModaliteEnCours & vbCrLf
                                     TabMsgFin(kModal01) = MsgModal
                                     ExistModal = True
                                 End If
@@ -959,11 +959,11 @@ ModaliteCochee:
                 If iModal > 0 Then
                     ' A file is saved only when at least one row matched the category.
                     Dim nom_fichier As String
-                    nom_fichier = Form1.ListBox2.SelectedItem.ToString & "_" & Modal00 & "_"
+                    nom_fichier = Form1.ListBox2.SelectedItem.ToString & "_" & ModaliteEnCours & "_"
                     ' The name is TextBox1 + ListBox2 item + "_" + category + "_" + TextBox2. With
                     ' prefix "P_", item "REG", category "11" and suffix "v", it gives
                     ' "P_REG_11_v".
-                    nom_fichier = Form1.TextBox1.Text.ToString & nom_fichier & Form1.TextBox2.Text.ToString
+                    nom_fichier = Form1.TextBox1.Text & nom_fichier & Form1.TextBox2.Text
                     CorrigerNomFichier(nom_fichier)
 
                     ' - supprimer le _N_ (ajouté lors du traitement) dans le nom du fichier de sortie
@@ -1116,14 +1116,14 @@ Skip1:
                 End Try
                 Exit Sub
             End If
-            Dim Modal00 As String = item.ToString
+            Dim ModaliteEnCours As String = item.ToString
             Dim Lignes As New List(Of Integer)
             For l = LigneDebutStats + 1 To UBound(TabMerge)
-                If TabMerge(l) = Modal00 Then Lignes.Add(l)
+                If TabMerge(l) = ModaliteEnCours Then Lignes.Add(l)
             Next
             If Lignes.Count = 0 Then Continue For
             iLigne += 1
-            FichierSortie.SetCellValue(iLigne, 1, Modal00)
+            FichierSortie.SetCellValue(iLigne, 1, ModaliteEnCours)
             Try
                 FichierSortie.SetCellStyle(iLigne, 1, StyleTab(1))
             Catch
@@ -1181,7 +1181,7 @@ Skip1:
 
         'Sauvegarde si une ligne au moins a été écrite, nommée comme les fichiers éclatés sans la modalité
         If iLigne > 1 Then
-            Dim nom_fichier As String = Form1.TextBox1.Text.ToString & Form1.ListBox2.SelectedItem.ToString & "_" & Form1.TextBox2.Text.ToString
+            Dim nom_fichier As String = Form1.TextBox1.Text & Form1.ListBox2.SelectedItem.ToString & "_" & Form1.TextBox2.Text
             CorrigerNomFichier(nom_fichier)
             nom_fichier = Replace(nom_fichier, "_N_", "")
             Dim SaveFichier As String
@@ -1241,21 +1241,21 @@ Skip1:
     Private Sub ListerModalites(ByVal Codes As String(,), ByVal LigneDebutCodes As Integer, ByVal nLignesCodes As Integer)
         'Lister les modalités contenues dans le tableau des codes
 
-        Dim CodeII As String 'Modalité en cours de traitement
+        Dim ModaliteEnCours As String 'Modalité en cours de traitement
 
         'Créer une liste de modalités
         kModal = 0
         ListeModal.Clear()
         For ligne = LigneDebutCodes To nLignesCodes
             'Lecture de la 2e colonne du tableau des codes
-            CodeII = Codes(ligne, 2)
+            ModaliteEnCours = Codes(ligne, 2)
 
             'Vérification s'il existe une modalité nouvelle, on considère la logique de non existence
-            If Not ExisteModalite(CodeII, ListeModal, kModal) Then
+            If Not ExisteModalite(ModaliteEnCours, ListeModal, kModal) Then
                 ' kModal must equal the number of entries added, since ExisteModalite searches
                 ' only the first kModal items.
                 kModal = kModal + 1
-                ListeModal.Add(CodeII)
+                ListeModal.Add(ModaliteEnCours)
             End If
         Next
     End Sub
@@ -1377,32 +1377,31 @@ Skip1:
         EndcolIndex = Nothing
         Excel_nCols_nLignes(EndRowIndex, EndcolIndex, FichierSortie)
 
-        Dim LigneIII As String = ""
+        Dim TexteComplet As String = ""
 
         Dim SeparateurDecimal As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
         ' The whole text is built in memory and written once at the end.
         For i3 As Long = 1 To EndRowIndex
             'Lecture ligne par ligne + concaténation
-            Dim ColIII As String = ""
-            Dim CellIII As String
+            Dim LigneTexte As String = ""
+            Dim TexteCellule As String
             For i4 As Long = 1 To EndcolIndex
                 'Lecture cellule par cellule + concaténation
-                CellIII = FichierSortie.GetCellValueAsString(i3, i4)
+                TexteCellule = FichierSortie.GetCellValueAsString(i3, i4)
                 'S'assurer qu'il n'y ait pas de point décimaux mais bien le séparateur décimal local
-                CellIII = Replace(CellIII, ".", SeparateurDecimal)
+                TexteCellule = Replace(TexteCellule, ".", SeparateurDecimal)
                 ' Ajout d'une tabulation après chaque cellule
-                ColIII = ColIII & CellIII & Chr(9)
+                LigneTexte = LigneTexte & TexteCellule & vbTab
             Next
-            Dim longueur As Long = Len(ColIII)
             ' Drops the tab after the last cell.
-            ColIII = Mid(ColIII, 1, longueur - 1)
-            LigneIII = LigneIII & ColIII & Chr(13) & Chr(10)
+            LigneTexte = Mid(LigneTexte, 1, Len(LigneTexte) - 1)
+            TexteComplet = TexteComplet & LigneTexte & vbCrLf
 
         Next
 
         'Ecriture dans fichier
-        FichierTexte.Write(LigneIII)
+        FichierTexte.Write(TexteComplet)
         FichierTexte.Close()
 
     End Sub
@@ -1600,7 +1599,7 @@ Skip1:
 
         '' Créer les fichiers de sortie par modalité de substitution de codeINSEE existant dans ListeCode de la listbox5
         'Choix de l'option avec tableau : dans tous les cas le tableau est utilisé pour définir la liste des communes à sortir
-        Dim NbLignesparModalite As Long
+        Dim LigneCelluleVide As Long
 
         Dim TabMsgFin(kModal) As String
 
@@ -1625,11 +1624,11 @@ Skip1:
                 Exit Sub
             End If
 
-            Dim Modal00 As String = ListeModal(kModal01)
+            Dim ModaliteEnCours As String = ListeModal(kModal01)
 
             For Each item In Form1.CheckedListBox6.CheckedItems
                 stat = item.ToString
-                If stat = Modal00 Then GoTo ModaliteCochee
+                If stat = ModaliteEnCours Then GoTo ModaliteCochee
             Next
 
             GoTo Skip1
@@ -1670,8 +1669,8 @@ ModaliteCochee:
                 End Select
                 FichierSortie.SetColumnWidth(I04, taille)
                 For i2 = 1 To nColsStats2
-                    Dim statρ As String = FichierSortie.GetCellValueAsString(1, i2)
-                    If stat = statρ Then
+                    Dim EnteteSortie As String = FichierSortie.GetCellValueAsString(1, i2)
+                    If stat = EnteteSortie Then
                         Dim cell = FichierTemp.GetCellStyle(1, I04)
                         StyleCode01 = DirectCast(cell, SpreadsheetLight.SLStyle)
                         Select Case TabQRN(I04)
@@ -1733,8 +1732,8 @@ ModaliteCochee:
             For i4 = 1 To nColsStats2 + 1
                 stat = FichierTemp.GetCellValueAsString(1, i4)
                 For i5 = 1 To j_LibEtab + 1
-                    Dim statρ As String = FichierSortie.GetCellValueAsString(1, i5)
-                    If stat = statρ Then
+                    Dim EnteteSortie As String = FichierSortie.GetCellValueAsString(1, i5)
+                    If stat = EnteteSortie Then
                         Dim cell = FichierTemp.GetCellStyle(2, i4)
                         StyleCode02 = DirectCast(cell, SpreadsheetLight.SLStyle)
                         Select Case TabQRN(i4)
@@ -1781,25 +1780,25 @@ ModaliteCochee:
             Dim iModal As Integer = 0  'comptage du nombre de lignes dans le fichier sortie
             ' Without a code file, ListBox2 lists the statistics headers from column 2 onward, so
             ' item index 0 is sheet column 2. That is where the offset of 2 comes from.
-            Dim Niveau As Integer = Form1.ListBox2.SelectedIndex + 2
+            Dim ColonneModalite As Integer = Form1.ListBox2.SelectedIndex + 2
             ' Data rows are sorted on the category column before the scan, so the rows of one
             ' category sit together. The loop below depends on this, because it stops at the first
             ' non-matching row after a match.
-            FichierTemp.Sort(2, 1, nLignesStats + 1, nColsStats, Niveau, True)
+            FichierTemp.Sort(2, 1, nLignesStats + 1, nColsStats, ColonneModalite, True)
             Dim ModaliteTrouvee As Boolean = False
             For i3 = 2 To nLignesStats
                 ' The category is matched against the cell text of the sort column.
-                If CStr(FichierTemp.GetCellValueAsString(i3, Niveau)) = Modal00 Then
+                If CStr(FichierTemp.GetCellValueAsString(i3, ColonneModalite)) = ModaliteEnCours Then
                     ModaliteTrouvee = True
                     iModal += 1
                     For i4 = 1 To nColsStats2
                         stat = FichierTemp.GetCellValueAsString(i3, i4)
                         If stat = "" Then
                             If Not ExistModal Then
-                                NbLignesparModalite = iModal + 1
+                                LigneCelluleVide = iModal + 1
 
-                                Dim MsgModal As String = ShapeSelection.RechercheResource("T0137") & NbLignesparModalite.ToString & ShapeSelection.RechercheResource("T0138") _
-                                        & i4.ToString & " !" & vbCrLf & Form1.ListBox2.SelectedItem.ToString & " = " & Modal00 & vbCrLf
+                                Dim MsgModal As String = ShapeSelection.RechercheResource("T0137") & LigneCelluleVide.ToString & ShapeSelection.RechercheResource("T0138") _
+                                        & i4.ToString & " !" & vbCrLf & Form1.ListBox2.SelectedItem.ToString & " = " & ModaliteEnCours & vbCrLf
                                 TabMsgFin(kModal01) = MsgModal
                                 ExistModal = True
                             End If
@@ -1847,8 +1846,8 @@ ModaliteCochee:
             If iModal > 0 Then
                 ' Same naming rule as with a code file, including the removal of "_N_".
                 Dim nom_fichier As String
-                nom_fichier = Form1.ListBox2.SelectedItem.ToString & "_" & Modal00 & "_"
-                nom_fichier = Form1.TextBox1.Text.ToString & nom_fichier & Form1.TextBox2.Text.ToString
+                nom_fichier = Form1.ListBox2.SelectedItem.ToString & "_" & ModaliteEnCours & "_"
+                nom_fichier = Form1.TextBox1.Text & nom_fichier & Form1.TextBox2.Text
                 CorrigerNomFichier(nom_fichier)
 
                 nom_fichier = Replace(nom_fichier, "_N_", "")

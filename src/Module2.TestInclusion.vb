@@ -9,7 +9,7 @@ Partial Module Module2
     ''' Takes the bounding box of the selected outlines (still in file units), scales it to fit the
     ''' 2955 × 2955 bitmap keeping its proportions, centres it, and converts the outlines in place
     ''' with the formula LireElementSHPATester applies to the tested shapes. Example: A (0,0)-(10,10)
-    ''' and B (20,0)-(30,10) give Facteur1 = 98.5, EtendueX2 = 0 and Miny2 = 985.
+    ''' and B (20,0)-(30,10) give Facteur1 = 98.5, MargeX2 = 0 and Miny2 = 985.
     ''' </summary>
     Public Sub RecalculerCoordonneesPolygonesRegionSelect()
         Dim NombrePolygones As Long = PolygonesRegionSelect(0).NumCoord
@@ -28,14 +28,14 @@ Partial Module Module2
         FacteurX1 = 2955 / EtendueX1
         FacteurY1 = 2955 / EtendueY1
         Facteur1 = Math.Min(FacteurX1, FacteurY1)      'même échelle sur les deux axes
-        EtendueX2 = (2955 - EtendueX1 * Facteur1) / 2   'marges qui centrent le dessin
+        MargeX2 = (2955 - EtendueX1 * Facteur1) / 2   'marges qui centrent le dessin
         Miny2 = (2955 - EtendueY1 * Facteur1) / 2
-        Minx2 = EtendueX2
-        Maxx2 = 2955 - EtendueX2
+        Minx2 = MargeX2
+        Maxx2 = 2955 - MargeX2
 
         For i As Long = 1 To NombrePolygones
             For j As Long = 0 To PolygonesRegionSelect(i).NumCoord
-                PolygonesRegionSelect(i).Coord(j).X = (PolygonesRegionSelect(i).Coord(j).X - Minx1) * Facteur1 + EtendueX2
+                PolygonesRegionSelect(i).Coord(j).X = (PolygonesRegionSelect(i).Coord(j).X - Minx1) * Facteur1 + MargeX2
                 PolygonesRegionSelect(i).Coord(j).Y = 2955 - (PolygonesRegionSelect(i).Coord(j).Y - Miny1) * Facteur1 - Miny2
             Next
         Next

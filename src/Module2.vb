@@ -29,7 +29,7 @@ Partial Module Module2
     Public Minx1 As Double, Maxx1 As Double, Miny1 As Double, Maxy1 As Double
     Public EtendueX1 As Double, EtendueY1 As Double, FacteurX1 As Double, FacteurY1 As Double, Facteur1 As Double
     Public Minx2 As Double, Maxx2 As Double, Miny2 As Double
-    Public EtendueX2 As Double
+    Public MargeX2 As Double
     Public NumIdentifiantsSelect As Long
 
     Public NombreEnregistrementsSelectionnesFinal As Long
@@ -55,23 +55,23 @@ Partial Module Module2
         PolygonesRegionSelect(0).NumCoord = 0
         Dim IdenPoly As String
 
-        Dim bw3 As FileStream = Nothing
-        Dim bw4 As BinaryReader = Nothing
+        Dim FileStreamSHX As FileStream = Nothing
+        Dim BinaryReaderSHP As BinaryReader = Nothing
 
-        Dim bw1 As FileStream = Nothing
-        Dim bw2 As BinaryReader = Nothing
+        Dim FileStreamSHP As FileStream = Nothing
+        Dim BinaryReaderSHX As BinaryReader = Nothing
 
-        Dim NumberShapeType As Long, m_FileLength As Long, ShapeType As Long
+        Dim NumberShapeType As Long, LongueurFichierSHP As Long, nUnitesEnCours As Long
 
         NomFichierShp = DossierBaseCarto + "\" + Form5.ListBox1.SelectedItem + ".shp"          'fichier *.shp
         NomFichierShx = DossierBaseCarto + "\" + Form5.ListBox1.SelectedItem + ".shx"          'fichier *.shx
 
-        InitialiserSHX_SHP(NomFichierShp, bw1, NomFichierShx, bw3, bw2, bw4, NumberShapeType, m_FileLength)
+        InitialiserSHX_SHP(NomFichierShp, FileStreamSHP, NomFichierShx, FileStreamSHX, BinaryReaderSHX, BinaryReaderSHP, NumberShapeType, LongueurFichierSHP)
         ' Header shape types 1 (point), 3 (polyline), 5 (polygon), 13 (polyline Z), 15 (polygon Z)
         ' and 25 (polygon M) pass. The listed others stop the run with a message.
         Select Case NumberShapeType
             Case 1, 3, 5, 13, 15, 25
-                ShapeType = 0
+                nUnitesEnCours = 0
             Case 8
                 FauxType = "8 MultiPoint"
             Case 11
@@ -89,8 +89,8 @@ Partial Module Module2
         End Select
         If FauxType <> "" Then
             MsgBox(RechercheResource("T0182") & FauxType & vbCrLf & vbCrLf & RechercheResource("T0226"), vbCritical, "Eclats")
-            FermerStreamsSHX(bw3, bw2)
-            FermerStreamsSHP(bw1, bw4)
+            FermerStreamsSHX(FileStreamSHX, BinaryReaderSHX)
+            FermerStreamsSHP(FileStreamSHP, BinaryReaderSHP)
             InitCroisementShapefiles()
             Exit Sub
         End If
@@ -112,29 +112,29 @@ Partial Module Module2
                 End If
             Next
 
-            Dim NumFinalPoint As Long
+            Dim PositionEnregistrement As Long
             Try
                 ' The SHX entry gives the record's byte position. The SHP record header then holds
                 ' the record number and the content length, big-endian, followed by the shape type
                 ' in little-endian, which LireElementSHPselect reads.
-                Dim NumeroEnregistrement As Long = BigEndian32(bw2.ReadBytes(4))
-                NumFinalPoint = NumeroEnregistrement * 2
-                Dim LongueurEnregistrement As Long = BigEndian32(bw2.ReadBytes(4))
+                Dim PositionEnregistrementMots As Long = BigEndian32(BinaryReaderSHX.ReadBytes(4))
+                PositionEnregistrement = PositionEnregistrementMots * 2
+                Dim LongueurEnregistrement As Long = BigEndian32(BinaryReaderSHX.ReadBytes(4))
                 LongueurEnregistrement *= 2
-                bw4.BaseStream.Seek(NumFinalPoint, SeekOrigin.Begin)
-                Dim ShapeType2 As Long = BigEndian32(bw4.ReadBytes(4))
-                Dim LongueurEnregistrement2 As Long = BigEndian32(bw4.ReadBytes(4))
+                BinaryReaderSHP.BaseStream.Seek(PositionEnregistrement, SeekOrigin.Begin)
+                Dim NumeroEnregistrementShp As Long = BigEndian32(BinaryReaderSHP.ReadBytes(4))
+                Dim LongueurEnregistrement2 As Long = BigEndian32(BinaryReaderSHP.ReadBytes(4))
                 LongueurEnregistrement2 *= 2
                 Meansum += LongueurEnregistrement2
-                LireElementSHPselect(bw4, NumberShapeType, ShapeType, PolygonesRegionSelect, Keep, IdenPoly)
+                LireElementSHPselect(BinaryReaderSHP, NumberShapeType, nUnitesEnCours, PolygonesRegionSelect, Keep, IdenPoly)
 
             Catch ex As Exception
 
             End Try
 
         Next
-        FermerStreamsSHX(bw3, bw2)
-        FermerStreamsSHP(bw1, bw4)
+        FermerStreamsSHX(FileStreamSHX, BinaryReaderSHX)
+        FermerStreamsSHP(FileStreamSHP, BinaryReaderSHP)
 
     End Sub
 
@@ -145,19 +145,19 @@ Partial Module Module2
     Public Sub FormerRegionSelection()
         Dim PenSurlignage As Object = New Pen(Brushes.Yellow) With {.Width = 4}
 
-        Dim Epaisseur As Long
+        Dim NombreElementsCoches As Long
 
-        ' The array is 1-based and index 0 stays empty. Epaisseur ends equal to the number of
+        ' The array is 1-based and index 0 stays empty. NombreElementsCoches ends equal to the number of
         ' checked codes and is passed as kItems.
         Dim ListElementsCoches(Form5.CheckedListBox1.CheckedItems.Count) As String
-        Epaisseur = 0
+        NombreElementsCoches = 0
 
         For Each itemChecked In Form5.CheckedListBox1.CheckedItems             'extrait de la liste du champ à faire figurer un motif
-            Epaisseur += 1
-            ListElementsCoches(Epaisseur) = itemChecked.ToString
+            NombreElementsCoches += 1
+            ListElementsCoches(NombreElementsCoches) = itemChecked.ToString
         Next
 
-        LireSHPselect(ListElementsCoches, Epaisseur)
+        LireSHPselect(ListElementsCoches, NombreElementsCoches)
         ' A rejected shape type has already been reported and the state reset.
         If FauxType <> "" Then Exit Sub
         ' LireSHPselect stores outlines in file units, and they go through
@@ -259,7 +259,6 @@ Partial Module Module2
         ReDim TabListeCarto(0)
         NumBaseCarto = 0
         ReDim PolygonesRegionSelect(0)
-        Dim Icon(1) As Object          'tableau des tags associés aux controles
         CarteBitmap = Nothing
         AffichageCarte = Nothing
         CarteBitmap = New Bitmap(2955, 2955)
@@ -320,11 +319,11 @@ Partial Module Module2
                 NomFichierDbf = DossierBaseCarto & "\" & NomCourtFichierEntree & ".dbf"            'fichier *.dbf
                 NomFichierShx = DossierBaseCarto & "\" & NomCourtFichierEntree & ".shx"            'fichier *.shx
 
-                Dim FichierDbf As Object = New System.IO.FileInfo(NomFichierDbf).Exists
-                Dim FichierShx As Object = New System.IO.FileInfo(NomFichierShx).Exists
-                If FichierDbf = False Then
+                Dim YaFichierDbf As Object = New System.IO.FileInfo(NomFichierDbf).Exists
+                Dim YaFichierShx As Object = New System.IO.FileInfo(NomFichierShx).Exists
+                If YaFichierDbf = False Then
                     MsgBox(MsgResultat1 & vbCrLf & NomFichierDbf & vbCrLf & vbCrLf & MsgResultat2 & vbCrLf & NomFichierShp & vbCrLf & vbCrLf & MsgResultat3 & vbCrLf & DossierBaseCarto & " ." & vbCrLf & vbCrLf & MsgResultat4, vbExclamation, "Eclats")
-                ElseIf FichierShx = False Then
+                ElseIf YaFichierShx = False Then
                     MsgBox(MsgResultat1 & vbCrLf & NomFichierShx & vbCrLf & vbCrLf & MsgResultat2 & vbCrLf & NomFichierShp & vbCrLf & vbCrLf & MsgResultat3 & vbCrLf & DossierBaseCarto & " ." & vbCrLf & vbCrLf & MsgResultat4, vbExclamation, "Eclats")
                 Else
                     NumBaseCarto += 1
@@ -371,9 +370,9 @@ Partial Module Module2
     ''' bytes and each point 16 (two doubles). Example: 2 parts and 10 points need 8 + 160 = 168
     ''' bytes. The limit is the end of the file, not the end of the record.
     ''' </summary>
-    Private Sub VerifierTailleEnregistrement(ByVal BinaryReaderSHP As BinaryReader, ByVal NumParts As Long, ByVal NumFinalPoint As Long)
+    Private Sub VerifierTailleEnregistrement(ByVal BinaryReaderSHP As BinaryReader, ByVal NumParts As Long, ByVal NombrePoints As Long)
         Dim OctetsRestants As Long = BinaryReaderSHP.BaseStream.Length - BinaryReaderSHP.BaseStream.Position
-        If NumParts < 0 OrElse NumFinalPoint < 0 OrElse NumParts * 4 + NumFinalPoint * 16 > OctetsRestants Then
+        If NumParts < 0 OrElse NombrePoints < 0 OrElse NumParts * 4 + NombrePoints * 16 > OctetsRestants Then
             Throw New InvalidDataException("Enregistrement SHP incohérent.")
         End If
     End Sub
@@ -382,9 +381,9 @@ Partial Module Module2
     ''' Part start indices must lie between 0 and NumFinalPoint and never decrease. Two equal starts
     ''' give an empty part whose ring has NumCoord 0.
     ''' </summary>
-    Private Sub VerifierIndexParties(ByVal Parts() As Long, ByVal NumParts As Long, ByVal NumFinalPoint As Long)
+    Private Sub VerifierIndexParties(ByVal Parts() As Long, ByVal NumParts As Long, ByVal NombrePoints As Long)
         For m As Long = 1 To NumParts
-            If Parts(m) < 0 OrElse Parts(m) > NumFinalPoint OrElse (m > 1 AndAlso Parts(m) < Parts(m - 1)) Then
+            If Parts(m) < 0 OrElse Parts(m) > NombrePoints OrElse (m > 1 AndAlso Parts(m) < Parts(m - 1)) Then
                 Throw New InvalidDataException("Enregistrement SHP incohérent.")
             End If
         Next
@@ -402,7 +401,7 @@ Partial Module Module2
             Exit Sub
         End If
 
-        Dim NumPoints As Long, NumFinalPoint As Long
+        Dim NombrePoints As Long
         Dim NumParts As Long, Parts() As Long, NumCoord As Long
         FauxType = ""
         Select Case ShapeTypeNew
@@ -412,23 +411,22 @@ Partial Module Module2
 
                 NumParts = BinaryReaderSHP.ReadInt32()        'Numbre de polygones
                 ' Despite its name, this is the record's total point count. The last part ends at
-                ' NumFinalPoint - 1 because indices are zero-based. Example: starts 0 and 5 with 9
+                ' NombrePoints - 1 because indices are zero-based. Example: starts 0 and 5 with 9
                 ' points give parts 0-4 and 5-8.
-                NumFinalPoint = BinaryReaderSHP.ReadInt32()          'extrait le dernier point lu
-                VerifierTailleEnregistrement(BinaryReaderSHP, NumParts, NumFinalPoint)
+                NombrePoints = BinaryReaderSHP.ReadInt32()          'extrait le dernier point lu
+                VerifierTailleEnregistrement(BinaryReaderSHP, NumParts, NombrePoints)
                 ReDim Parts(NumParts)                         'Number of points for each Polygon
 
                 Dim FinalPoint(NumParts) As Long
                 'etablir la liste des points les uns à la suite des autres
                 For m As Long = 1 To NumParts
-                    NumPoints = BinaryReaderSHP.ReadInt32()           'recupère First Index
-                    Parts(m) = NumPoints
+                    Parts(m) = BinaryReaderSHP.ReadInt32()           'recupère First Index
                 Next
-                VerifierIndexParties(Parts, NumParts, NumFinalPoint)
+                VerifierIndexParties(Parts, NumParts, NombrePoints)
                 For m As Long = 1 To NumParts - 1
                     FinalPoint(m) = Parts(m + 1) - 1
                 Next
-                FinalPoint(NumParts) = NumFinalPoint - 1
+                FinalPoint(NumParts) = NombrePoints - 1
                 'lecture de crddonnées de chaque partie de la base multifacette
                 For IpLines As Long = 1 To NumParts
                     NumCoord = FinalPoint(IpLines) - Parts(IpLines) + 1
@@ -500,7 +498,7 @@ Partial Module Module2
             Exit Sub
         End If
 
-        Dim PointLngX As Double, PointLatY As Double, NumPoints As Long, NumFinalPoint As Long
+        Dim PointLngX As Double, PointLatY As Double, NombrePoints As Long
         Dim NumParts As Long, Parts() As Long, IpolygCoord As Long, NumCoord1 As Long
         'il y a controle pour n'importe quel type de base shape
         FauxType = ""
@@ -514,15 +512,15 @@ Partial Module Module2
                     PointLngX = BinaryReaderSHP.ReadDouble()           'extrait les coordonnées x
                     PointLatY = BinaryReaderSHP.ReadDouble()           'extrait les coordonnées y
 
-                    ' Conversion to bitmap pixels: x' = (x - Minx1) * Facteur1 + EtendueX2 and y'
+                    ' Conversion to bitmap pixels: x' = (x - Minx1) * Facteur1 + MargeX2 and y'
                     ' = 2955 - (y - Miny1) * Facteur1 - Miny2. The y axis is flipped because pixel
                     ' rows grow downward. Example: Minx1 = 100, Facteur1 = 2 and x = 150 give 100
-                    ' + EtendueX2.
+                    ' + MargeX2.
                     PointLngX = (PointLngX - Minx1) * Facteur1
                     PointLatY = (PointLatY - Miny1) * Facteur1
 
                     PointLatY = (PointLatY * -1) + 2955
-                    PointLngX += EtendueX2
+                    PointLngX += MargeX2
                     PointLatY -= Miny2
 
                     ' For a point, the only coordinate is stored in Coord(1), and Coord(0) stays
@@ -540,22 +538,21 @@ Partial Module Module2
                 BinaryReaderSHP.ReadBytes(32)                  'les coordonnées mini et maxi rectangulaire et le nombre de points ne sont pas utiles dans notre travail
 
                 NumParts = BinaryReaderSHP.ReadInt32()        'Numbre de polygones
-                NumFinalPoint = BinaryReaderSHP.ReadInt32()          'extrait le dernier point lu
-                VerifierTailleEnregistrement(BinaryReaderSHP, NumParts, NumFinalPoint)
+                NombrePoints = BinaryReaderSHP.ReadInt32()          'extrait le dernier point lu
+                VerifierTailleEnregistrement(BinaryReaderSHP, NumParts, NombrePoints)
                 ReDim Parts(NumParts)                         'Number of points for each Polygon
 
                 Dim FinalPoint(NumParts) As Long
                 'etablir la liste des points les uns à la suite des autres
                 For m As Long = 1 To NumParts
-                    NumPoints = BinaryReaderSHP.ReadInt32()           'recupère First Index
-                    Parts(m) = NumPoints
+                    Parts(m) = BinaryReaderSHP.ReadInt32()           'recupère First Index
                 Next
-                VerifierIndexParties(Parts, NumParts, NumFinalPoint)
+                VerifierIndexParties(Parts, NumParts, NombrePoints)
                 For m As Long = 1 To NumParts - 1
                     FinalPoint(m) = Parts(m + 1) - 1
                 Next
 
-                FinalPoint(NumParts) = NumFinalPoint - 1
+                FinalPoint(NumParts) = NombrePoints - 1
 
                 'lecture de crddonnées de chaque partie de la base multifacette
                 For IpLines As Long = 1 To NumParts
@@ -578,7 +575,7 @@ Partial Module Module2
                             PointLatY = (PointLatY - Miny1) * Facteur1
 
                             PointLatY = (PointLatY * -1) + 2955
-                            PointLngX += EtendueX2
+                            PointLngX += MargeX2
                             PointLatY -= Miny2
 
                             PolygonesRegionATester(IpolygCoord).Coord(NumPoint).X = PointLngX
@@ -624,7 +621,6 @@ Partial Module Module2
             Form0.Show()         'et on recommence l'édition
             Exit Sub
         End If
-        Dim Ajouter As Object = False
 
     End Sub
 
@@ -635,32 +631,31 @@ Partial Module Module2
     Private Sub SelectInShp()
         'la sélection consiste à questionner chaque élément du shp test par rapport à la sélection
 
-        Dim NumFinalPoint As Long
+        Dim PositionEnregistrement As Long
 
         Dim Meansum As Object = 0             'Somme de la longueur des paquets d'un polygone
         NombreEnregistrementsSelectionnesFinal = 0
-        Dim ListNewIdentifiantsSelect(10000)
 
-        Dim IdenSelect As String = Form5.ListBox3.SelectedItem
+        Dim NomCoucheATester As String = Form5.ListBox3.SelectedItem
         Dim Nlist1 As Long = 0
 
         ' This layer's DBF replaces TabDbf, read with the encoding of its own .cpg, and
         ' FormerRegionSelection relies on it still being loaded for the first extraction.
-        LireCPG(DossierBaseCarto & "\" & IdenSelect & ".cpg", EncodageDBF)
-        LireDBF(DossierBaseCarto & "\" & IdenSelect & ".dbf", EncodageDBF)
+        LireCPG(DossierBaseCarto & "\" & NomCoucheATester & ".cpg", EncodageDBF)
+        LireDBF(DossierBaseCarto & "\" & NomCoucheATester & ".dbf", EncodageDBF)
 
-        NomFichierShp = DossierBaseCarto & "\" & IdenSelect & ".shp"            'fichier *.shp
-        NomFichierShx = DossierBaseCarto & "\" & IdenSelect & ".shx"            'fichier *.shx
+        NomFichierShp = DossierBaseCarto & "\" & NomCoucheATester & ".shp"            'fichier *.shp
+        NomFichierShx = DossierBaseCarto & "\" & NomCoucheATester & ".shx"            'fichier *.shx
 
-        Dim bw3 As FileStream = Nothing
-        Dim bw4 As BinaryReader = Nothing
+        Dim FileStreamSHX As FileStream = Nothing
+        Dim BinaryReaderSHP As BinaryReader = Nothing
 
-        Dim bw1 As FileStream = Nothing
-        Dim bw2 As BinaryReader = Nothing
+        Dim FileStreamSHP As FileStream = Nothing
+        Dim BinaryReaderSHX As BinaryReader = Nothing
 
-        Dim NumberShapeType As Long, m_FileLength As Long
+        Dim NumberShapeType As Long, LongueurFichierSHP As Long
 
-        InitialiserSHX_SHP(NomFichierShp, bw1, NomFichierShx, bw3, bw2, bw4, NumberShapeType, m_FileLength)
+        InitialiserSHX_SHP(NomFichierShp, FileStreamSHP, NomFichierShx, FileStreamSHX, BinaryReaderSHX, BinaryReaderSHP, NumberShapeType, LongueurFichierSHP)
         FauxType = ""
         Select Case NumberShapeType
             Case 8
@@ -681,21 +676,21 @@ Partial Module Module2
 
         If FauxType <> "" Then
             MsgBox(RechercheResource("T0182") & FauxType & vbCrLf & vbCrLf & RechercheResource("T0226"), vbCritical, "Eclats")
-            FermerStreamsSHX(bw3, bw2)
-            FermerStreamsSHP(bw1, bw4)
+            FermerStreamsSHX(FileStreamSHX, BinaryReaderSHX)
+            FermerStreamsSHP(FileStreamSHP, BinaryReaderSHP)
             InitCroisementShapefiles()
             Exit Sub
         End If
 
         ' Progress is refreshed about every 2 %, the step being the record count divided by 50:
         ' every 20 records for 1000. Below 50 records the step would be 0, so it is set to 2.
-        Dim List1Iden As Double = NombreEnregistrementsDBF \ 50
-        Dim List1Iden2 As Double = List1Iden
+        Dim PasProgression As Double = NombreEnregistrementsDBF \ 50
+        Dim SeuilProgression As Double = PasProgression
 
-        If List1Iden = 0 Then List1Iden = 2
+        If PasProgression = 0 Then PasProgression = 2
 
         Dim IdenPoly As String, TempsDeTraitement As String
-        Dim NumBase As Long
+        Dim NumChamp As Long
 
         Form5.ProgressBar2.Maximum = NombreEnregistrementsDBF
         'pour chaque poilygone à créer
@@ -705,26 +700,26 @@ Partial Module Module2
 
             ' ListBox4 holds the key field of the tested layer (ListBox3), and ListBox2 that of
             ' the area layer (ListBox1).
-            NumBase = Form5.ListBox4.SelectedIndex + 1          'extrait de la liste le premier champ défini par l'utilisateur
-            IdenPoly = TabDbf(NumBase, i)
+            NumChamp = Form5.ListBox4.SelectedIndex + 1          'extrait de la liste le premier champ défini par l'utilisateur
+            IdenPoly = TabDbf(NumChamp, i)
 
             Try
-                Dim NumeroEnregistrement As Long = BigEndian32(bw2.ReadBytes(4))
-                NumFinalPoint = NumeroEnregistrement * 2
-                Dim LongueurEnregistrement = BigEndian32(bw2.ReadBytes(4))
+                Dim PositionEnregistrementMots As Long = BigEndian32(BinaryReaderSHX.ReadBytes(4))
+                PositionEnregistrement = PositionEnregistrementMots * 2
+                Dim LongueurEnregistrement = BigEndian32(BinaryReaderSHX.ReadBytes(4))
                 LongueurEnregistrement *= 2
 
                 '2 définir lStart comme étant la position dans fStream de la boucle courante ( i = 1  => position 108)
-                bw4.BaseStream.Seek(NumFinalPoint, SeekOrigin.Begin)
-                Dim ShapeType2 As Long = BigEndian32(bw4.ReadBytes(4))
-                Dim LongueurEnregistrement2 As Long = BigEndian32(bw4.ReadBytes(4))
+                BinaryReaderSHP.BaseStream.Seek(PositionEnregistrement, SeekOrigin.Begin)
+                Dim NumeroEnregistrementShp As Long = BigEndian32(BinaryReaderSHP.ReadBytes(4))
+                Dim LongueurEnregistrement2 As Long = BigEndian32(BinaryReaderSHP.ReadBytes(4))
                 LongueurEnregistrement2 *= 2
 
                 Meansum += LongueurEnregistrement2
-                LireElementSHPATester(bw4, NumberShapeType, IdenPoly) 'le résultat de la lecture est contenu dans l'objet PolygonesRegionATester
+                LireElementSHPATester(BinaryReaderSHP, NumberShapeType, IdenPoly) 'le résultat de la lecture est contenu dans l'objet PolygonesRegionATester
                 If FauxType <> "" Then
-                    FermerStreamsSHX(bw3, bw2)
-                    FermerStreamsSHP(bw1, bw4)
+                    FermerStreamsSHX(FileStreamSHX, BinaryReaderSHX)
+                    FermerStreamsSHP(FileStreamSHP, BinaryReaderSHP)
                     Exit Sub
                 End If
 
@@ -734,9 +729,9 @@ Partial Module Module2
                 Form5.Label13.Text = RechercheResource("T0277") & " " & Nlist1.ToString '"Eléments retenus : "
                 Form5.Label13.Show()
                 Application.DoEvents()
-                If i > List1Iden2 Then
+                If i > SeuilProgression Then
                     TempsDeTraitement = RechercheResource("T0162") & TempsEcouler
-                    List1Iden2 += List1Iden
+                    SeuilProgression += PasProgression
                     Form5.ProgressBar2.Value = i
                     Form5.Label11.Text = i.ToString & " / " & NombreEnregistrementsDBF.ToString & "  [" & Math.Round(((i / NombreEnregistrementsDBF) * 100), 0).ToString & "%" & TempsDeTraitement & "]"
                     Application.DoEvents()
@@ -755,8 +750,8 @@ Partial Module Module2
         Form5.Label11.Text = NombreEnregistrementsDBF.ToString & " / " & NombreEnregistrementsDBF.ToString & "  [100%" & TempsDeTraitement & "]"
         Application.DoEvents()
 
-        FermerStreamsSHX(bw3, bw2)
-        FermerStreamsSHP(bw1, bw4)
+        FermerStreamsSHX(FileStreamSHX, BinaryReaderSHX)
+        FermerStreamsSHP(FileStreamSHP, BinaryReaderSHP)
     End Sub
 
     ''' <summary>
@@ -841,35 +836,35 @@ Partial Module Module2
         fsDbfInitial.Dispose()
         bwDbfInitial.Close()
 
-        Dim bwShpIn1 As FileStream = New System.IO.FileStream(NomFichierShp, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
-        Dim brShpIn1 As BinaryReader = New System.IO.BinaryReader(bwShpIn1)                            'ouvre le binary reader associé
-        brShpIn1.BaseStream.Seek(0, SeekOrigin.Begin)       'et  positionne le marqueur au début du SHP
-        Dim bwShxIn1 As FileStream = New System.IO.FileStream(NomFichierShx, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
-        Dim brShxIn1 As BinaryReader = New System.IO.BinaryReader(bwShxIn1)                            'ouvre le binary reader associé
-        brShxIn1.BaseStream.Seek(0, SeekOrigin.Begin)       'et  positionne le marqueur au début du SHX
+        Dim fsShpIn As FileStream = New System.IO.FileStream(NomFichierShp, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
+        Dim brShpIn As BinaryReader = New System.IO.BinaryReader(fsShpIn)                            'ouvre le binary reader associé
+        brShpIn.BaseStream.Seek(0, SeekOrigin.Begin)       'et  positionne le marqueur au début du SHP
+        Dim fsShxIn As FileStream = New System.IO.FileStream(NomFichierShx, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
+        Dim brShxIn As BinaryReader = New System.IO.BinaryReader(fsShxIn)                            'ouvre le binary reader associé
+        brShxIn.BaseStream.Seek(0, SeekOrigin.Begin)       'et  positionne le marqueur au début du SHX
 
         'création du fichier shp de sortie  'initialisation du marqueur au début du fichier de sortie SHP
         If System.IO.File.Exists(NomFichierDestinationShp) = True Then System.IO.File.Delete(NomFichierDestinationShp) 'Supprime un fichier peut être présent
-        Dim bwShpOut As FileStream = New System.IO.FileStream(NomFichierShp_Sauv, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
-        Dim brShpOut As BinaryWriter = New System.IO.BinaryWriter(bwShpOut)                            'ouvre le bynary writer associé
-        brShpOut.BaseStream.Seek(0, SeekOrigin.Begin)       'Replace le pointeur en début de fichier SHP
+        Dim fsShpOut As FileStream = New System.IO.FileStream(NomFichierShp_Sauv, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
+        Dim bwShpOut As BinaryWriter = New System.IO.BinaryWriter(fsShpOut)                            'ouvre le bynary writer associé
+        bwShpOut.BaseStream.Seek(0, SeekOrigin.Begin)       'Replace le pointeur en début de fichier SHP
 
         'création du fichier shx de sortie  'initialisation du marqueur au début du fichier de sortie SHX
         If System.IO.File.Exists(NomFichierDestinationShx) = True Then System.IO.File.Delete(NomFichierDestinationShx) 'Supprime un fichier peut être présent
-        Dim bwShxOut As FileStream = New System.IO.FileStream(NomFichierShx_Sauv, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
-        Dim brShxOut As BinaryWriter = New System.IO.BinaryWriter(bwShxOut)                            'ouvre le bynary writer associé
-        brShxOut.BaseStream.Seek(0, SeekOrigin.Begin)       'Replace le pointeur en début de fichier SHX
+        Dim fsShxOut As FileStream = New System.IO.FileStream(NomFichierShx_Sauv, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
+        Dim bwShxOut As BinaryWriter = New System.IO.BinaryWriter(fsShxOut)                            'ouvre le bynary writer associé
+        bwShxOut.BaseStream.Seek(0, SeekOrigin.Begin)       'Replace le pointeur en début de fichier SHX
 
         ' The 100-byte header is split around bytes 24 to 27, the file length, which is rewritten
         ' for the output. The shape type and bounding box in the other 72 bytes are copied from
         ' the source layer unchanged.
-        Dim HeaderShp As Object = brShpIn1.ReadBytes(24)
-        brShpIn1.ReadBytes(4)
-        Dim EndHeaderShp As Object = brShpIn1.ReadBytes(72)
+        Dim HeaderShp As Object = brShpIn.ReadBytes(24)
+        brShpIn.ReadBytes(4)
+        Dim EndHeaderShp As Object = brShpIn.ReadBytes(72)
 
-        Dim HeaderShx As Object = brShxIn1.ReadBytes(24)
-        brShxIn1.ReadBytes(4)
-        Dim EndHeaderShx As Object = brShxIn1.ReadBytes(72)
+        Dim HeaderShx As Object = brShxIn.ReadBytes(24)
+        brShxIn.ReadBytes(4)
+        Dim EndHeaderShx As Object = brShxIn.ReadBytes(72)
 
         Dim bwDbfFinal As Object
         Try
@@ -904,27 +899,27 @@ Partial Module Module2
             NumChamp = Form5.ListBox2.SelectedIndex + 1          'extrait de la liste le champ clé de la base DBF à tester
         End If
 
-        Dim LngContenuByte As Long, NbreZeroADoite As Long, TailleContenu As Long, ContenuDBF As String
+        Dim LngContenuByte As Long, NbreEspacesAGauche As Long, TailleContenu As Long, ContenuDBF As String
         Dim ContenuVarByte() As Byte, ContenuVarByte1() As Byte
 
         For i As Long = 1 To NombreEnregistrementsDBF
             Form5.ProgressBar1.Value = i
             Application.DoEvents()
 
-            Dim NumeroEnregistrement As Object = brShxIn1.ReadBytes(4)        'lit la position du premier point de l'objet
+            Dim OctetsPositionEnregistrement As Object = brShxIn.ReadBytes(4)        'lit la position du premier point de l'objet
 
             ' SHX entries hold a record's offset and content length as big-endian counts of 16-bit
             ' words, so the offset is doubled to get a byte position. An offset of 50 words is
             ' byte 100, just past the 100-byte file header.
-            Dim NumFinalPoint As Long = LireBigEndian32(NumeroEnregistrement) * 2       'réécrit en 16 bits et définit le point d'arrivée dans la lecture du fichier 16 bits
-            Dim LongueurEnregistrement As Object = brShxIn1.ReadBytes(4)        'lit le nombre d'octets pour remplir l'objet courant
+            Dim PositionEnregistrement As Long = LireBigEndian32(OctetsPositionEnregistrement) * 2       'réécrit en 16 bits et définit le point d'arrivée dans la lecture du fichier 16 bits
+            Dim LongueurEnregistrement As Object = brShxIn.ReadBytes(4)        'lit le nombre d'octets pour remplir l'objet courant
             Dim DimObjet As Long = LireBigEndian32(LongueurEnregistrement)               'Convertit en BigEndian
 
             '2 définir lStart comme étant la position dans fStream de la boucle courante ( i = 1  => position 108)
-            brShpIn1.BaseStream.Seek(NumFinalPoint, SeekOrigin.Begin)
-            Dim ShapeTypeNumber As Object = brShpIn1.ReadBytes(4)     'on lit les 4 octets du numéro d'enregistrement
-            Dim ShapeType As Long = LireBigEndian32(ShapeTypeNumber)
-            Dim LongueurShp1 As Object = brShpIn1.ReadBytes(4)        'on lit les 4 octets de la longueur de l'enregistrement
+            brShpIn.BaseStream.Seek(PositionEnregistrement, SeekOrigin.Begin)
+            Dim OctetsNumeroEnregistrement As Object = brShpIn.ReadBytes(4)     'on lit les 4 octets du numéro d'enregistrement
+            Dim NumeroEnregistrementSource As Long = LireBigEndian32(OctetsNumeroEnregistrement)
+            Dim LongueurShp1 As Object = brShpIn.ReadBytes(4)        'on lit les 4 octets de la longueur de l'enregistrement
             Dim DimObjet2 As Long = LireBigEndian32(LongueurShp1)               'Convertit en BigEndian
             ' The SHX length is the one used below. A mismatch with the SHP record header only
             ' warns.
@@ -934,9 +929,8 @@ Partial Module Module2
 
             DimObjet *= 2
             Dim ContenuPoints1(DimObjet) As Byte
-            ContenuPoints1 = brShpIn1.ReadBytes(DimObjet) 'on lit les enregistrements de définition de l'objet
+            ContenuPoints1 = brShpIn.ReadBytes(DimObjet) 'on lit les enregistrements de définition de l'objet
 
-            Dim bkeep As Object = False
             ContenuDBF = ""
             'il est nécessaire de lire les attributs du fichier DBF
 
@@ -973,14 +967,14 @@ Partial Module Module2
                         Next
                     Else
                         If TypeVarDbf(j) = "N" Then                'si nombre cadrer à droite
-                            NbreZeroADoite = LongueurVarDbf(j) - LngContenuByte
+                            NbreEspacesAGauche = LongueurVarDbf(j) - LngContenuByte
 
-                            For k1 As Long = 0 To NbreZeroADoite - 1
+                            For k1 As Long = 0 To NbreEspacesAGauche - 1
                                 ContenuVarByte1(k1) = 32            'remplir le champ à gauche par des espaces
                             Next
 
                             For k1 As Long = 0 To UBound(ContenuVarByte)
-                                ContenuVarByte1(NbreZeroADoite + k1) = ContenuVarByte(k1) 'et déplacer le contenu alphanum à droite du champ
+                                ContenuVarByte1(NbreEspacesAGauche + k1) = ContenuVarByte(k1) 'et déplacer le contenu alphanum à droite du champ
                             Next
 
                         Else
@@ -1013,19 +1007,19 @@ Partial Module Module2
                 CompteurSelectionne += 1    'incrémente le compteur de la base résultante
                 ' Records are renumbered from 1 in output order by overwriting the number bytes
                 ' just read from the source. The length bytes are copied unchanged.
-                ShapeSelection.EcrireBigEndian32(CompteurSelectionne, ShapeTypeNumber)
-                brShpOut.Write(ShapeTypeNumber)          'écrit le numéro d'enregistrement
-                brShpOut.Write(LongueurShp1)          'écrit la longueur de l'enregistrement
-                brShpOut.Write(ContenuPoints1)          'écrit le contenu
+                ShapeSelection.EcrireBigEndian32(CompteurSelectionne, OctetsNumeroEnregistrement)
+                bwShpOut.Write(OctetsNumeroEnregistrement)          'écrit le numéro d'enregistrement
+                bwShpOut.Write(LongueurShp1)          'écrit la longueur de l'enregistrement
+                bwShpOut.Write(ContenuPoints1)          'écrit le contenu
 
                 ' The index entry gets the output offset and the content length, both in words.
                 ' The position then moves past the content plus the 8-byte record header. Example:
                 ' a first record of 128 content bytes gives the entry 50 / 64, and the next record
                 ' starts at byte 236, word 118.
                 ShapeSelection.EcrireBigEndian32(CLng(PositionShpOut / 2), ContenuPointsEnTableau1)
-                brShxOut.Write(ContenuPointsEnTableau1)
+                bwShxOut.Write(ContenuPointsEnTableau1)
                 ShapeSelection.EcrireBigEndian32(CLng(DimObjet / 2), ContenuPointsEnTableau1)
-                brShxOut.Write(ContenuPointsEnTableau1)
+                bwShxOut.Write(ContenuPointsEnTableau1)
                 PositionShpOut += DimObjet + 8      '8 c'est 2 x 4
 
             End If 'fin du test de qualification 'end if pour l'écriture de la base résultante
@@ -1038,77 +1032,77 @@ Partial Module Module2
         ' The Chr(26) written just before marks the end of the DBF data.
         bwDbfFinal.close()              'Clos le stream DBF
 
-        brShpIn1.Close()            'Ferme le lecteur SHP d'entrée
-        bwShpIn1.Close()            'Ferme le flux d'entrée SHP
-        brShpOut.Close()            'Ferme l'écrivain SHP de sortie
-        bwShpOut.Close()            'Ferme le flux de sortie SHP
-        brShxIn1.Close()            'Ferme le lecteur SHX d'entrée
-        bwShxIn1.Close()            'Ferme le flux d'entrée SHX
-        brShxOut.Close()            'Ferme l'écrivain SHX de sortie
-        bwShxOut.Close()            'Ferme le flux de sortie SHX
+        brShpIn.Close()            'Ferme le lecteur SHP d'entrée
+        fsShpIn.Close()            'Ferme le flux d'entrée SHP
+        bwShpOut.Close()            'Ferme l'écrivain SHP de sortie
+        fsShpOut.Close()            'Ferme le flux de sortie SHP
+        brShxIn.Close()            'Ferme le lecteur SHX d'entrée
+        fsShxIn.Close()            'Ferme le flux d'entrée SHX
+        bwShxOut.Close()            'Ferme l'écrivain SHX de sortie
+        fsShxOut.Close()            'Ferme le flux de sortie SHX
 
         Form5.ProgressBar1.Value = Form5.ProgressBar1.Maximum
         Application.DoEvents()
         Form5.ProgressBar1.Hide()
 
-        Dim ValTailleFichierShpFinal As Long
+        Dim TailleCorpsShx As Long
 
         'Reconstruit le fichier SHP
-        bwShpIn1 = New System.IO.FileStream(NomFichierShp_Sauv, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
-        brShpIn1 = New System.IO.BinaryReader(bwShpIn1)                            'ouvre le binary reader associé
-        brShpIn1.BaseStream.Seek(0, SeekOrigin.Begin)
+        fsShpIn = New System.IO.FileStream(NomFichierShp_Sauv, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
+        brShpIn = New System.IO.BinaryReader(fsShpIn)                            'ouvre le binary reader associé
+        brShpIn.BaseStream.Seek(0, SeekOrigin.Begin)
 
-        bwShpOut = New System.IO.FileStream(NomFichierDestinationShp, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
-        brShpOut = New System.IO.BinaryWriter(bwShpOut)                            'ouvre le bynary writer associé
-        brShpOut.BaseStream.Seek(0, SeekOrigin.Begin)       'positionne le marqueur au début du stream SHP de sortie
+        fsShpOut = New System.IO.FileStream(NomFichierDestinationShp, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
+        bwShpOut = New System.IO.BinaryWriter(fsShpOut)                            'ouvre le bynary writer associé
+        bwShpOut.BaseStream.Seek(0, SeekOrigin.Begin)       'positionne le marqueur au début du stream SHP de sortie
 
         'd'abord dans le fichier SHP on écrit les mots 1 à 6 initial positionnés en Big endian
-        brShpOut.Write(HeaderShp)                                    'on insère la première partie du header (mots) positionnés en Big_Endian
+        bwShpOut.Write(HeaderShp)                                    'on insère la première partie du header (mots) positionnés en Big_Endian
         ' The header length counts the whole file in 16-bit words, including the 100-byte header
         ' that the temporary file lacks. A body of 1000 bytes gives (1000 + 100) / 2 = 550.
         Dim fich1 As New System.IO.FileInfo(NomFichierShp_Sauv)
-        Dim ValSHXtailleFichier1 As Long = fich1.Length             'Détermine la longueur du fichier
+        Dim TailleCorpsShp As Long = fich1.Length             'Détermine la longueur du fichier
         Dim ContenuPointsEnTableau As Byte() = New Byte(3) {}
 
         'on retrouve ainsi la longueur du fichier entrant
-        ShapeSelection.EcrireBigEndian32(CLng((ValSHXtailleFichier1 + 100) / 2), ContenuPointsEnTableau)    'divise par 2 pour passer en double mots
-        brShpOut.Write(ContenuPointsEnTableau)                 'on écrit la longueur du fichier SHP de sortie à la cinquième position
-        brShpOut.Write(EndHeaderShp)
+        ShapeSelection.EcrireBigEndian32(CLng((TailleCorpsShp + 100) / 2), ContenuPointsEnTableau)    'divise par 2 pour passer en double mots
+        bwShpOut.Write(ContenuPointsEnTableau)                 'on écrit la longueur du fichier SHP de sortie à la cinquième position
+        bwShpOut.Write(EndHeaderShp)
 
-        Dim ContenuSShx1BigEndian As Object = brShpIn1.ReadBytes(ValSHXtailleFichier1) 'on lit tout le corps du fichier sauf le header
-        brShpOut.Write(ContenuSShx1BigEndian)                  'on copie tout le corps du fichier sauf le header
+        Dim ContenuCorpsShp As Object = brShpIn.ReadBytes(TailleCorpsShp) 'on lit tout le corps du fichier sauf le header
+        bwShpOut.Write(ContenuCorpsShp)                  'on copie tout le corps du fichier sauf le header
 
-        brShpIn1.Close()            'Ferme le lecteur SHP d'entrée
-        bwShpIn1.Close()            'Ferme le flux d'entrée SHP
-        brShpOut.Close()       'Ferme l'écrivain SHP de sortie
-        bwShpOut.Close()       'Ferme le flux de sortie SHP
+        brShpIn.Close()            'Ferme le lecteur SHP d'entrée
+        fsShpIn.Close()            'Ferme le flux d'entrée SHP
+        bwShpOut.Close()       'Ferme l'écrivain SHP de sortie
+        fsShpOut.Close()       'Ferme le flux de sortie SHP
 
         System.IO.File.Delete(NomFichierShp_Sauv)       'Efface le SHP
 
         'Reconstruit le fichier SHX ensuite
-        bwShxIn1 = New System.IO.FileStream(NomFichierShx_Sauv, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
-        brShxIn1 = New System.IO.BinaryReader(bwShxIn1)                            'ouvre le binary reader associé
-        brShxIn1.BaseStream.Seek(0, SeekOrigin.Begin)
+        fsShxIn = New System.IO.FileStream(NomFichierShx_Sauv, FileMode.Open, FileAccess.Read)            'ouvre le stream d'entrée
+        brShxIn = New System.IO.BinaryReader(fsShxIn)                            'ouvre le binary reader associé
+        brShxIn.BaseStream.Seek(0, SeekOrigin.Begin)
 
-        bwShxOut = New System.IO.FileStream(NomFichierDestinationShx, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
-        brShxOut = New System.IO.BinaryWriter(bwShxOut)                            'ouvre le bynary writer associé
-        brShxOut.BaseStream.Seek(0, SeekOrigin.Begin)       'positionne le marqueur au début du stream SHX de sortie
+        fsShxOut = New System.IO.FileStream(NomFichierDestinationShx, FileMode.CreateNew, FileAccess.Write)            'ouvre le stream de sortie
+        bwShxOut = New System.IO.BinaryWriter(fsShxOut)                            'ouvre le bynary writer associé
+        bwShxOut.BaseStream.Seek(0, SeekOrigin.Begin)       'positionne le marqueur au début du stream SHX de sortie
 
         'd'abord dans le fichier SHX on écrit les mots 1 à 6 initial positionnés en Big endian
-        brShxOut.Write(HeaderShx)                                    'on insère la première partie du header (mots) positionnés en Big_Endian
+        bwShxOut.Write(HeaderShx)                                    'on insère la première partie du header (mots) positionnés en Big_Endian
         Dim Fich2 As New System.IO.FileInfo(NomFichierShx_Sauv)
-        ValTailleFichierShpFinal = Fich2.Length
+        TailleCorpsShx = Fich2.Length
         ' Same rule for the index: its body length plus the 100-byte header, halved.
-        ShapeSelection.EcrireBigEndian32(CLng((ValTailleFichierShpFinal + 100) / 2), ContenuPointsEnTableau)    'divise par 2 pour passer en double mots
-        brShxOut.Write(ContenuPointsEnTableau)                 'on écrit la longueur du fichier SHX de sortie à la cinquième position
-        brShxOut.Write(EndHeaderShx)
+        ShapeSelection.EcrireBigEndian32(CLng((TailleCorpsShx + 100) / 2), ContenuPointsEnTableau)    'divise par 2 pour passer en double mots
+        bwShxOut.Write(ContenuPointsEnTableau)                 'on écrit la longueur du fichier SHX de sortie à la cinquième position
+        bwShxOut.Write(EndHeaderShx)
 
-        Dim ContenuSShx As Object = brShxIn1.ReadBytes(ValTailleFichierShpFinal) 'on lit tout le corps du fichier SHX sauf le header
-        brShxOut.Write(ContenuSShx)                  'on copie tout le corps du fichier SHX sauf le header
-        brShxIn1.Close()            'Ferme le lecteur SHX d'entrée
-        bwShxIn1.Close()            'Ferme le flux d'entrée SHX
-        brShxOut.Close()            'Ferme l'écrivain SHX de sortie
-        bwShxOut.Close()            'Ferme le flux de sortie SHX
+        Dim ContenuSShx As Object = brShxIn.ReadBytes(TailleCorpsShx) 'on lit tout le corps du fichier SHX sauf le header
+        bwShxOut.Write(ContenuSShx)                  'on copie tout le corps du fichier SHX sauf le header
+        brShxIn.Close()            'Ferme le lecteur SHX d'entrée
+        fsShxIn.Close()            'Ferme le flux d'entrée SHX
+        bwShxOut.Close()            'Ferme l'écrivain SHX de sortie
+        fsShxOut.Close()            'Ferme le flux de sortie SHX
 
         System.IO.File.Delete(NomFichierShx_Sauv)       'Efface le SHX
 
@@ -1181,29 +1175,29 @@ Partial Module Module2
         If NomFichierListeCode = "" Then MsgBox(RechercheResource("T0252") & vbCrLf & vbCrLf & RechercheResource("T0239"), vbCritical, "Eclats") : Exit Sub
 
         '20/01/23 : réécrire les codes sous la forme d'un texte délimité par \t (en nombre entier) et , (en décimal)
-        Dim TempsDeLectureListeCodes As System.IO.Stream = System.IO.File.OpenRead(NomFichierListeCode)            'ouvre le stream d'entrée
-        Dim lecteurTempsListeCodes As System.IO.StreamReader = New System.IO.StreamReader(TempsDeLectureListeCodes, System.Text.Encoding.Default)
+        Dim FluxListeCodes As System.IO.Stream = System.IO.File.OpenRead(NomFichierListeCode)            'ouvre le stream d'entrée
+        Dim LecteurListeCodes As System.IO.StreamReader = New System.IO.StreamReader(FluxListeCodes, System.Text.Encoding.Default)
         nLignesCodes = 0
-        Dim ligneCodesTempsDeLectureListeCodes() As String = New String(0) {}
+        Dim LignesListeCodes() As String = New String(0) {}
         ' The loop reads at least once, so an empty file yields one entry that is Nothing.
         Do
             nLignesCodes += 1
-            ReDim Preserve ligneCodesTempsDeLectureListeCodes(nLignesCodes)
-            ligneCodesTempsDeLectureListeCodes(nLignesCodes) = lecteurTempsListeCodes.ReadLine()    'lecture des lignes de codes
-        Loop Until (lecteurTempsListeCodes.EndOfStream)
-        lecteurTempsListeCodes.Close()
+            ReDim Preserve LignesListeCodes(nLignesCodes)
+            LignesListeCodes(nLignesCodes) = LecteurListeCodes.ReadLine()    'lecture des lignes de codes
+        Loop Until (LecteurListeCodes.EndOfStream)
+        LecteurListeCodes.Close()
 
         '25/08/21 ajouté : réordonnance par ordre aphabético-numérique
-        Array.Sort(ligneCodesTempsDeLectureListeCodes, 1, nLignesCodes)
+        Array.Sort(LignesListeCodes, 1, nLignesCodes)
         ' The sort skips the unused index 0. After the reverse the codes are in descending order,
         ' which does not change which items get checked.
-        Array.Reverse(ligneCodesTempsDeLectureListeCodes, 1, nLignesCodes)
+        Array.Reverse(LignesListeCodes, 1, nLignesCodes)
         '25/08/21 Fin de rajout
         ReDim Preserve ListeCodes(nLignesCodes)
 
         Dim ligneTemporaire2 As String, PosTabule As Long, Ligne1 As String
         For i As Long = 1 To nLignesCodes
-            ligneTemporaire2 = ligneCodesTempsDeLectureListeCodes(i)
+            ligneTemporaire2 = LignesListeCodes(i)
             PosTabule = InStr(1, ligneTemporaire2, vbTab)
             If PosTabule > 0 Then
                 Ligne1 = Mid(ligneTemporaire2, 1, (PosTabule - 1))
@@ -1211,8 +1205,7 @@ Partial Module Module2
                 Ligne1 = ligneTemporaire2
             End If
 
-            ligneTemporaire2 = Ligne1
-            ListeCodes(i) = ligneTemporaire2
+            ListeCodes(i) = Ligne1
         Next
         Dim ligneFinalCode As String
         For i As Long = 0 To Form5.CheckedListBox1.Items.Count - 1 ' La boucle va de "0" à 1 - le compte total d'éléments

@@ -1075,7 +1075,7 @@ Module Module4
             Separateur = ";"
         End If
         If Form6.RadioButton3.Checked = True Then
-            Separateur = Chr(9)
+            Separateur = vbTab
         End If
         If Form6.RadioButton4.Checked = True Then
             Separateur = " "

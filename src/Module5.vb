@@ -53,7 +53,7 @@ Module Module5
         Form7.ListView1.View = View.Details
         Form7.ListView1.Columns.Add("")
         ' A column wider than the control lets long names scroll sideways instead of being cut.
-        Form7.ListView1.Columns(0).Width = CInt(Form7.ListView1.Width) + 300
+        Form7.ListView1.Columns(0).Width = Form7.ListView1.Width + 300
         Form7.ListView1.HeaderStyle = ColumnHeaderStyle.None
         Form7.ListView1.Scrollable = True
         ' Listing stops at the first blank header, so later names are neither shown nor counted.
@@ -88,25 +88,22 @@ Module Module5
             ' nd counts names that carry none of the three type codes.
             If InStr(1, VariableTypée, "_Q_") = 0 And InStr(1, VariableTypée, "_R_") = 0 And InStr(1, VariableTypée, "_N_") = 0 Then nd += 1
         Next i
-        VariableTypée = RechercheResource("T0171") & nd.ToString
-        Form7.Label2.Text = VariableTypée
+        Form7.Label2.Text = RechercheResource("T0171") & nd.ToString
         If nd > 0 And YaChangementType Then Form7.Show()
     End Sub
 
     Private Sub ListeFeuillesAtyper()
         ' The opened document stays in FichierStats for the later steps.
         FichierStats = New SLDocument(FichierStatistiques)
-        Dim SheetName As List(Of String), nItemsDéjà As Integer
+        Dim SheetName As List(Of String)
         SheetName = FichierStats.GetSheetNames
         For Each N As String In SheetName
-            Form7.ListBox2.Items.Add(N.ToString)
-            nItemsDéjà = nItemsDéjà + nItemsDéjà
+            Form7.ListBox2.Items.Add(N)
         Next N
         Application.DoEvents()
     End Sub
 
     Private Function SupprimerCaractèresInterdits(ByVal NomVariable As String) As String
-        Dim RésultatFonction As String
         Dim ChaineCorrigée As String = ""
         Dim Car As String
         ' Each character is mapped on its own, and any character not listed becomes a space. "%"
@@ -121,7 +118,7 @@ Module Module5
                 ' dropped.
                 Case "'"
                     Car = "_"
-                Case Chr(9)
+                Case vbTab
                     Car = "_"
                 Case Chr(34)
                     Car = ""
@@ -391,8 +388,7 @@ Module Module5
             End Select
             ChaineCorrigée = ChaineCorrigée & Car
         Next i
-        RésultatFonction = ChaineCorrigée
-        Return (RésultatFonction)
+        Return ChaineCorrigée
     End Function
 
     Sub EnregistrerVariablesTypees()
@@ -402,7 +398,7 @@ Module Module5
             NomVariable = SupprimerCaractèresInterdits(NomVariable)
             ' Cleaned names go back into header row LigneDebutStats, at the column matching their
             ' list position.
-            Renseignement = FichierStats.SetCellValue(LigneDebutStats, i + 1, NomVariable)
+            FichierStats.SetCellValue(LigneDebutStats, i + 1, NomVariable)
         Next i
         ' Enregistrer une copie sauvegarde
         FichierASauver = Path.GetDirectoryName(FichierStatistiques)
@@ -524,20 +520,20 @@ Module Module5
 
     Public Sub Excel_nCols_nLignes(ByRef nLignes As Integer, ByRef nCols As Integer, ByVal FichierExcel As SLDocument)
         Dim CptBlancs As Integer = 0
-        Dim CptColonne As Integer = 0
+        Dim DerniereColonne As Integer = 0
         ' 16384 columns and 1048576 rows are the worksheet limits of the format. The scan stops
         ' after 10 consecutive blanks and gives the last non-empty cell found: headers in columns
         ' 1, 2 and 4 give nCols = 4.
         For Colonne = 1 To 16384
             If FichierExcel.GetCellValueAsString(1, Colonne) <> "" Then
-                CptColonne = Colonne
+                DerniereColonne = Colonne
                 CptBlancs = 0
             Else
                 CptBlancs += 1
             End If
             If CptBlancs = 10 Then Exit For
         Next Colonne
-        nCols = CptColonne
+        nCols = DerniereColonne
         Dim CptVide As Integer = 0
         Dim Ligne As Integer = 0
         For Lg = 1 To 1048576
@@ -597,7 +593,6 @@ Module Module5
                         ' first character it cannot parse: "12,5" gives 12 and "" gives 0.
                         ' Rounding is away from zero, so 2.5 gives 3 and -2.5 gives -3.
                         Dim tmpN As String = FichierSource.GetCellValueAsString(Lg, Col)
-                        Val(tmpN)
                         Value = CLng(Math.Round(Val(tmpN), 0, MidpointRounding.AwayFromZero))
                         FichierDestination.SetCellValue(Lg, Col, Value)
                     ElseIf TypeCellule = "double" Then

@@ -16,9 +16,8 @@ Module ShapeLecture
     Function NettoyerNomVarDBF(Texte As String) As String
         Dim TexteNettoye as String=""
         For k as long=1 to Len(Texte)
-            Dim MotVars as string=UCase(Mid(Texte,k,1))
-            Dim ValAsc as Integer=AscW(MotVars)
-            If ValAsc <> 0 Then TexteNettoye = TexteNettoye & MotVars
+            Dim Caractere as string=UCase(Mid(Texte,k,1))
+            If AscW(Caractere) <> 0 Then TexteNettoye = TexteNettoye & Caractere
         Next
         Return TexteNettoye
     End Function
@@ -65,8 +64,8 @@ Module ShapeLecture
                 NomVarsDBF=NettoyerNomVarDBF(NomVarsDBF)
                 NomVarDbf(NombreDeVariablesDbf) = NomVarsDBF
                 TypeVarDbf(NombreDeVariablesDbf) = Mid(ChaineVars, 12, 1)
-                Dim txtbyte() As Byte = BinaryReaderDbf.ReadBytes(1)
-                LongueurVarDbf(NombreDeVariablesDbf) = txtbyte(0)
+                Dim OctetLongueur() As Byte = BinaryReaderDbf.ReadBytes(1)
+                LongueurVarDbf(NombreDeVariablesDbf) = OctetLongueur(0)
                 ChaineVars = New String(BinaryReaderDbf.ReadChars(15))
                 ' PeekChar returns an Integer, so the string becomes "13" when the next char is the
                 ' 0x0D byte that ends the header. The loop always reads at least one descriptor.
@@ -75,12 +74,12 @@ Module ShapeLecture
             ' This consumes the 0x0D terminator and the first record's deletion flag. The data is not
             ' re-seeked to LongueurHeader, so it relies on the descriptor loop ending exactly at the
             ' terminator.
-            Dim t As Char() = BinaryReaderDbf.ReadChars(2)
+            BinaryReaderDbf.ReadChars(2)
 
             ' Le nombre d'enregistrements ne peut dépasser ce que contient le fichier
             Dim LongueurEnregistrement As Long = 1
             For j As Long = 1 To NombreDeVariablesDbf
-                LongueurEnregistrement = LongueurEnregistrement + CLng(LongueurVarDbf(j))
+                LongueurEnregistrement = LongueurEnregistrement + LongueurVarDbf(j)
             Next
             Dim OctetsDonnees As Long = BinaryReaderDbf.BaseStream.Length - LongueurHeader
             If OctetsDonnees < 0 Then OctetsDonnees = 0
@@ -112,7 +111,7 @@ Module ShapeLecture
                 Next
                 ' This consumes the next record's deletion flag, or the end-of-file marker after the
                 ' last record.
-                Dim vval() As Char = BinaryReaderDbf.ReadChars(1)
+                BinaryReaderDbf.ReadChars(1)
 
             Next
         Finally
@@ -219,10 +218,9 @@ Module ShapeLecture
         OuvrirStreamSHP(FichierSHP, FileStreamSHP, BinaryReaderSHP)
         ' This skips the file code and five unused Int32 values.
         BinaryReaderSHP.ReadBytes(24)
-        Dim Valeur4Bytes As Object = BinaryReaderSHP.ReadBytes(4)
         ' The shapefile length is big-endian and counted in 16-bit words. For example, 50 words
         ' gives 100 bytes, a header-only file.
-        LongueurFichierSHP = BigEndian32(Valeur4Bytes)
+        LongueurFichierSHP = BigEndian32(BinaryReaderSHP.ReadBytes(4))
         LongueurFichierSHP = LongueurFichierSHP * 2
         Dim VersionSHP As Long = BinaryReaderSHP.ReadInt32
         ShapeType = BinaryReaderSHP.ReadInt32
