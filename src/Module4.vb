@@ -436,7 +436,7 @@ Module Module4
         Longueur = 0
         For j = 1 To NombreEnregistrementsDBF
             Valeur = TabDbf(PositionVarCode, j)
-            LongueurVar = Encoding.UTF8.GetByteCount(Valeur)
+            LongueurVar = Encoding.UTF8.GetByteCount(If(Valeur, ""))
             Longueur = Math.Max(Longueur, LongueurVar)
         Next
 

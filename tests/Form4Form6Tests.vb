@@ -163,6 +163,12 @@ Public Class Form4Form6Tests
         Assert.Equal(Points, LirePoints(Path.Combine(d, "sortie", "CODE.shp")))
         Assert.Equal({"A1", "B2", "A1", "D4"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "_CODE"))
         Assert.Equal({"652000.500", "653000.000", "654000.000", "656000.750"}, LireColonne(Path.Combine(d, "sortie", "CODE.dbf"), "X"))
+
+        ' Create pressed before any column is chosen: the run ends with its message, its set named "".
+        OuvrirDbf(d, "villes")
+        Assert.Null(Record.Exception(Sub() FermerMessages(Sub() DBF2SHP(EncodageDBF))))
+        Eclats.My.MyProject.Forms.Form0.Hide()
+        Assert.True(File.Exists(Path.Combine(d, "sortie", ".cpg")))
     End Sub
 
     ''' <summary>A numeric identifier is right-aligned in a field as wide as its longest value.</summary>
